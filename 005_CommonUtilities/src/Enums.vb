@@ -17,6 +17,9 @@ Public Class Enums
         Delete = 3
         UpdateList = 4
         PermanentDelete = 5
+        Add = Insert
+        Create = Insert
+        Modify = Update
     End Enum
 
     Public Enum ValidationType

@@ -1,0 +1,37 @@
+Imports CommonUtilities
+Imports CommonUtilities.SerializationHelper
+
+Public Class CommonUtilitiesTests
+
+    <Fact>
+    Public Sub ConfigHandler_ConvertsSettingsAndFallsBackToTheDefault()
+        Assert.Equal(2525, ConfigHandler.GetConfigValue(Of Integer)("MailPort"))
+        Assert.True(ConfigHandler.GetConfigValue(Of Boolean)("UseWCFCommunication", True))
+        Assert.Equal("smtp", ConfigHandler.GetConfigValue(Of String)("MailServer", "smtp"))
+        Assert.Equal("1", ConfigHandler.GetConfigValue(Of String)("PropertyID"))
+    End Sub
+
+    <Fact>
+    Public Sub SerializationHelpers_RoundTripsValuesAndObjects()
+        Assert.True(SerializationHelpers.Deserialize(Of Boolean)(SerializationHelpers.Serialize(True)))
+        Assert.Equal(-7, SerializationHelpers.Deserialize(Of Integer)(SerializationHelpers.Serialize(-7)))
+        Dim price As Decimal = Decimal.Parse("1.50", Globalization.CultureInfo.InvariantCulture)
+        Assert.Equal("1.50", SerializationHelpers.Deserialize(Of Decimal)(SerializationHelpers.Serialize(price)).ToString(Globalization.CultureInfo.InvariantCulture))
+        Dim list As New List(Of String) From {"a", Nothing, "c"}
+        Assert.Equal(list, SerializationHelpers.Deserialize(Of List(Of String))(SerializationHelpers.Serialize(list)))
+        Assert.Null(SerializationHelpers.Deserialize(Of String)(SerializationHelpers.Serialize(Of String)(Nothing)))
+    End Sub
+
+    <Fact>
+    Public Sub InvokeHelper_RunsANonPublicMethodAndFillsOptionalParameters()
+        Assert.Equal("x-3", InvokeHelper.RunInstanceMethod(GetType(Target), "Join", New Target(), New Object() {"x"}))
+        Assert.Throws(Of MissingMethodException)(Function() InvokeHelper.RunInstanceMethod(GetType(Target), "Nope", New Target(), New Object() {}))
+    End Sub
+
+    Private Class Target
+        Private Function Join(a As String, Optional b As Integer = 3) As String
+            Return a & "-" & b
+        End Function
+    End Class
+
+End Class
