@@ -131,6 +131,12 @@ Namespace CVPS_Objects
 
         End Sub
 
+        Public Enum ResultErrorCode
+            NoError = 0
+            ExceptionError = -1
+            ValidationError = -2
+        End Enum
+
         Public Property ResultError As Integer
             Get
                 Return _ResultError

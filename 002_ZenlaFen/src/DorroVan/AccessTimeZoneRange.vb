@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One range inside an access time zone, linked to it by AccessTimeZoneID. Days and times are
 ''' stored as unparsed strings, so neither their format nor start-before-end order is checked here.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' An airline code with its display name. There is no constructor, so both start as Nothing.
 ''' </summary>

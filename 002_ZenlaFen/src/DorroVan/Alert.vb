@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Alert rule with delivery flags, templates and recipients. Recipients exist both as the list and
 ''' as two recipient-list strings, and nothing here keeps them in step.

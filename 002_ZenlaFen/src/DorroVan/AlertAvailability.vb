@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One user's weekly alert window, with a start and an end for each day from Sunday to Saturday.
 ''' All fourteen values are free-form strings. Nothing here parses them, checks their format, or

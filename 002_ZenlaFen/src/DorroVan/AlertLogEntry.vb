@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Alert send log entry. All fields are declared together and none has an initializer, so strings
 ''' stay Nothing, flags stay False and numbers stay 0 until set.

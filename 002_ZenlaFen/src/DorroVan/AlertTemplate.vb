@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Stored template row. TemplateEmail and TemplateSMS give back the text exactly as set,
 ''' placeholders included, because only Alert's getters substitute them.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Application id and description. Both fields are declared together, with the description Nothing
 ''' and the id 0 until set.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One spot in a parking area with its status, Top and Left position, size limits, blocking entry,
 ''' recommendation time and linked parking transaction.

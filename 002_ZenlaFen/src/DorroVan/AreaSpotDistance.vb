@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A spot's distance within an area with its size limits and blocking entry, identified by area and
 ''' spot number rather than by AreaSpotID.

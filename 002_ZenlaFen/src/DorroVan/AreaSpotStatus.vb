@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Pairs a spot status code with its description, the same pair that AreaSpot carries.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A named threshold for one area, identified both by ThresholdID and by a text key. Unlike
 ''' Threshold, its value is a whole number.

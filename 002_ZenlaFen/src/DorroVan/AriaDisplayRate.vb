@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 
 	''' <summary>
 	''' Six fixed label and value pairs with no collection behind them, so a seventh line needs a

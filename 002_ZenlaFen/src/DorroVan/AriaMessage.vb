@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A two-line message with the lane type it is meant for. There is no constructor, so all strings
 ''' start as Nothing.

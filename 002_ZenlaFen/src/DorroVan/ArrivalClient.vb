@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A hotel arrival in which every field, dates included, is held as text.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' There is no constructor, so the IDs start at 0 and Audio at Nothing. Nothing here checks
 ''' ParkingTransID against a transaction.

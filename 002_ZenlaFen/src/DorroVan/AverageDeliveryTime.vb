@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Pairs one Time with an average. The parameterless constructor gives DateTime.MinValue and 0,
 ''' which look the same as a real point with a zero average.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 <Serializable()> Public Class AverageStagingTime
     Private _AverageStagingTime As Integer
 

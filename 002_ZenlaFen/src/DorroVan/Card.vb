@@ -1,6 +1,6 @@
 Imports CommonUtilities
 
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Access card record, inheriting from Base. None of its fields has an initializer, so strings and
 ''' DataTables stay Nothing until set.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One card movement event. ActionDateTime starts as DateTime.MinValue and AreaID starts at 0.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Brackets are needed because Case is a VB keyword. Code naming this type must bracket it
     ''' wherever the bare word would parse as the keyword.

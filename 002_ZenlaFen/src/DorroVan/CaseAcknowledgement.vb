@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' One acknowledgement of a case, linked by CaseID and UserID. CaseID is not set automatically
     ''' when the item is added to Case.Acknowledgements.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' One note on a case. CaseID points back to Case.CaseID and is not filled in when a note is
     ''' added to Case.Notes.

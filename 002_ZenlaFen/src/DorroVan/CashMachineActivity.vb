@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One logged activity of a cash machine device: when it ran, its type and a text description.
 ''' There is no constructor, so the IDs start at 0, the date at DateTime.MinValue and the

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A cash payment tied to a parking transaction, with amount, tip, amount tendered, status and
 ''' reference numbers.

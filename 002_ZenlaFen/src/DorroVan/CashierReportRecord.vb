@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Plain data record for one cashier report line. Text fields start as String.Empty and numeric
 ''' fields start at 0, so an unfilled record reads as blank or zero rather than Nothing. The only

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Driver record holding contact, payment, loyalty, identity and vehicle data. The constructor sets
 ''' every string to String.Empty and most IDs to -1, so a test for Nothing or 0 on a fresh object

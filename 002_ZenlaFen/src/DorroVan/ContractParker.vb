@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Contract parker pass that links a driver and a vehicle to a ticket number, a validity date and
 ''' access rules.

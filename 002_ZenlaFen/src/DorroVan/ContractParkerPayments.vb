@@ -1,6 +1,6 @@
 Imports System
 
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Marked Serializable so a whole payment record can go through binary serialization. Every field
 ''' is a value type or a String, so no field stops it.

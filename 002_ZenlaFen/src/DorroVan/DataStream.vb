@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A data stream as configured for a property and location: how it is fetched, how often, its
 ''' latest value and its parameters.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     <System.Serializable()>
     Public Class DataStreamHistory
         Inherits Base

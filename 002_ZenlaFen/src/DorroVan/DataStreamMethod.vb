@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A method by which data streams are fetched, with free-text notes. There is no constructor, so
 ''' the ID starts at 0 and the strings at Nothing.

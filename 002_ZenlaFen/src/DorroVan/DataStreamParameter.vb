@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One named parameter of a data stream, with its type, size, default value and place in the order.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 <Serializable()> Public Class Deliveries
 
     ''' <summary>
@@ -7,6 +7,7 @@ Namespace DorroVan
     Public Property DeliveryOrder() As Long
     Public Property RequestDateTime() As Date
     Public Property DeliveryTime() As Decimal
+    Public Property DeliveryDateTime() As Date
 
 End Class
 End Namespace

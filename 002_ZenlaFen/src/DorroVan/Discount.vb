@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' String properties here have no initializer, so they start as Nothing rather than String.Empty
 ''' and callers must allow for null.

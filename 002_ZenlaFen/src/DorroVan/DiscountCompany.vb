@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable company record. No field has an initializer, so every string is Nothing,
     ''' IsPayAtActivation False and CreationDateTime DateTime.MinValue until set.

@@ -1,6 +1,6 @@
-Imports ZenlaFen.CommonUtilities
+Imports CommonUtilities
 
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable discount reason record; the IsExpanded and IsEditable flags are stored fields,
     ''' so they travel with serialized copies.

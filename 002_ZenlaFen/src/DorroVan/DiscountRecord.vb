@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One discount applied to a parking transaction, used as the item type of
 ''' CashierReportRecord.Discounts. Ids and the amount start at 0 and descriptions start empty.

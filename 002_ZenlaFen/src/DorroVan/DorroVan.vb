@@ -1,6 +1,6 @@
 Imports CommonUtilities.Enums
 
-Namespace DorroVan
+Namespace CVPS_Objects
 
     ''' <summary>
     ''' There is no constructor. Strings start as Nothing, numbers as 0 and DateTime fields as

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 <Serializable()> Public Class Driver
     ''' <summary>
     ''' Most IDs default to -1, but CreditCardTypeID, MasterDriverID and DriverSyncID default to 0,

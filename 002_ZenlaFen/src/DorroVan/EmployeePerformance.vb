@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Counts and rates for one employee. Percentage and average getters round on read, and the three
 ''' per-hour rates are computed from the counts and HoursWorked, never stored.

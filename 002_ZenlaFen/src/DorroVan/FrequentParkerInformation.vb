@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Serializable data for one frequent parker. The constructor sets every string to String.Empty, so
 ''' a new object has no Nothing strings until a caller assigns one.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One gadget placed on a view, tying a data stream to a property and location along with its
 ''' display settings. There is no constructor, so every integer starts at 0, IsCustom at False and

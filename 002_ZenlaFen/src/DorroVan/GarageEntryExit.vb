@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One entry or exit through a garage device, linked to a parking transaction. It inherits Base,
 ''' which must be serializable for this class to serialize.

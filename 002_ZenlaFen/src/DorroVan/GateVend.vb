@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One gate opening. It inherits Base, and binary serialization needs Base to be serializable too,
 ''' or this class fails to serialize.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Inherits Base and adds an ID and a description. These start at 0 and Nothing because there is no
 ''' constructor.

@@ -2,7 +2,7 @@ Option Strict On
 Imports System.Text
 Imports System.Security.Cryptography
 
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Builds a random string of characters taken from the allowed set.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A guest registration linking a room, claim check, room key and player card. It has no
 ''' Serializable attribute, so BinaryFormatter throws if asked to serialize it or any object holding

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' This class is not marked Serializable, unlike the classes around it, so it cannot be part of an
 ''' object graph passed to a serializer that needs that attribute.

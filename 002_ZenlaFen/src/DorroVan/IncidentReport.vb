@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Full report of an incident with one parked vehicle. It holds vehicle details, staff names,
 ''' customer contact, ten yes/no questions, narrative text and attached images. The constructor uses

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' PaidToDateTime is a Date here, whereas JSONResult carries PaidUntil as text.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 
     ''' <summary>
     ''' Taxes, Discounts, TotalDiscounts and PaidUntil are carried as text, unlike the Decimal fee

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' One line held as a single string; Nothing until set, with no layout enforced.
     ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable record of a member number and name; both are Nothing until set, and the setters
     ''' accept any value unchecked.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable record of one mobile payment. Binary serialization stores the private fields by
     ''' name, so renaming a field breaks reading data written before the rename.

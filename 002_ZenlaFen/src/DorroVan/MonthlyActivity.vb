@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One gate event for a contract parker, with an optional exception and the employee who dismissed
 ''' it. Most fields start at 0, empty or DateTime.MinValue, but LocationDesc, AreaDesc,

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Control record for one file send. Strings start as Nothing, Resend starts as False and FileID
 ''' starts at 0.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable record of one gate opening. No field has an initializer, so a new instance
     ''' reads zero IDs, port 0, False and DateTime.MinValue until set.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Timing for the parking step. ParkingTime is a Decimal, so fractions are kept exactly.
 ''' ParkedSpaceDateTime reads Date.MinValue until assigned.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One field change on a parking transaction: which field, who made it and why. It inherits Base,
 ''' which must be serializable too.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One move of a parked vehicle to a space, with who moved it and why. It inherits Base, which must
 ''' be serializable too.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Times for one pager request on a ticket. All three DateTime fields read DateTime.MinValue until
 ''' assigned, so an unset time is never Nothing.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One player card use, tied to a parking transaction and a ticket.
 ''' </summary>

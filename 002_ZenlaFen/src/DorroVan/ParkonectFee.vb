@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Fee lookup result. Text fields start as String.Empty and amounts start at Decimal.Zero, so an
 ''' unfilled result reads as blank and zero.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 <Serializable()> Public Class PendingVehicleRequests
     Public Property TicketNumber() As String
     Public Property RequestDateTime() As Date

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     <Serializable()> _
     Public Class PlayerCardEntry
 

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Not marked Serializable, unlike the other records here, so binary serialization of it throws
     ''' a SerializationException.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' One line of text, held as given; Nothing until set.
     ''' </summary>

@@ -1,6 +1,6 @@
-Imports ZenlaFen.CommonUtilities
+Imports CommonUtilities
 
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable record of one player card transaction; fields are stored by name, so renaming
     ''' one breaks reading earlier serialized data.

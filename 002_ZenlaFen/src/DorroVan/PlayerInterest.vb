@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable record pairing an interest with TransientRateID and OvernightRateID; both read
     ''' 0 until set.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Printer assignment record. None of its fields has an initializer, so strings stay Nothing and
 ''' ids stay 0 until set.

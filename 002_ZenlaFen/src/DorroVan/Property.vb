@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A property with its connection details and the data streams that still need updating.
 ''' </summary>

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One location within a property, with the access level and retrieval rate attached to it.
 ''' </summary>

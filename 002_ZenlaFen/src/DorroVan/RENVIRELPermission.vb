@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Grants one user an access level on a property and location. There is no constructor, so the IDs
 ''' and AccessLevel start at 0, not at the Int32.MinValue marker that RENVIRELLocation uses.

@@ -1,8 +1,8 @@
 Imports CommonUtilities.DBHelper
-Imports ZenlaFen.DorroVan.Base
+Imports ZenlaFen.CVPS_Objects.Base
 Imports CommonUtilities.Enums
 
-Namespace DorroVan
+Namespace CVPS_Objects
 
 	''' <summary>
 	''' One rate schedule. Numeric fields start at their type's MinValue as an unset mark, so 0
@@ -12,7 +12,7 @@ Namespace DorroVan
 	''' </summary>
 	<Serializable()> _
 Public Class RateSchedule
-	Inherits ZenlaFen.DorroVan.Base
+	Inherits ZenlaFen.CVPS_Objects.Base
 
 #Region "Declare region of private member variables."
 	Private _RateScheduleID As Integer

@@ -1,6 +1,6 @@
-Imports ZenlaFen.CommonUtilities
+Imports CommonUtilities
 
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable record of a switch from RateIDFrom to RateIDTo. It inherits Base, and binary
     ''' serialization succeeds only if Base is serializable too.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One alert recipient. Nothing here requires EmailAddress or PhoneNumber or checks their form, so
 ''' a sender must handle Nothing and empty values.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Report entry. ReportName, ReportCategory and ReportURL start as Nothing, and ReportID and
 ''' ReportParentID start at 0.

@@ -1,6 +1,6 @@
 Imports Microsoft.VisualBasic
 
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Holds a single category name, which is Nothing until set.
 ''' </summary>

@@ -1,7 +1,7 @@
 Imports System.ComponentModel
 Imports CommonUtilities
 
-Namespace DorroVan
+Namespace CVPS_Objects
 
     ''' <summary>
     ''' Marked Serializable so instances can be copied or persisted as a whole. Every field below is

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Serializable means every field type, ParkonectFee included, must itself be serializable for
 ''' binary serialization to succeed.
@@ -74,8 +74,10 @@ Namespace DorroVan
     ''' Each Reservation starts with its own fee instance, so this is not Nothing unless a caller
     ''' assigns Nothing.
     ''' </summary>
-    Public Property ParkonectFee() As ParkonectFee = New ZenlaFen.DorroVan.ParkonectFee
+    Public Property ParkonectFee() As ParkonectFee = New ZenlaFen.CVPS_Objects.ParkonectFee
     Public Property ParkingTransID As Long = 0
+    Public Property ReservationTypeID() As Integer
+    Public Property IsMultiUse() As Boolean
     Public Property AirlineDeparture() As String = String.Empty
     Public Property FlightNumberDeparture() As String = String.Empty
 

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Average retrieval time for one location. AverageTime is a Decimal, so fractional values are kept
 ''' without rounding.

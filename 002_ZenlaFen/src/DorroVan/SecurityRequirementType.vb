@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Inherits Base. The two members here start at 0 and Nothing because there is no constructor.
 ''' </summary>

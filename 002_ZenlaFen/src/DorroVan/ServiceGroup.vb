@@ -1,6 +1,6 @@
 Imports CommonUtilities.DBHelper
 
-Namespace DorroVan
+Namespace CVPS_Objects
 
 	<Serializable()> _
 Public Class ServiceGroup

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' An ID and description pair for a service location. With no constructor, the ID starts at 0 and
 ''' the description starts as Nothing.

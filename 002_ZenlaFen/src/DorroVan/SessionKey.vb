@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Pairs a session key string with a user id. The key is Nothing and the id is 0 until set.
 ''' </summary>

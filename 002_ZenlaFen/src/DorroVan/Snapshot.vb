@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One retrieved value and the date and time it was retrieved. There is no constructor, so the time
 ''' starts at DateTime.MinValue.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A saved choice of data stream, location and time window for viewing snapshots, whose fields are
 ''' listed in the comment lines below.

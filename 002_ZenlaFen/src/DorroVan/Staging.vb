@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Timing for the staging step. StagingTime is a Decimal, and ParkedDateTime reads Date.MinValue
 ''' until assigned.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable state record; all fields are Nothing or 0 until set.
     ''' </summary>

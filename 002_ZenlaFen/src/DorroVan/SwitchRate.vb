@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 
 	''' <summary>
 	''' One switch from the rate in RateID to the rate in SwitchToRateID. IDs start at
@@ -7,7 +7,7 @@ Namespace DorroVan
 	''' </summary>
 	<Serializable()> _
 Public Class SwitchRate
-	Inherits ZenlaFen.DorroVan.Base
+	Inherits ZenlaFen.CVPS_Objects.Base
 
 #Region "Declare region of private member variables."
 

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable ID and description pair; the ID reads 0 and the description Nothing until set,
     ''' with no checks in the setters.

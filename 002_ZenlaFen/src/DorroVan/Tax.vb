@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 
 	''' <summary>
 	''' One tax. Numeric fields start at their MinValue as an unset mark. Check for it before using
@@ -6,7 +6,7 @@ Namespace DorroVan
 	''' </summary>
 	<Serializable()> _
 	Public Class Tax
-		Inherits ZenlaFen.DorroVan.Base
+		Inherits ZenlaFen.CVPS_Objects.Base
 
 #Region "Declare region of private member variables."
 

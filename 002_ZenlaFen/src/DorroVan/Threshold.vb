@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A threshold on a data stream: an operation with one or two bounds and a percentage, plus the
 ''' display colour, name and image tied to it.

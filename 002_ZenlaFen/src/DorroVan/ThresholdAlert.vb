@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' How an alert for one threshold is sent, by SMS, email or both, with the recipients and message
 ''' text. The comment lines below give the column types, where BIGINT maps to Long and BIT to

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 
 	''' <summary>
 	''' One discount recorded on a ticket. There is no constructor, so fields take the language
@@ -505,6 +505,7 @@ Namespace DorroVan
 				_ParcsValidationID = value
 			End Set
         End Property
+		Public Property TicketDiscountInformationID() As Integer
 
     End Class
 

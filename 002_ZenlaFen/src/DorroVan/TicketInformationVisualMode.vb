@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 <Serializable()> Public Class TicketInformationVisualMode
 
     Private _ParkingTransID As Long

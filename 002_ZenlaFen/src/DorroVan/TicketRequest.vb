@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Request carrying a ticket number, a location and a text-message number. Unlike most records
 ''' here, it is not marked Serializable.

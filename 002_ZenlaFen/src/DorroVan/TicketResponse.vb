@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Reply to a ticket request. Success is a String rather than a Boolean, so callers must compare
 ''' text to read the outcome.

@@ -1,6 +1,6 @@
 Imports CommonUtilities.DBHelper
 
-Namespace DorroVan
+Namespace CVPS_Objects
 
     ''' <summary>
     ''' One service ordered on a ticket. Only IsPrebooked and ParkingServiceCustom are set in the

@@ -1,7 +1,7 @@
 Option Strict On
 Imports CommonUtilities
 
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' User account record, with Option Strict On in this file. Strings without an initializer start as
 ''' Nothing, Date fields start as Date.MinValue and ids start at 0, except PropertyID.
@@ -324,6 +324,7 @@ Public Class User
             _PropertyID = Value
         End Set
     End Property
+    Public Property NextPasswordExpirationDate() As Date
 
 
 End Class

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Holds only an ID and a description. Its permissions are kept apart in UserProfilePermissions
 ''' lists.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 Public Class UserProfileData
 
     Private m_UserProfile As UserProfile

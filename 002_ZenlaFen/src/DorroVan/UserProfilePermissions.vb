@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' One permission granted to a profile at an AccessLevel. Nothing stops two rows with the same
 ''' UserProfileID and PermissionID, so callers must handle duplicates.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Has the same fields as UserProfilePermissions, keyed by UserID instead of a profile, plus
 ''' ApplicationID. Nothing here decides how these rows combine with a profile's permissions.

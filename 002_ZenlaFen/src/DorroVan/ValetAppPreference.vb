@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' Preference is an opaque string per employee. Nothing here parses or validates it, so its format
 ''' is set by whoever writes it.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable colour record with a colour and a separate label colour; the two are set
     ''' independently.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable make record; ImageFileName is only a name stored as given, and nothing here
     ''' checks that such a file exists.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
     ''' <summary>
     ''' Serializable model record. MakeDesc is stored apart from MakeID, so changing one does not
     ''' update the other or any VehicleMake.

@@ -1,4 +1,4 @@
-Namespace DorroVan
+Namespace CVPS_Objects
 ''' <summary>
 ''' A named dashboard view tied to a user, property and location. There is no constructor, so all
 ''' IDs start at 0 and ViewName at Nothing.

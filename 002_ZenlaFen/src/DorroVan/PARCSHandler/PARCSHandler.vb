@@ -1,7 +1,7 @@
 Imports System.Runtime.Serialization
 Imports System.Xml.Serialization
 
-Namespace DorroVan.PARCSHandler
+Namespace CVPS_Objects.PARCSHandler
 
 
     ''' <summary>

@@ -1,6 +1,6 @@
 Option Strict On
 
-Namespace DorroVan.SkiDataHandler
+Namespace CVPS_Objects.SkiDataHandler
 
 ''' <summary>
 ''' Option Strict On holds for this file. These types use public fields rather than properties, and

@@ -1,4 +1,4 @@
-Namespace DorroVan.jsonHandler
+Namespace CVPS_Objects.jsonHandler
 
     ''' <summary>
     ''' Every member is a String, ids and date-times included, so no parsing or validation happens
