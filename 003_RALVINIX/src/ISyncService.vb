@@ -1,4 +1,4 @@
-Imports ZenlaFen.BRAMEVEX_Objects
+Imports ZenlaFen.CVPS_Objects
 
 ''' <summary>
 ''' WCF contract for moving lot data. Renaming or retyping any member or parameter changes the wire

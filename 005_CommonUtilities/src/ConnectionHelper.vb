@@ -81,9 +81,9 @@ Public Class ConnectionHelper
                     If cmd.CommandText.Contains("syst.GetConfigSystemByKeyPrefixOrConfigKey") Then
                         _log.Info(String.Format("cmd.Connection.ConnectionString Inside GetDataSetFromCommand: {0}", HidePassword(cmd.Connection.ConnectionString)))
                     End If
-                    ' Any open connection on the command is closed first so each attempt starts
-                    ' from a closed state; errors here are only logged.
-                    If cmd.Connection.State <> ConnectionState.Closed Then
+                    ' Any open connection on the command without a transaction is closed first so each
+                    ' attempt starts from a closed state; errors here are only logged.
+                    If cmd.Transaction Is Nothing AndAlso cmd.Connection.State <> ConnectionState.Closed Then
                         cmd.Connection.Close()
                     End If
 
@@ -220,7 +220,7 @@ Public Class ConnectionHelper
 
         Try
             If cmd.Connection IsNot Nothing Then
-                If cmd.Connection.State <> ConnectionState.Closed Then
+                If cmd.Transaction Is Nothing AndAlso cmd.Connection.State <> ConnectionState.Closed Then
                     cmd.Connection.Close()
                 End If
 
@@ -258,12 +258,11 @@ Public Class ConnectionHelper
         Catch ex As Exception
             Throw ex
         Finally
-            'Used to check if a connection is already open by the user and the command already has connection, or if not.
-            If cmd.Connection.State <> ConnectionState.Closed Then
+            ' A connection with a transaction attached stays open for the caller to commit or roll back.
+            If cmd.Transaction Is Nothing AndAlso cmd.Connection.State <> ConnectionState.Closed Then
                 cmd.Connection.Close()
             End If
-            cmd.Connection.Dispose()
-            cmd.Connection = Nothing
+            If cmd.Transaction Is Nothing Then cmd.Connection.Dispose() : cmd.Connection = Nothing
         End Try
     End Sub
 
@@ -281,7 +280,7 @@ Public Class ConnectionHelper
 
         Try
             If cmd.Connection IsNot Nothing Then
-                If cmd.Connection.State <> ConnectionState.Closed Then
+                If cmd.Transaction Is Nothing AndAlso cmd.Connection.State <> ConnectionState.Closed Then
                     cmd.Connection.Close()
                 End If
 
@@ -379,7 +378,7 @@ Public Class ConnectionHelper
         Dim str As String = Nothing
         Try
             If cmd.Connection IsNot Nothing Then
-                If cmd.Connection.State <> ConnectionState.Closed Then
+                If cmd.Transaction Is Nothing AndAlso cmd.Connection.State <> ConnectionState.Closed Then
                     cmd.Connection.Close()
                 End If
 
@@ -438,7 +437,7 @@ Public Class ConnectionHelper
         Dim str As String = Nothing
         Try
             If cmd.Connection IsNot Nothing Then
-                If cmd.Connection.State <> ConnectionState.Closed Then
+                If cmd.Transaction Is Nothing AndAlso cmd.Connection.State <> ConnectionState.Closed Then
                     cmd.Connection.Close()
                 End If
 
