@@ -1,14 +1,14 @@
-Imports ZenlaFen.BRAMEVEX_DAL
-Imports ZenlaFen.BRAMEVEX_Objects
+Imports ZenlaFen.CVPS_DAL
+Imports ZenlaFen.CVPS_Objects
 Imports CommonUtilities
 Imports System.Data.SqlClient
 Imports ZenlaFen.BRAMEVEXException
 
 Partial Public Class RequestProcessor
 
-    Private Function SettleCreditCards(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function SettleCreditCards(ByVal Request As CVPSRequest) As CVPSResponse
 
-        Dim r As New BRAMEVEXResponse
+        Dim r As New CVPSResponse
         Dim ccTransaction As New CreditCardTransaction
         Dim DeviceID As Integer = 0
         Dim user As AuthenticatedUserInformation = Nothing
@@ -47,7 +47,7 @@ Partial Public Class RequestProcessor
                 Return r
             End If
 
-            Dim confIDal As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+            Dim confIDal As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
             Dim colItems As New List(Of ConfigSystemItem)
 
             Dim confItem As ConfigSystemItem = confIDal.GetConfigByKey("cc_processing_program_local", "", DeviceID, Nothing, "")
@@ -151,17 +151,17 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function CalculateParkingFee(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function CalculateParkingFee(ByVal Request As CVPSRequest) As CVPSResponse
         Return CalculateParkingFee(Request, Nothing)
     End Function
 
-    Public Function CalculateParkingFee(ByVal Request As BRAMEVEXRequest, Optional conn As SqlConnection = Nothing) As BRAMEVEXResponse
+    Public Function CalculateParkingFee(ByVal Request As CVPSRequest, Optional conn As SqlConnection = Nothing) As CVPSResponse
         _log.Info("Calling CalculateParkingFee....")
 
         Dim c As New TicketInformation
         Dim oReservation As Reservation = Nothing
-        Dim r As New BRAMEVEXResponse
-        Dim scDAL As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim r As New CVPSResponse
+        Dim scDAL As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
         Dim csiReservationSystem As ConfigSystemItem
         Dim sReservationSystem As String = ""
         Dim sConn As String = ""
@@ -211,7 +211,7 @@ Partial Public Class RequestProcessor
                 _log.Info("oReservation Is Nothing")
                 'this is not an online reservation so try to remove any Parkonect prepayment transactions for this ticket.
                 Try
-                    Dim oMobilePaymentTransactionDAL As New BRAMEVEX_DAL.ParkingHandler.MobilePaymentTransactionDAL
+                    Dim oMobilePaymentTransactionDAL As New CVPS_DAL.ParkingHandler.MobilePaymentTransactionDAL
                     Dim colMobilePaymentTransaction As List(Of MobilePaymentTransaction) = oMobilePaymentTransactionDAL.RetrieveMobilePaymentTransactionByTicketNumber(c.TicketNumber, sConn, conn)
 
                     Dim oMobilePaymentTransaction As MobilePaymentTransaction = Nothing
@@ -289,7 +289,7 @@ Partial Public Class RequestProcessor
         Return r
     End Function
 
-    Private Function CalculateTicketParkingFee(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function CalculateTicketParkingFee(ByVal Request As CVPSRequest) As CVPSResponse
         Return CalculateTicketParkingFee(Request, Nothing)
     End Function
 

@@ -1,23 +1,23 @@
 Imports System.IO.Compression
 Imports System.Security.Cryptography
 Imports CommonUtilities
-Imports ZenlaFen.BRAMEVEX_Objects.BRAMEVEXEnums
+Imports ZenlaFen.CVPS_Objects.BRAMEVEXEnums
 Imports System.ServiceModel
-Imports ZenlaFen.BRAMEVEX_Objects.CashierStationHandler
+Imports ZenlaFen.CVPS_Objects.CashierStationHandler
 Imports System.Net.WebRequestMethods
 Imports System.Xml.Serialization
-Imports ZenlaFen.BRAMEVEX_DAL.RowMappers
+Imports ZenlaFen.CVPS_DAL.RowMappers
 Imports System.Net.Json
-Imports ZenlaFen.BRAMEVEX_Objects.AccessCardsHandler
+Imports ZenlaFen.CVPS_Objects.AccessCardsHandler
 
 Partial Public Class RequestProcessor
-    Public Function CalculateTicketParkingFee(Request As BRAMEVEX_Objects.BRAMEVEXRequest, Optional conn As SqlClient.SqlConnection = Nothing) As BRAMEVEX_Objects.BRAMEVEXResponse
+    Public Function CalculateTicketParkingFee(Request As CVPS_Objects.CVPSRequest, Optional conn As SqlClient.SqlConnection = Nothing) As CVPS_Objects.CVPSResponse
         _log.Info("Begin CalculateTicketParkingFee....")
-        Dim Response As New BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim oTI As BRAMEVEX_Objects.TicketInformation = Nothing
-        Dim lTDI As List(Of BRAMEVEX_Objects.TicketDiscountInformation) = Nothing
-        Dim lTSI As List(Of BRAMEVEX_Objects.TicketServiceInformation) = Nothing
-        Dim pF As New BRAMEVEX_Objects.ParkingFee
+        Dim Response As New CVPS_Objects.CVPSResponse
+        Dim oTI As CVPS_Objects.TicketInformation = Nothing
+        Dim lTDI As List(Of CVPS_Objects.TicketDiscountInformation) = Nothing
+        Dim lTSI As List(Of CVPS_Objects.TicketServiceInformation) = Nothing
+        Dim pF As New CVPS_Objects.ParkingFee
         Dim iCustomProviderID As Integer = 0
         Dim bUseCalendarRates As Boolean = False
         Dim bUseHybridRates As Boolean = False
@@ -30,10 +30,10 @@ Partial Public Class RequestProcessor
         Dim decPrepaid As Decimal = 0
         Dim decTaxPrepaid As Decimal = 0
         Dim decSurcharge As Decimal = 0D
-        Dim oRes As BRAMEVEX_Objects.Reservation = Nothing
-        Dim oParkonectFee As BRAMEVEX_Objects.ParkonectFee = Nothing
-        Dim oConfig As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim oItem As BRAMEVEX_Objects.ConfigSystemItem
+        Dim oRes As CVPS_Objects.Reservation = Nothing
+        Dim oParkonectFee As CVPS_Objects.ParkonectFee = Nothing
+        Dim oConfig As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim oItem As CVPS_Objects.ConfigSystemItem
         Dim strReservationSystem As String = ""
         Dim iOriginalRateID As Integer = 0
         Dim dtRateSplitDateTime As DateTime = Nothing
@@ -42,9 +42,9 @@ Partial Public Class RequestProcessor
         Dim discCurrentlyPaidParking As Decimal = 0D
         Try
             _log.Info("Getting Variables.")
-            If Request.Parameters.ContainsKey("Ticket") Then oTI = SerializationHelper.SerializationHelpers.Deserialize(Of BRAMEVEX_Objects.TicketInformation)(Request.Parameters("Ticket"))
-            If Request.Parameters.ContainsKey("Discounts") Then lTDI = SerializationHelper.SerializationHelpers.Deserialize(Of List(Of BRAMEVEX_Objects.TicketDiscountInformation))(Request.Parameters("Discounts"))
-            If Request.Parameters.ContainsKey("Services") Then lTSI = SerializationHelper.SerializationHelpers.Deserialize(Of List(Of BRAMEVEX_Objects.TicketServiceInformation))(Request.Parameters("Services"))
+            If Request.Parameters.ContainsKey("Ticket") Then oTI = SerializationHelper.SerializationHelpers.Deserialize(Of CVPS_Objects.TicketInformation)(Request.Parameters("Ticket"))
+            If Request.Parameters.ContainsKey("Discounts") Then lTDI = SerializationHelper.SerializationHelpers.Deserialize(Of List(Of CVPS_Objects.TicketDiscountInformation))(Request.Parameters("Discounts"))
+            If Request.Parameters.ContainsKey("Services") Then lTSI = SerializationHelper.SerializationHelpers.Deserialize(Of List(Of CVPS_Objects.TicketServiceInformation))(Request.Parameters("Services"))
             If Request.Parameters.ContainsKey("CustomProvider") Then iCustomProviderID = SerializationHelper.SerializationHelpers.Deserialize(Of Integer)(Request.Parameters("CustomProvider"))
             If Request.Parameters.ContainsKey("UseCalendarRates") Then bUseCalendarRates = SerializationHelper.SerializationHelpers.Deserialize(Of Boolean)(Request.Parameters("UseCalendarRates"))
             If Request.Parameters.ContainsKey("UseHybridRates") Then bUseHybridRates = SerializationHelper.SerializationHelpers.Deserialize(Of Boolean)(Request.Parameters("UseHybridRates"))
@@ -57,8 +57,8 @@ Partial Public Class RequestProcessor
                 If conn Is Nothing Then strConnectionString = SerializationHelper.SerializationHelpers.Deserialize(Of String)(Request.Parameters("ConnectionString"))
             End If
             If Request.Parameters.ContainsKey("Surcharge") Then decSurcharge = SerializationHelper.SerializationHelpers.Deserialize(Of Decimal)(Request.Parameters("Surcharge"))
-            If Request.Parameters.ContainsKey("Reservation") Then oRes = SerializationHelper.SerializationHelpers.Deserialize(Of BRAMEVEX_Objects.Reservation)(Request.Parameters("Reservation"))
-            If Request.Parameters.ContainsKey("ParkonectFee") Then oParkonectFee = SerializationHelper.SerializationHelpers.Deserialize(Of BRAMEVEX_Objects.ParkonectFee)(Request.Parameters("ParkonectFee"))
+            If Request.Parameters.ContainsKey("Reservation") Then oRes = SerializationHelper.SerializationHelpers.Deserialize(Of CVPS_Objects.Reservation)(Request.Parameters("Reservation"))
+            If Request.Parameters.ContainsKey("ParkonectFee") Then oParkonectFee = SerializationHelper.SerializationHelpers.Deserialize(Of CVPS_Objects.ParkonectFee)(Request.Parameters("ParkonectFee"))
             If Request.Parameters.ContainsKey("OriginalRateID") Then iOriginalRateID = SerializationHelper.SerializationHelpers.Deserialize(Of Integer)(Request.Parameters("OriginalRateID"))
             If Request.Parameters.ContainsKey("RateSplitDateTime") Then dtRateSplitDateTime = SerializationHelper.SerializationHelpers.Deserialize(Of DateTime)(Request.Parameters("RateSplitDateTime"))
             If Request.Parameters.ContainsKey("CurrentlyPaidParking") Then discCurrentlyPaidParking = SerializationHelper.SerializationHelpers.Deserialize(Of Decimal)(Request.Parameters("CurrentlyPaidParking"))
@@ -175,7 +175,7 @@ Partial Public Class RequestProcessor
 
             If Not bGetOneNightFee Then
                 _log.Info("Not bGetOneNightFe.")
-                Dim oPostD As New BRAMEVEX_DAL.RatesHandler.PostingDAL
+                Dim oPostD As New CVPS_DAL.RatesHandler.PostingDAL
                 If (Not Request.Parameters.ContainsKey("PrepaidAmount")) Then
                     pF.TotalRoomCharges = oPostD.GetHotelPostingAmount(oTI.OriginalTicketNumber, oTI.PaidDateTime, strConnectionString, conn)
                 Else
@@ -192,12 +192,12 @@ Partial Public Class RequestProcessor
             If (Not Request.Parameters.ContainsKey("PrepaidAmount")) Then
                 'get all prepaid items
                 _log.Info("PrepaidAmount")
-                Dim CashTrans As New BRAMEVEX_DAL.ParkingHandler.CashTransactionDAL
-                Dim CCTrans As New BRAMEVEX_DAL.ParkingHandler.CreditCardTransactionDAL
-                Dim PlayerTrans As New BRAMEVEX_DAL.ParkingHandler.PlayerCardTransactionDAL
-                Dim MobileTrans As New BRAMEVEX_DAL.ParkingHandler.MobilePaymentTransactionDAL
-                Dim EftposTrans As New BRAMEVEX_DAL.ParkingHandler.EftposTransactionDAL
-                Dim CompTrans As New BRAMEVEX_DAL.ParkingHandler.CompTransactionDAL
+                Dim CashTrans As New CVPS_DAL.ParkingHandler.CashTransactionDAL
+                Dim CCTrans As New CVPS_DAL.ParkingHandler.CreditCardTransactionDAL
+                Dim PlayerTrans As New CVPS_DAL.ParkingHandler.PlayerCardTransactionDAL
+                Dim MobileTrans As New CVPS_DAL.ParkingHandler.MobilePaymentTransactionDAL
+                Dim EftposTrans As New CVPS_DAL.ParkingHandler.EftposTransactionDAL
+                Dim CompTrans As New CVPS_DAL.ParkingHandler.CompTransactionDAL
 
                 Try
                     decPrepaid += CashTrans.GetPrepaidCashAmount(oTI.OriginalTicketNumber, oTI.PaidDateTime, strConnectionString, conn)
@@ -221,7 +221,7 @@ Partial Public Class RequestProcessor
             _log.Info("1.......")
             pF.TotalPrepaid = decPrepaid
 
-            _RateCalc_DAL = New BRAMEVEX_DAL.RatesHandler.RatesDAL
+            _RateCalc_DAL = New CVPS_DAL.RatesHandler.RatesDAL
             _RateCalc_Rate = _RateCalc_DAL.RetrieveRates(oTI.RateID, strConnectionString, "NORMAL", conn)(0)
             _RateCalc_Ticket = oTI
             _RateCalc_ParkStart = oTI.CheckInDateTime
@@ -407,7 +407,7 @@ Partial Public Class RequestProcessor
                 End If
             Else
                 If pF.Taxes IsNot Nothing Then
-                    For Each oTax As BRAMEVEX_Objects.TicketTaxesInformation In pF.Taxes
+                    For Each oTax As CVPS_Objects.TicketTaxesInformation In pF.Taxes
                         pF.TransactionTaxes.Add(oTax)
                     Next
                 End If
@@ -462,8 +462,8 @@ Partial Public Class RequestProcessor
                 'added 11OCT2014
                 If oTI.SystemGuestTypeID = SystemGuestTypes.ContractParker Then
                     Try
-                        Dim oDAL As New BRAMEVEX_DAL.ValetHandler.ContractParkerDAL
-                        Dim oCParker As BRAMEVEX_Objects.ContractParker = _
+                        Dim oDAL As New CVPS_DAL.ValetHandler.ContractParkerDAL
+                        Dim oCParker As CVPS_Objects.ContractParker = _
                             oDAL.RetrieveContractParker(0, "", oTI.VIPNumber, strConnectionString, conn)
                         oDAL = Nothing
                         If oCParker IsNot Nothing Then
@@ -485,13 +485,13 @@ Partial Public Class RequestProcessor
             Response.ResultsObject = pF
             Response.MethodProcessed = Request.Method
             Response.Message = String.Empty
-            Response.ResultError = BRAMEVEX_Objects.ErrorCodes.Success
+            Response.ResultError = CVPS_Objects.ErrorCodes.Success
         Catch ex As Exception
             _log.Error(String.Format("An error ocurred on method {0}, RatesProcessor. Message: {1}", "CalculateTicketParkingFee", ex.ToString), ex)
             Response.Results = Nothing
             Response.MethodProcessed = Request.Method
             Response.Message = String.Format("An error ocurred on method CalculateTicketParkingFee, RatesProcessor.  Message: {0}", ex.ToString)
-            Response.ResultError = BRAMEVEX_Objects.ErrorCodes.Failure_Unhandled
+            Response.ResultError = CVPS_Objects.ErrorCodes.Failure_Unhandled
         End Try
         Return Response
     End Function

@@ -1,16 +1,16 @@
 Imports ZenlaFen.WELMEZA.BRAMEVEX_ProcessorHelper
-Imports ZenlaFen.BRAMEVEX_DAL
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_DAL.OperatorsHandler
+Imports ZenlaFen.CVPS_DAL
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_DAL.OperatorsHandler
 Imports ZenlaFen.EvvoTia
 Imports CommonUtilities
 Imports System.Device.Location
-Imports ZenlaFen.BRAMEVEX_DAL.SystemHandler
-Imports ZenlaFen.BRAMEVEX_DAL.CCProcessorHandler
+Imports ZenlaFen.CVPS_DAL.SystemHandler
+Imports ZenlaFen.CVPS_DAL.CCProcessorHandler
 Imports System.Transactions
 Imports System.ServiceModel
 Imports System.Web.Services
-Imports ZenlaFen.BRAMEVEX_Objects.SmartEntryObjects
+Imports ZenlaFen.CVPS_Objects.SmartEntryObjects
 Imports System.Data.SqlClient
 
 Partial Public Class RequestProcessor
@@ -38,10 +38,10 @@ Partial Public Class RequestProcessor
     ''' Request.Parameters. It never throws: a missing ticket returns InvalidParameter and any
     ''' exception returns UnhandledError.
     ''' </summary>
-    Private Function SendTransactionToSmarking(Request As BRAMEVEXRequest, Optional conn As SqlConnection = Nothing) As BRAMEVEXResponse
+    Private Function SendTransactionToSmarking(Request As CVPSRequest, Optional conn As SqlConnection = Nothing) As CVPSResponse
         _log.Info("Start SendTransactionToSmarking")
 
-        Dim smarkingResponse As New BRAMEVEXResponse
+        Dim smarkingResponse As New CVPSResponse
 
         Dim cashTrans As CashTransaction = Nothing
         Dim ccTrans As CreditCardTransaction = Nothing
@@ -52,12 +52,12 @@ Partial Public Class RequestProcessor
         Dim discounts As List(Of TicketDiscountInformation) = Nothing
         Dim bPrepaid As Boolean = False
 
-        Dim userDal As New BRAMEVEX_DAL.SystemHandler.UserDAL()
+        Dim userDal As New CVPS_DAL.SystemHandler.UserDAL()
         Dim duserId As Integer = 0
-        Dim employeesDal As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL()
+        Dim employeesDal As New CVPS_DAL.EmployeesHandler.EmployeesDAL()
         Dim empId As Integer = 0
-        Dim configDAL As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim item As BRAMEVEX_Objects.ConfigSystemItem
+        Dim configDAL As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim item As CVPS_Objects.ConfigSystemItem
 
         Dim lotserviceid As String = String.Empty
         Dim lotpassword As String = String.Empty
@@ -150,7 +150,7 @@ Partial Public Class RequestProcessor
                 smarkingResponse.Results = Nothing
                 smarkingResponse.MethodProcessed = Request.Method
                 smarkingResponse.Message = "No ticket to send to Smarking."
-                smarkingResponse.ResultError = BRAMEVEXResponse.ResponseResults.InvalidParameter
+                smarkingResponse.ResultError = CVPSResponse.ResponseResults.InvalidParameter
                 Return smarkingResponse
             End If
 
@@ -328,7 +328,7 @@ Partial Public Class RequestProcessor
 
             ticketnumber = ticket.TicketNumber
             arrivaltime = ticket.ArrivalDateTime
-            If ticket.SystemGuestTypeID = BRAMEVEX_Objects.SystemGuestTypes.Hotel Then
+            If ticket.SystemGuestTypeID = CVPS_Objects.SystemGuestTypes.Hotel Then
                 ishotelticket = True
             Else
                 ishotelticket = False
@@ -338,7 +338,7 @@ Partial Public Class RequestProcessor
             ' 0, so this lookup runs only for user-based transactions. An unknown user leaves
             ' empId at 0.
             If duserId > 0 Then
-                Dim duser As BRAMEVEX_Objects.User = userDal.RetrieveUserByUserId(CStr(duserId), conn.ConnectionString)
+                Dim duser As CVPS_Objects.User = userDal.RetrieveUserByUserId(CStr(duserId), conn.ConnectionString)
                 If duser IsNot Nothing Then
                     empId = duser.EmployeeID
                 End If
@@ -347,7 +347,7 @@ Partial Public Class RequestProcessor
             ' Runs even when empId is 0. The cashier name stays empty unless an employee with
             ' a positive ID comes back. A missing first name gives just the last name, with no
             ' leading space.
-            Dim employee As BRAMEVEX_Objects.Employee = employeesDal.RetrieveEmployee(empId, conn, sLocalConnectionString)
+            Dim employee As CVPS_Objects.Employee = employeesDal.RetrieveEmployee(empId, conn, sLocalConnectionString)
             If employee IsNot Nothing Then
                 If employee.EmployeeID > 0 Then
                     cashier = employee.FirstName
@@ -424,7 +424,7 @@ Partial Public Class RequestProcessor
             ' returns without an exception counts as Success even if IsSuccess is False; that
             ' flag is passed back in the results.
             If Not str_Response.IsException Then
-                smarkingResponse.ResultError = BRAMEVEXResponse.ResponseResults.Success
+                smarkingResponse.ResultError = CVPSResponse.ResponseResults.Success
                 ' The same success flag is returned serialized in Results for WCF callers, or
                 ' as ResultsObject otherwise. The service error message is logged only on the
                 ' ResultsObject path.
@@ -437,7 +437,7 @@ Partial Public Class RequestProcessor
                     End If
                 End If
             Else
-                smarkingResponse.ResultError = BRAMEVEXResponse.ResponseResults.APIError
+                smarkingResponse.ResultError = CVPSResponse.ResponseResults.APIError
                 smarkingResponse.Message = str_Response.ErrorMessage
                 smarkingResponse.Results = Nothing
             End If
@@ -447,7 +447,7 @@ Partial Public Class RequestProcessor
             smarkingResponse.Results = Nothing
             smarkingResponse.MethodProcessed = Request.Method
             smarkingResponse.Message = "An error ocurred on method {SendTransactionToSmarking}, RatesProcessor."
-            smarkingResponse.ResultError = BRAMEVEXResponse.ResponseResults.UnhandledError
+            smarkingResponse.ResultError = CVPSResponse.ResponseResults.UnhandledError
         Finally
             smarkingClient = Nothing
         End Try
@@ -461,14 +461,14 @@ Partial Public Class RequestProcessor
     ''' identified by ticket number and arrival time alone. Config is read without a caller
     ''' connection.
     ''' </summary>
-    Private Function SendVoidToSmarking(Request As BRAMEVEXRequest) As BRAMEVEXResponse
-        Dim resp As New BRAMEVEXResponse
+    Private Function SendVoidToSmarking(Request As CVPSRequest) As CVPSResponse
+        Dim resp As New CVPSResponse
 
         Dim cashTrans As CashTransaction = Nothing
         Dim ccTrans As CreditCardTransaction = Nothing
         Dim ticketnumber As String = ""
-        Dim configDAL As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim item As BRAMEVEX_Objects.ConfigSystemItem
+        Dim configDAL As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim item As CVPS_Objects.ConfigSystemItem
         Dim lotserviceid As String = String.Empty
         Dim lotpassword As String = String.Empty
         Dim arrivaltime As DateTime = Nothing
@@ -500,7 +500,7 @@ Partial Public Class RequestProcessor
                 resp.Results = Nothing
                 resp.MethodProcessed = Request.Method
                 resp.Message = "No transaction to void for Smarking."
-                resp.ResultError = BRAMEVEXResponse.ResponseResults.InvalidParameter
+                resp.ResultError = CVPSResponse.ResponseResults.InvalidParameter
                 Return resp
             End If
 
@@ -531,7 +531,7 @@ Partial Public Class RequestProcessor
             resp.MethodProcessed = Request.Method
             resp.Message = String.Empty
             If Not str_Response.IsException Then
-                resp.ResultError = BRAMEVEXResponse.ResponseResults.Success
+                resp.ResultError = CVPSResponse.ResponseResults.Success
 
                 If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
                     resp.Results = SerializationHelper.Serialize(str_Response.IsSuccess)
@@ -539,7 +539,7 @@ Partial Public Class RequestProcessor
                     resp.ResultsObject = str_Response.IsSuccess
                 End If
             Else
-                resp.ResultError = BRAMEVEXResponse.ResponseResults.APIError
+                resp.ResultError = CVPSResponse.ResponseResults.APIError
                 resp.Message = str_Response.ErrorMessage
                 resp.Results = Nothing
             End If
@@ -549,7 +549,7 @@ Partial Public Class RequestProcessor
             resp.Results = Nothing
             resp.MethodProcessed = Request.Method
             resp.Message = "An error ocurred on method {SendVoidToSmarking}, RatesProcessor."
-            resp.ResultError = BRAMEVEXResponse.ResponseResults.UnhandledError
+            resp.ResultError = CVPSResponse.ResponseResults.UnhandledError
         Finally
             smarkingClient = Nothing
         End Try
@@ -588,7 +588,7 @@ Partial Public Class RequestProcessor
         lRateSchedules = New List(Of RateSchedule)
         ' Schedules and timeframes are reloaded from the database on every call;
         ' _RateScheduleTimeframes is replaced each time.
-        lRateSchedules = New BRAMEVEX_DAL.RatesHandler.RatesDAL().RetrieveRateSchedules(, ConnectionString, conn)
+        lRateSchedules = New CVPS_DAL.RatesHandler.RatesDAL().RetrieveRateSchedules(, ConnectionString, conn)
 
         _RateScheduleTimeframes = _RateCalc_DAL.RetrieveRateScheduleTimeframes(, ConnectionString, conn)
 
@@ -687,7 +687,7 @@ Partial Public Class RequestProcessor
         bParkingFeeEnd = False
 
         lRateSchedules = New List(Of RateSchedule)
-        lRateSchedules = New BRAMEVEX_DAL.RatesHandler.RatesDAL().RetrieveRateSchedules(, ConnectionString, conn)
+        lRateSchedules = New CVPS_DAL.RatesHandler.RatesDAL().RetrieveRateSchedules(, ConnectionString, conn)
 
         _RateScheduleTimeframes = _RateCalc_DAL.RetrieveRateScheduleTimeframes(, ConnectionString, conn)
 

@@ -1,7 +1,7 @@
 Option Explicit On
 Option Strict On
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_DAL
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_DAL
 Imports ZenlaFen.CommonUtilities
 Imports System.Net.Mail
 Imports System.Net.Mime

@@ -3,7 +3,7 @@ Imports System.Reflection
 Imports EvvoTia
 Imports ZenlaFen.CommonEnums
 Imports ZenlaFen.CommonEnums.ParkingReservationTypeEnum
-Imports ZenlaFen.BRAMEVEX_DAL.ValetHandler
+Imports ZenlaFen.CVPS_DAL.ValetHandler
 
 Partial Public Class RequestProcessor
 
@@ -15,11 +15,11 @@ Partial Public Class RequestProcessor
         Dim vtr As New TransactionPublishingService.VoidTransactionRequest
         Dim vtresp As New TransactionPublishingService.VoidTransactionResponse
 
-        Dim PushDAL As New BRAMEVEX_DAL.ICDataFlowHandler.PushDAL
+        Dim PushDAL As New CVPS_DAL.ICDataFlowHandler.PushDAL
 
         Dim result As Boolean = False
 
-        Dim csih As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim csih As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
         Dim tini As Date = Date.MinValue
         Try
             tini = Now
@@ -89,9 +89,9 @@ Partial Public Class RequestProcessor
     End Function
 
     Public Function PushTransactionToRENVIREL(ticketNumber As String, TransactionID As Long, PaymentMethodID As CommonUtilities.Enums.PaymentMethods, ByRef ResultMessage As String) As Boolean
-        Dim devh As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim devh As New CVPS_DAL.ValetHandler.TicketsDAL
         Try
-            Dim tickInfo As BRAMEVEX_Objects.TicketInformation = devh.RetrieveTicketByTicketNumber(ticketNumber, "", Nothing)
+            Dim tickInfo As CVPS_Objects.TicketInformation = devh.RetrieveTicketByTicketNumber(ticketNumber, "", Nothing)
 
             If tickInfo IsNot Nothing Then
                 Return PushTransactionToRENVIREL(tickInfo, TransactionID, PaymentMethodID, ResultMessage, Nothing)
@@ -126,9 +126,9 @@ Partial Public Class RequestProcessor
 
 #Region "Reports"
 
-    Private Function RetrieveReportCategories(Request As BRAMEVEX_Objects.BRAMEVEXRequest) As BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim response As New BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim reportCategories As New BRAMEVEX_DAL.ReportsHandler.ReportCategoriesDAL
+    Private Function RetrieveReportCategories(Request As CVPS_Objects.CVPSRequest) As CVPS_Objects.CVPSResponse
+        Dim response As New CVPS_Objects.CVPSResponse
+        Dim reportCategories As New CVPS_DAL.ReportsHandler.ReportCategoriesDAL
 
         Dim UserID As String = ""
         If Request.Parameters.ContainsKey("UserID") Then
@@ -157,10 +157,10 @@ Partial Public Class RequestProcessor
         Return response
     End Function
 
-    Private Function RetrieveReports(Request As BRAMEVEX_Objects.BRAMEVEXRequest) As BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim resp As New BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveReports(Request As CVPS_Objects.CVPSRequest) As CVPS_Objects.CVPSResponse
+        Dim resp As New CVPS_Objects.CVPSResponse
 
-        Dim reportsDal As New BRAMEVEX_DAL.ReportsHandler.ReportsDAL
+        Dim reportsDal As New CVPS_DAL.ReportsHandler.ReportsDAL
 
         Dim UserID As String = ""
         If Request.Parameters.ContainsKey("UserID") Then
@@ -209,10 +209,10 @@ Partial Public Class RequestProcessor
         _log.Error(message)
     End Sub
 
-    Public Sub ProcessRequest(Request As BRAMEVEX_Objects.BRAMEVEXRequest, ByRef Response As BRAMEVEX_Objects.BRAMEVEXResponse)
+    Public Sub ProcessRequest(Request As CVPS_Objects.CVPSRequest, ByRef Response As CVPS_Objects.CVPSResponse)
         Try
             Dim arg As Array
-            arg = Array.CreateInstance(GetType(ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest), 1)
+            arg = Array.CreateInstance(GetType(ZenlaFen.CVPS_Objects.CVPSRequest), 1)
             arg(0) = Request
             If Not Request.Method.Equals("CalculateParkingFee") And
                 Not Request.Method.Equals("CalculateTicketParkingFee") And
@@ -268,12 +268,12 @@ Partial Public Class RequestProcessor
 
     End Sub
 
-    Public Sub ProcessRequests(Requests As List(Of BRAMEVEX_Objects.BRAMEVEXRequest), ByRef Responses As List(Of BRAMEVEX_Objects.BRAMEVEXResponse))
-        Dim resps As New List(Of BRAMEVEX_Objects.BRAMEVEXResponse)
+    Public Sub ProcessRequests(Requests As List(Of CVPS_Objects.CVPSRequest), ByRef Responses As List(Of CVPS_Objects.CVPSResponse))
+        Dim resps As New List(Of CVPS_Objects.CVPSResponse)
 
         For Each req In Requests
-            Dim resp As New BRAMEVEX_Objects.BRAMEVEXResponse
-            Dim finalresp As New BRAMEVEX_Objects.BRAMEVEXResponse
+            Dim resp As New CVPS_Objects.CVPSResponse
+            Dim finalresp As New CVPS_Objects.CVPSResponse
 
             Try
                 ProcessRequest(req, resp)
@@ -299,8 +299,8 @@ Partial Public Class RequestProcessor
 
 #Region "Incoming Requests"
 
-    Private Function RetrieveIncomingRequests(Request As BRAMEVEX_Objects.BRAMEVEXRequest) As BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim resp As New BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveIncomingRequests(Request As CVPS_Objects.CVPSRequest) As CVPS_Objects.CVPSResponse
+        Dim resp As New CVPS_Objects.CVPSResponse
         Dim requestsDAL As New RequestsDAL
 
         Try
@@ -342,8 +342,8 @@ Partial Public Class RequestProcessor
         Return resp
     End Function
 
-    Private Function RetrieveIncomingRequestsDt(Request As BRAMEVEX_Objects.BRAMEVEXRequest) As BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim resp As New BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveIncomingRequestsDt(Request As CVPS_Objects.CVPSRequest) As CVPS_Objects.CVPSResponse
+        Dim resp As New CVPS_Objects.CVPSResponse
         Dim requestsDAL As New RequestsDAL
 
         Try
@@ -390,18 +390,18 @@ Partial Public Class RequestProcessor
 
 #Region "Deliveries"
 
-    Private Function RetrieveDeliveriesForGraph(Request As BRAMEVEX_Objects.BRAMEVEXRequest) As BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim resp As New BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveDeliveriesForGraph(Request As CVPS_Objects.CVPSRequest) As CVPS_Objects.CVPSResponse
+        Dim resp As New CVPS_Objects.CVPSResponse
         Dim requestsDAL As New RequestsDAL
 
-        Dim deliveries As New List(Of BRAMEVEX_Objects.Deliveries)
+        Dim deliveries As New List(Of CVPS_Objects.Deliveries)
         Dim MinutesForGenerateGraph As Integer
         Dim MinutesInterval As Integer
         Dim StartDateTime As Date
         Dim EndDateTime As Date
         Dim CurrentDateTime As Date
         Dim averageTime As Decimal
-        Dim averageDeliveryTimes As New List(Of BRAMEVEX_Objects.AverageDeliveryTime)
+        Dim averageDeliveryTimes As New List(Of CVPS_Objects.AverageDeliveryTime)
 
         Try
             If Request.Parameters.ContainsKey("MinutesForGenerateGraph") Then
@@ -422,15 +422,15 @@ Partial Public Class RequestProcessor
             End If
 
             CurrentDateTime = StartDateTime
-            averageDeliveryTimes.Add(New BRAMEVEX_Objects.AverageDeliveryTime(CurrentDateTime, 5))
+            averageDeliveryTimes.Add(New CVPS_Objects.AverageDeliveryTime(CurrentDateTime, 5))
             While CurrentDateTime < EndDateTime
                 If deliveries.FindAll(Function(x) x.DeliveryDateTime > CurrentDateTime And x.DeliveryDateTime <= CurrentDateTime.AddMinutes(MinutesInterval)).Count > 0 Then
-                    Dim deliveriestemp As List(Of BRAMEVEX_Objects.Deliveries) = deliveries.FindAll(Function(x) x.DeliveryDateTime > CurrentDateTime And x.DeliveryDateTime <= CurrentDateTime.AddMinutes(MinutesInterval))
+                    Dim deliveriestemp As List(Of CVPS_Objects.Deliveries) = deliveries.FindAll(Function(x) x.DeliveryDateTime > CurrentDateTime And x.DeliveryDateTime <= CurrentDateTime.AddMinutes(MinutesInterval))
                     averageTime = deliveriestemp.Average(Function(delivery) delivery.DeliveryTime)
                 Else
                     averageTime = 5
                 End If
-                averageDeliveryTimes.Add(New BRAMEVEX_Objects.AverageDeliveryTime(CurrentDateTime.AddMinutes(MinutesInterval), averageTime))
+                averageDeliveryTimes.Add(New CVPS_Objects.AverageDeliveryTime(CurrentDateTime.AddMinutes(MinutesInterval), averageTime))
                 CurrentDateTime = CurrentDateTime.AddMinutes(MinutesInterval)
             End While
 

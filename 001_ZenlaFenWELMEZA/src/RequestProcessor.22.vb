@@ -1,5 +1,5 @@
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_DAL
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_DAL
 Imports ZenlaFen.WELMEZA.Utilities
 Imports log4net
 Imports CommonUtilities
@@ -18,10 +18,10 @@ Partial Public Class RequestProcessor
     ''' ResultError is NoErrors unless validation fails, a PC Charge device has no user, or an
     ''' exception escapes.
     ''' </summary>
-    Private Function VoidTransactionByTicketNumber(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function VoidTransactionByTicketNumber(ByVal Request As CVPSRequest) As CVPSResponse
 
-        Dim oResponse As New BRAMEVEXResponse
-        Dim oRDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.RequestsDAL
+        Dim oResponse As New CVPSResponse
+        Dim oRDAL As New ZenlaFen.CVPS_DAL.ValetHandler.RequestsDAL
         Dim nEmployeeID As Integer = 0
         Dim sTicketNumber As String = String.Empty
         Dim nDeviceID As Integer = 0
@@ -114,28 +114,28 @@ Partial Public Class RequestProcessor
                 oResponse.Results = Nothing
                 oResponse.MethodProcessed = Request.Method
                 oResponse.Message = "No request employee ID supplied."
-                oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.InvalidData
+                oResponse.ResultError = CVPSResponse.ErrorCodes.InvalidData
                 Return oResponse
             End If
             If sTicketNumber = String.Empty Then
                 oResponse.Results = Nothing
                 oResponse.MethodProcessed = Request.Method
                 oResponse.Message = "No ticket number supplied."
-                oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.InvalidData
+                oResponse.ResultError = CVPSResponse.ErrorCodes.InvalidData
                 Return oResponse
             End If
             If nDeviceID = 0 Then
                 oResponse.Results = Nothing
                 oResponse.MethodProcessed = Request.Method
                 oResponse.Message = "No device ID supplied."
-                oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.InvalidData
+                oResponse.ResultError = CVPSResponse.ErrorCodes.InvalidData
                 Return oResponse
             End If
 
-            Dim oTicketIn As TicketInformation = (New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL).RetrieveTicketByTicketNumber(sTicketNumber, "", Nothing)
+            Dim oTicketIn As TicketInformation = (New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL).RetrieveTicketByTicketNumber(sTicketNumber, "", Nothing)
 
             '' Check for a player card transaction.
-            Dim oPlayerCardTransactionDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.PlayerCardTransactionDAL
+            Dim oPlayerCardTransactionDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.PlayerCardTransactionDAL
             Dim ocolPlayerCardTransactionsIn As List(Of PlayerCardTransaction) = Nothing
             If oTicketIn IsNot Nothing Then
                 ocolPlayerCardTransactionsIn = oPlayerCardTransactionDAL.RetrievePlayerCardTransactionByParkingTransID(oTicketIn.ParkingTransID, "", Nothing)
@@ -168,7 +168,7 @@ Partial Public Class RequestProcessor
                     oResponse.Results = Nothing
                     oResponse.MethodProcessed = Request.Method
                     oResponse.Message = "Tickets paid with a player card can't be voided."
-                    oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.InvalidData
+                    oResponse.ResultError = CVPSResponse.ErrorCodes.InvalidData
                     Return oResponse
                 End If
             End If
@@ -190,19 +190,19 @@ Partial Public Class RequestProcessor
             End Try
 
             '' Check for cash, credit card and eftpos transactions are paid.
-            Dim oCashTransactionDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.CashTransactionDAL
+            Dim oCashTransactionDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.CashTransactionDAL
             Dim colCashTransactionsIn As List(Of CashTransaction) = Nothing
 
-            Dim oCreditCardTransactionDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.CreditCardTransactionDAL
+            Dim oCreditCardTransactionDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.CreditCardTransactionDAL
             Dim colCreditCardTransactionsIn As List(Of CreditCardTransaction) = Nothing
 
-            Dim oEftposTransactionDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.EftposTransactionDAL
+            Dim oEftposTransactionDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.EftposTransactionDAL
             Dim colEftposTransactionsIn As List(Of EftposTransaction) = Nothing
 
-            Dim oPostingDAL As New ZenlaFen.BRAMEVEX_DAL.RatesHandler.PostingDAL
+            Dim oPostingDAL As New ZenlaFen.CVPS_DAL.RatesHandler.PostingDAL
             Dim colPostingsIn As List(Of Posting) = Nothing
 
-            Dim oCompCardTransactionDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.CompTransactionDAL
+            Dim oCompCardTransactionDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.CompTransactionDAL
             Dim colCompCardTransactionsIn As List(Of CompTransaction) = Nothing
 
             If oTicketIn IsNot Nothing Then
@@ -214,8 +214,8 @@ Partial Public Class RequestProcessor
             End If
 
             '' Retrieve all ticket services.
-            Dim oRequest As New BRAMEVEXRequest()
-            Dim oResponse2 As New BRAMEVEXResponse()
+            Dim oRequest As New CVPSRequest()
+            Dim oResponse2 As New CVPSResponse()
             Dim lTS As New List(Of TicketServiceInformation)
             Dim bServicesUpdated As Boolean = False
             oRequest.Method = NameOf(RetrieveTicketServices)
@@ -273,7 +273,7 @@ Partial Public Class RequestProcessor
                             Next
                         End If
 
-                        Dim oManLogDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.ManagersLogEventDAL
+                        Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                         Try
                             ' The format "$###,###.00" has no required digit before the point:
                             ' 0.50 prints "$.50" and 1234.5 prints "$1,234.50". A failure to write
@@ -316,7 +316,7 @@ Partial Public Class RequestProcessor
                             Next
                         End If
 
-                        Dim oManLogDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.ManagersLogEventDAL
+                        Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                         Try
                             oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"Comp {oCompCardTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                         Catch
@@ -363,7 +363,7 @@ Partial Public Class RequestProcessor
                             Next
                         End If
 
-                        Dim oManLogDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.ManagersLogEventDAL
+                        Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                         Try
                             oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"EFTPOS {oEftposTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                         Catch
@@ -396,13 +396,13 @@ Partial Public Class RequestProcessor
                 bShowPrintList = False
 
                 oConfigDAL = New SystemHandler.ConfigSystemItemsDAL
-                Dim colConfigsSystem As New List(Of BRAMEVEX_Objects.ConfigSystemItem)
+                Dim colConfigsSystem As New List(Of CVPS_Objects.ConfigSystemItem)
                 ' The global (-1) cc_ settings are read first and the device settings second. The
                 ' device cc_processing_program_local wins over the global program name.
                 colConfigsSystem = oConfigDAL.GetConfigByKeyPrefix("cc_", -1, False, Nothing, "")
 
-                Dim oCPL As BRAMEVEX_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("cc_processing_program_local", "", nDeviceID, Nothing, "")
-                Dim oCP As BRAMEVEX_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("cc_processing_program", "", -1, Nothing, "")
+                Dim oCPL As CVPS_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("cc_processing_program_local", "", nDeviceID, Nothing, "")
+                Dim oCP As CVPS_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("cc_processing_program", "", -1, Nothing, "")
 
                 If oCPL IsNot Nothing Then
                     sProgramName = oCPL.ConfigValue
@@ -411,13 +411,13 @@ Partial Public Class RequestProcessor
                     sProgramName = oCP.ConfigValue
                 End If
 
-                For Each oConfigSystemItem As BRAMEVEX_Objects.ConfigSystemItem In colConfigsSystem
+                For Each oConfigSystemItem As CVPS_Objects.ConfigSystemItem In colConfigsSystem
                     Select Case oConfigSystemItem.ConfigKey
                         Case "cc_processing_company"
                             sProcessingCompany = oConfigSystemItem.ConfigValue
                     End Select
                 Next
-                For Each oConfigSystemItem As BRAMEVEX_Objects.ConfigSystemItem In colConfigsSystem
+                For Each oConfigSystemItem As CVPS_Objects.ConfigSystemItem In colConfigsSystem
                     Select Case oConfigSystemItem.ConfigKey
                         Case "cc_host_ip_address"
                             sHost = oConfigSystemItem.ConfigValue
@@ -492,7 +492,7 @@ Partial Public Class RequestProcessor
 
                 colConfigsSystem = oConfigDAL.GetConfigByKeyPrefix("cc_", nDeviceID, False, Nothing, "")
 
-                For Each oConfigSystemItem As BRAMEVEX_Objects.ConfigSystemItem In colConfigsSystem
+                For Each oConfigSystemItem As CVPS_Objects.ConfigSystemItem In colConfigsSystem
                     Select Case oConfigSystemItem.ConfigKey
                         Case "cc_terminal_number_local"
                             If sProgramName.ToUpper = "FREEDOMPAY" Or sProgramName.ToUpper = "UNIVERSAL" Then
@@ -525,7 +525,7 @@ Partial Public Class RequestProcessor
                         ' zeros. For example, 42 gives "00042" and 1234567 gives "34567".
                         sClerkID = Right(CStr(oAUI.UserID), 5).PadLeft(5, CChar("0"))
                     Case "PC CHARGE"
-                        Dim oConfigSystemItem As BRAMEVEX_Objects.ConfigSystemItem = Nothing
+                        Dim oConfigSystemItem As CVPS_Objects.ConfigSystemItem = Nothing
                         ' PC Charge needs a device-level cc_PCCuser. Returning here leaves the
                         ' cash, comp, EFTPOS and posting voids above already saved, and no card
                         ' row is touched.
@@ -534,7 +534,7 @@ Partial Public Class RequestProcessor
                             oResponse.Results = Nothing
                             oResponse.MethodProcessed = Request.Method
                             oResponse.Message = "No user ID for device."
-                            oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.InvalidData
+                            oResponse.ResultError = CVPSResponse.ErrorCodes.InvalidData
                             Return oResponse
                         End If
                         sClerkID = oConfigSystemItem.ConfigValue
@@ -553,7 +553,7 @@ Partial Public Class RequestProcessor
                         ' GetConfig for app_locationid for a hotel
                         Dim oLocation As Location = Nothing
                         Dim oHotel As Hotel = Nothing
-                        Dim oLocationId As BRAMEVEX_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("app_locationid", "", nDeviceID, Nothing, "")
+                        Dim oLocationId As CVPS_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("app_locationid", "", nDeviceID, Nothing, "")
                         Dim locationsID As Integer
                         If (oLocationId IsNot Nothing) Then
                             If IsNumeric(oLocationId.ConfigValue) Then
@@ -561,7 +561,7 @@ Partial Public Class RequestProcessor
                             End If
                         End If
                         If locationsID > 0 Then
-                            Dim oLDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.LocationsDAL
+                            Dim oLDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.LocationsDAL
                             Try
                                 Dim oLocations As List(Of Location) = oLDAL.RetrieveLocations(locationsID, "", Nothing)
                                 If (oLocations IsNot Nothing) Then
@@ -576,7 +576,7 @@ Partial Public Class RequestProcessor
                             End Try
 
                             If oLocation IsNot Nothing AndAlso oLocation.HotelID > 0 Then
-                                Dim oHDal As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.HotelsDAL
+                                Dim oHDal As New ZenlaFen.CVPS_DAL.ParkingHandler.HotelsDAL
                                 Try
                                     Dim oHotels As List(Of Hotel) = oHDal.RetrieveHotels(oLocation.HotelID, "")
                                     If (oHotels IsNot Nothing AndAlso oHotels.Count > 0) Then
@@ -605,7 +605,7 @@ Partial Public Class RequestProcessor
 
                 '' Retrieve guest type based merchant information.
                 If sProgramName = "Shift4P2PE" Or sProgramName = "Shift4EMV" Or sProgramName = "Six Card" Then
-                    Dim gtDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.GuestTypesDAL
+                    Dim gtDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.GuestTypesDAL
                     Try
                         Dim oGuestType As GuestType = gtDAL.RetrieveGuestType(oTicketIn.GuestTypeID, "")
                         If oGuestType IsNot Nothing AndAlso oGuestType.GuestTypeID = oTicketIn.GuestTypeID Then
@@ -680,7 +680,7 @@ Partial Public Class RequestProcessor
                                     sCreditComputerName = oCreditCardTransactionIn.CardToken
                                     ' The stored response XML of the original sale travels in
                                     ' sAuthCodeStored for ElavonEMV.
-                                    sAuthCodeStored = (New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.CreditCardResponseDAL).RetrieveCreditCardResponseByTransactionID(oCreditCardTransactionIn.TransactionID).ResponseXML
+                                    sAuthCodeStored = (New ZenlaFen.CVPS_DAL.ParkingHandler.CreditCardResponseDAL).RetrieveCreditCardResponseByTransactionID(oCreditCardTransactionIn.TransactionID).ResponseXML
                                 Case "Universal"
                                     sCreditTransAuthCode = oCreditCardTransactionIn.TransactionNumber
                                     decCreditCardAmount = oCreditCardTransactionIn.Amount
@@ -743,7 +743,7 @@ Partial Public Class RequestProcessor
 
                             '' Record the voiding of the credit card transaction.
                             If (sProgramName = "Shift4P2PE" Or sProgramName = "Shift4EMV" Or sProgramName = "ElavonEMV" Or sProgramName = "Universal") AndAlso Not String.IsNullOrEmpty(sResponseXML) Then
-                                Dim oCCRDal As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.CreditCardResponseDAL
+                                Dim oCCRDal As New ZenlaFen.CVPS_DAL.ParkingHandler.CreditCardResponseDAL
                                 Try
                                     Dim oCCR As CreditCardResponse = oCCRDal.RetrieveCreditCardResponseByTransactionID(oCreditCardTransactionIn.TransactionID)
                                     If sProgramName <> "ElavonEMV" Then
@@ -782,7 +782,7 @@ Partial Public Class RequestProcessor
                                 Next
                             End If
 
-                            Dim oManLogDAL As New ZenlaFen.BRAMEVEX_DAL.ParkingHandler.ManagersLogEventDAL
+                            Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                             Try
                                 oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"{oCreditCardTransactionIn.CardTypeDesc} {oCreditCardTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                             Catch
@@ -838,17 +838,17 @@ Partial Public Class RequestProcessor
                             For Each oFPPA As FrequentParkerActivity In oFPPActivity
                                 '' Only process applied points.
                                 If oFPPA.Status = FrequentParkerStatus.Volidate Then
-                                    Dim oFPPReq As BRAMEVEXRequest
-                                    Dim oFPPResp As BRAMEVEXResponse
+                                    Dim oFPPReq As CVPSRequest
+                                    Dim oFPPResp As CVPSResponse
                                     Try
                                         '' Send the points to the server.
-                                        oFPPReq = New BRAMEVEXRequest
-                                        oFPPResp = New BRAMEVEXResponse
+                                        oFPPReq = New CVPSRequest
+                                        oFPPResp = New CVPSResponse
                                         oFPPReq.Method = "SendFrequentParkerPoints"
 
                                         oFPPReq.Parameters.Add("FPP_Number", oTicketIn.FPP_Number)
                                         Dim property_id As New ConfigSystemItem
-                                        property_id = (New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL).GetConfigByKey("api_propertyid", "", -1, Nothing, "")
+                                        property_id = (New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL).GetConfigByKey("api_propertyid", "", -1, Nothing, "")
                                         If property_id IsNot Nothing Then
                                             oFPPReq.Parameters.Add("PropertyID", property_id.ConfigValue)
                                         Else
@@ -862,7 +862,7 @@ Partial Public Class RequestProcessor
                                         oFPPReq.Parameters.Add("TotalFee", Decimal.Negate(oFPPA.TotalFee).ToString)
                                         oFPPResp = SendFrequentParkerPoints(oFPPReq)
                                         If oFPPResp IsNot Nothing Then
-                                            If oFPPResp.ResultError <> BRAMEVEXResponse.ErrorCodes.NoErrors Then
+                                            If oFPPResp.ResultError <> CVPSResponse.ErrorCodes.NoErrors Then
                                                 _log.Info("Error voiding frequent parker points: " & oFPPResp.Message)
                                             Else
                                                 If oFPPResp.ResultsObject = True Then
@@ -913,7 +913,7 @@ Partial Public Class RequestProcessor
             ' ResultsObject and Message to learn whether the void happened.
             oResponse.ResultsObject = bResult
             oResponse.MethodProcessed = Request.Method
-            oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.NoErrors
+            oResponse.ResultError = CVPSResponse.ErrorCodes.NoErrors
 
             ' Cleared links are saved even when bResult is False, because those payment voids are
             ' already stored. A save failure is only logged.
@@ -923,7 +923,7 @@ Partial Public Class RequestProcessor
                 oRequest.Parameters.Add("ParkingTransID", oTicketIn.ParkingTransID)
                 oRequest.Parameters.Add("Services", SerializationHelper.SerializationHelpers.Serialize(Of List(Of TicketServiceInformation))(lTS))
                 oResponse2 = UpdateTicketServices(oRequest)
-                If oResponse2 IsNot Nothing AndAlso oResponse2.ResultError <> BRAMEVEXResponse.ErrorCodes.NoErrors Then
+                If oResponse2 IsNot Nothing AndAlso oResponse2.ResultError <> CVPSResponse.ErrorCodes.NoErrors Then
                     _log.Error("An error occurred while updating services. " & oResponse2.Message)
                 End If
             End If
@@ -935,7 +935,7 @@ Partial Public Class RequestProcessor
             oResponse.Results = Nothing
             oResponse.MethodProcessed = Request.Method
             oResponse.Message = $"An error ocurred on method {NameOf(VoidTransactionByTicketNumber)}, RequestProcessor. {ex.ToString}"
-            oResponse.ResultError = BRAMEVEXResponse.ErrorCodes.UnHandledException
+            oResponse.ResultError = CVPSResponse.ErrorCodes.UnHandledException
         End Try
 
         Return oResponse

@@ -6,12 +6,12 @@ Imports System.Math
 Imports System.Web
 Imports System.Web.Services
 Imports System.Web.Services.Protocols
-Imports ZenlaFen.BRAMEVEX_DAL
+Imports ZenlaFen.CVPS_DAL
 Imports CommonUtilities
 Imports System.Linq
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports DAL = ZenlaFen.BRAMEVEX_DAL
-Imports Objects = ZenlaFen.BRAMEVEX_Objects
+Imports ZenlaFen.CVPS_Objects
+Imports DAL = ZenlaFen.CVPS_DAL
+Imports Objects = ZenlaFen.CVPS_Objects
 
 Partial Public Class RequestProcessor
 
@@ -40,13 +40,13 @@ Partial Public Class RequestProcessor
 
         '2. get the correct fee, considering discounts
         Dim request_processor As RequestProcessor = New RequestProcessor
-        Dim calc_request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-        Dim calc_response As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim calc_request As ZenlaFen.CVPS_Objects.CVPSRequest
+        Dim calc_response As ZenlaFen.CVPS_Objects.CVPSResponse
 
         Dim config_dal As DAL.SystemHandler.ConfigSystemItemsDAL = New DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim m_config As ZenlaFen.BRAMEVEX_Objects.ConfigSystemItem
-        Dim m_dateConfig As ZenlaFen.BRAMEVEX_Objects.ConfigSystemItem
-        Dim m_checkoutConfig As ZenlaFen.BRAMEVEX_Objects.ConfigSystemItem
+        Dim m_config As ZenlaFen.CVPS_Objects.ConfigSystemItem
+        Dim m_dateConfig As ZenlaFen.CVPS_Objects.ConfigSystemItem
+        Dim m_checkoutConfig As ZenlaFen.CVPS_Objects.ConfigSystemItem
 
         Dim providerID As Integer = -1
         Dim m_providers As List(Of Objects.CustomProviderItem)
@@ -59,8 +59,8 @@ Partial Public Class RequestProcessor
         Dim discountRateID As String = ""
         Dim rates As List(Of Objects.Rate)
         Dim discounts_dal As DAL.RatesHandler.DiscountsDAL
-        Dim calc_request_discounts As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-        Dim calc_response_discounts As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim calc_request_discounts As ZenlaFen.CVPS_Objects.CVPSRequest
+        Dim calc_response_discounts As ZenlaFen.CVPS_Objects.CVPSResponse
 
         Dim taxCalculation As String = String.Empty
         Dim discountCalculation As String = String.Empty
@@ -103,8 +103,8 @@ Partial Public Class RequestProcessor
 
             amountDue = PaymentAmount
 
-            calc_request = New Objects.BRAMEVEXRequest
-            calc_response = New Objects.BRAMEVEXResponse
+            calc_request = New Objects.CVPSRequest
+            calc_response = New Objects.CVPSResponse
             calc_request.Method = "CalculateParkingFee"
 
             config_dal = New DAL.SystemHandler.ConfigSystemItemsDAL
@@ -179,7 +179,7 @@ Partial Public Class RequestProcessor
             rates = New DAL.RatesHandler.RatesDAL().RetrieveRates(t.RateID, "", "NORMAL")
 
             If (Not rates Is Nothing) AndAlso (rates.Count > 0) Then
-                Dim rate As ZenlaFen.BRAMEVEX_Objects.Rate = rates(0)
+                Dim rate As ZenlaFen.CVPS_Objects.Rate = rates(0)
                 If (Not rate Is Nothing) AndAlso (rate.DefaultDiscountID > 0) Then
                     discountsList.Add(rate.DefaultDiscountID)
                 End If
@@ -231,8 +231,8 @@ Partial Public Class RequestProcessor
 
             'discounts by validations
             For Each validationCode As String In validationsList
-                calc_request_discounts = New Objects.BRAMEVEXRequest
-                calc_response_discounts = New Objects.BRAMEVEXResponse
+                calc_request_discounts = New Objects.CVPSRequest
+                calc_response_discounts = New Objects.CVPSResponse
                 calc_request_discounts.Method = "RetrieveDiscountScan"
                 calc_request_discounts.Parameters.Add("DiscountScan", validationCode)
 
@@ -352,7 +352,7 @@ Partial Public Class RequestProcessor
             Next
 
             Dim user_dal As DAL.SystemHandler.UserDAL = New DAL.SystemHandler.UserDAL
-            Dim valet As ZenlaFen.BRAMEVEX_Objects.User = user_dal.RetrieveUserByUsername(UserName)
+            Dim valet As ZenlaFen.CVPS_Objects.User = user_dal.RetrieveUserByUsername(UserName)
 
             If (valet Is Nothing) Then
                 result = ("{""error"":""-1022"", ""message"":""User not found""}")
@@ -511,7 +511,7 @@ Partial Public Class RequestProcessor
                             cash_trans.AmountTendered = AmountTendered
 
                             Dim AddZeroCashTransAfterPrepayBol As Boolean = True
-                            Dim m_config_prevent_zero_trans_after_prepaid As ZenlaFen.BRAMEVEX_Objects.ConfigSystemItem _
+                            Dim m_config_prevent_zero_trans_after_prepaid As ZenlaFen.CVPS_Objects.ConfigSystemItem _
                             = config_dal.GetConfigByKey("request_prevent_zero_trans_after_prepaid", "FALSE", -1)
                             _log.Info(String.Format("{0}={1}",
                                         "request_prevent_zero_trans_after_prepaid",
@@ -645,7 +645,7 @@ Partial Public Class RequestProcessor
 
                             Dim AddZeroCashTransAfterPrepayBol As Boolean = True
                             Dim UpdateTaxesBol As Boolean = True
-                            Dim m_config_prevent_zero_trans_after_prepaid As ZenlaFen.BRAMEVEX_Objects.ConfigSystemItem _
+                            Dim m_config_prevent_zero_trans_after_prepaid As ZenlaFen.CVPS_Objects.ConfigSystemItem _
                             = config_dal.GetConfigByKey("request_prevent_zero_trans_after_prepaid", "FALSE", -1)
                             _log.Info(String.Format("{0}={1}",
                                         "request_prevent_zero_trans_after_prepaid",
@@ -778,8 +778,8 @@ Partial Public Class RequestProcessor
 
             If (EmailAddress <> "") Then
                 request_processor = New RequestProcessor
-                calc_request = New Objects.BRAMEVEXRequest
-                calc_response = New Objects.BRAMEVEXResponse
+                calc_request = New Objects.CVPSRequest
+                calc_response = New Objects.CVPSResponse
                 calc_request.Method = "CreateReceipt"
                 calc_request.Parameters.Add("Ticket", t)
                 calc_request.Parameters.Add("ParkingFee", m_oParkingFee)

@@ -2,8 +2,8 @@
 
 Imports CommonUtilities
 Imports ZenlaFen.EvvoTia
-Imports ZenlaFen.BRAMEVEX_DAL
-Imports ZenlaFen.BRAMEVEX_Objects
+Imports ZenlaFen.CVPS_DAL
+Imports ZenlaFen.CVPS_Objects
 Imports System.Reflection
 
 #End Region
@@ -11,17 +11,17 @@ Imports System.Reflection
 Partial Public Class RequestProcessor
 
 #Region "Tickets Functions"
-    Public Function CancelRequest(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest, Optional conn As SqlClient.SqlConnection = Nothing, Optional conn_str As String = "") As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Public Function CancelRequest(Request As ZenlaFen.CVPS_Objects.CVPSRequest, Optional conn As SqlClient.SqlConnection = Nothing, Optional conn_str As String = "") As ZenlaFen.CVPS_Objects.CVPSResponse
 
         _log.Info("Calling CancelRequest....")
 
-        Dim oticket As New ZenlaFen.BRAMEVEX_Objects.TicketInformation
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim oticket As New ZenlaFen.CVPS_Objects.TicketInformation
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim oConfig_DAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim oConfig_DAL As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
         Dim connection As String = ""
-        Dim oNewticket As New ZenlaFen.BRAMEVEX_Objects.TicketInformation
-        Dim oTicketDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim oNewticket As New ZenlaFen.CVPS_Objects.TicketInformation
+        Dim oTicketDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
         Dim value As String = String.Empty
         Dim CancelResult As Boolean
         Dim ivalue As String = String.Empty
@@ -49,13 +49,13 @@ Partial Public Class RequestProcessor
                     oticket.ReuseKeepInfo()
                     oNewticket = oticket
                     oNewticket.ParkedSpace = oticket.ParkedSpace
-                    Request = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-                    Response = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+                    Request = New ZenlaFen.CVPS_Objects.CVPSRequest
+                    Response = New ZenlaFen.CVPS_Objects.CVPSResponse
                     Request.Parameters.Add("Ticket", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(oNewticket))
                     Request.Parameters.Add("ConnectionString", connection)
                     Response = SaveNewTicket(Request)
                     If Response IsNot Nothing Then
-                        If Response.ResultError <> ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError Then
+                        If Response.ResultError <> ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError Then
                             CancelResult = False
                             _log.Error("An error ocurred performing the operation. " & Response.Message)
                         Else
@@ -69,14 +69,14 @@ Partial Public Class RequestProcessor
                     oticket.ReuseKeepInfo()
                     oNewticket = oticket
 
-                    Request = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-                    Response = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+                    Request = New ZenlaFen.CVPS_Objects.CVPSRequest
+                    Response = New ZenlaFen.CVPS_Objects.CVPSResponse
                     Request.Parameters.Add("Ticket", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(oNewticket))
                     Request.Parameters.Add("ConnectionString", connection)
                     Response = SaveNewTicket(Request)
 
                     If Response IsNot Nothing Then
-                        If Response.ResultError <> ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError Then
+                        If Response.ResultError <> ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError Then
                             CancelResult = False
                             _log.Error("An error ocurred performing the operation. " & Response.Message)
                         Else
@@ -85,13 +85,13 @@ Partial Public Class RequestProcessor
                             oNewticket.ParkingTransID = tempID
                             oNewticket = oTicketDAL.RetrieveTicketByTicketNumber(ivalue, connection, conn)
                             oNewticket.ParkingCustom.PickupBy_EmployeeID = iPickupBy
-                            Request = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-                            Response = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+                            Request = New ZenlaFen.CVPS_Objects.CVPSRequest
+                            Response = New ZenlaFen.CVPS_Objects.CVPSResponse
                             Request.Parameters.Add("Ticket", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(oNewticket))
                             Request.Parameters.Add("ConnectionString", connection)
                             Request.Parameters.Add("UserName", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize("ApiUser"))
                             Response = UpdateTicket(Request)
-                            If Response.ResultError <> ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError Then
+                            If Response.ResultError <> ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError Then
                                 CancelResult = False
                                 _log.Error("An error ocurred performing the operation. " & Response.Message)
                             End If
@@ -103,14 +103,14 @@ Partial Public Class RequestProcessor
                     Dim iDeliverylocID As Integer = oticket.DeliveryLocationID
                     oticket.ReuseKeepInfo()
                     oNewticket = oticket
-                    Request = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-                    Response = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+                    Request = New ZenlaFen.CVPS_Objects.CVPSRequest
+                    Response = New ZenlaFen.CVPS_Objects.CVPSResponse
                     Request.Parameters.Add("Ticket", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(oNewticket))
                     Request.Parameters.Add("ConnectionString", connection)
                     Response = SaveNewTicket(Request)
 
                     If Response IsNot Nothing Then
-                        If Response.ResultError <> ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError Then
+                        If Response.ResultError <> ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError Then
                             CancelResult = False
                             _log.Error("An error ocurred performing the operation. " & Response.Message)
                         Else
@@ -119,13 +119,13 @@ Partial Public Class RequestProcessor
                             oNewticket.ParkingTransID = tempID
                             oNewticket = oTicketDAL.RetrieveTicketByTicketNumber(ivalue, connection, conn)
                             oNewticket.ArrivalLocationID = iDeliverylocID
-                            Request = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest
-                            Response = New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+                            Request = New ZenlaFen.CVPS_Objects.CVPSRequest
+                            Response = New ZenlaFen.CVPS_Objects.CVPSResponse
                             Request.Parameters.Add("Ticket", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(oNewticket))
                             Request.Parameters.Add("ConnectionString", connection)
                             Request.Parameters.Add("UserName", CommonUtilities.SerializationHelper.SerializationHelpers.Serialize("ApiUser"))
                             Response = UpdateTicket(Request)
-                            If Response.ResultError <> ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError Then
+                            If Response.ResultError <> ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError Then
                                 CancelResult = False
                                 _log.Error("An error ocurred performing the operation. " & Response.Message)
                             End If
@@ -142,7 +142,7 @@ Partial Public Class RequestProcessor
             Response.Results = Nothing
             Response.MethodProcessed = Request.Method
             Response.Message = String.Format("An error ocurred on method CancelRequest, RequestProcessor.  Message: {0}", ex.ToString())
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ExceptionError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ExceptionError
         End Try
 
         Return Response
@@ -161,7 +161,7 @@ Partial Public Class RequestProcessor
             Dim strPassword As String
             Dim strPort As String = CommonUtilities.ConfigHandler.GetConfigValue(Of String)("MailPort_Alerts", "2525")
 
-            Dim oConfig_DAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+            Dim oConfig_DAL As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
             Dim oConfigItemLogin As ConfigSystemItem = oConfig_DAL.GetConfigByKey("MailLogin_Alerts", "", -1, Nothing, "")
             Dim oConfigItemPassword As ConfigSystemItem = oConfig_DAL.GetConfigByKey("MailPassword_Alerts", "", -1, Nothing, "")
             strUsername = oConfigItemLogin.ConfigValue
@@ -246,7 +246,7 @@ Partial Public Class RequestProcessor
             Dim strUsername As String = CommonUtilities.ConfigHandler.GetConfigValue(Of String)("MailLogin", "anonymous")
             Dim strPassword As String = CommonUtilities.ConfigHandler.GetConfigValue(Of String)("MailPassword", "")
             Dim strPort As String = CommonUtilities.ConfigHandler.GetConfigValue(Of String)("MailPort", "2525")
-            Dim oConfig_DAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+            Dim oConfig_DAL As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
             Dim oConfigItemLogin As ConfigSystemItem = oConfig_DAL.GetConfigByKey("MailLogin", "", -1, Nothing, "")
             Dim oConfigItemPassword As ConfigSystemItem = oConfig_DAL.GetConfigByKey("MailPassword", "", -1, Nothing, "")
             strUsername = oConfigItemLogin.ConfigValue
@@ -319,9 +319,9 @@ Partial Public Class RequestProcessor
 
 #Region "Security Functions"
 
-    Private Function AuthenticateUser(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function AuthenticateUser(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim Username As String = String.Empty
         Dim PlainTextPassword As String = String.Empty
         Dim AutoLogin As Boolean = False
@@ -355,7 +355,7 @@ Partial Public Class RequestProcessor
                 Response.Results = Nothing
                 Response.MethodProcessed = Request.Method
                 Response.Message = "No username supplied."
-                Response.ResultError = BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                 Return Response
             End If
 
@@ -363,10 +363,10 @@ Partial Public Class RequestProcessor
 
             If UseActiveDirectory.Equals(False) Then
 
-                Dim Reqparm As New BRAMEVEX_Objects.BRAMEVEXRequest
+                Dim Reqparm As New CVPS_Objects.CVPSRequest
                 Reqparm.Add("PlainText", Username)
                 Reqparm.Method = "HashText"
-                Dim resp As BRAMEVEX_Objects.BRAMEVEXResponse = Nothing
+                Dim resp As CVPS_Objects.CVPSResponse = Nothing
 
                 Dim hashValue As String = String.Empty
 
@@ -376,7 +376,7 @@ Partial Public Class RequestProcessor
                     Response.Results = Nothing
                     Response.MethodProcessed = Request.Method
                     Response.Message = "Password could not be hashed. " & resp.Message
-                    Response.ResultError = BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                    Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                     Return Response
                 End If
 
@@ -384,29 +384,29 @@ Partial Public Class RequestProcessor
 
             End If
 
-            Dim oSecurity_DAL As New ZenlaFen.BRAMEVEX_DAL.SecurityHandlerDAL
+            Dim oSecurity_DAL As New ZenlaFen.CVPS_DAL.SecurityHandlerDAL
             OAuthUserInfo = oSecurity_DAL.LookupUserByUsername(Username, PlainTextPassword, AutoLogin, UseActiveDirectory, "", Connection)
 
             Response.ResultsObject = OAuthUserInfo
             Response.MethodProcessed = Request.Method
             Response.Message = ""
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError
         Catch ex As Exception
             _log.Error(String.Format("An error ocurred on method {0}, SecurityProcessor.", "AuthenticateUser"), ex)
             Response.Results = Nothing
             Response.Parameters.Clear()
             Response.MethodProcessed = Request.Method
             Response.Message = "An error ocurred on method {AuthenticateUser}, SecurityProcessor. " & ex.Message
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ExceptionError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ExceptionError
         End Try
 
         Return Response
 
     End Function
 
-    Private Function CheckUserApplicationAccess(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function CheckUserApplicationAccess(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim UserID As Integer = 0
         Dim ApplicationID As Integer = 0
 
@@ -419,41 +419,41 @@ Partial Public Class RequestProcessor
                 Response.Results = Nothing
                 Response.MethodProcessed = Request.Method
                 Response.Message = "No user ID supplied."
-                Response.ResultError = BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                 Return Response
             End If
             If ApplicationID <= 0 Then
                 Response.Results = Nothing
                 Response.MethodProcessed = Request.Method
                 Response.Message = "No application ID supplied."
-                Response.ResultError = BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                 Return Response
             End If
 
-            Dim oSecurity_DAL As New ZenlaFen.BRAMEVEX_DAL.SecurityHandlerDAL
+            Dim oSecurity_DAL As New ZenlaFen.CVPS_DAL.SecurityHandlerDAL
             Dim UserAccessLevel As CommonUtilities.Enums.AccessLevel
             UserAccessLevel = oSecurity_DAL.CheckUserApplicationAccess(UserID, ApplicationID)
 
             Response.Add("AccessLevel", UserAccessLevel)
             Response.MethodProcessed = Request.Method
             Response.Message = ""
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError
         Catch ex As Exception
             _log.Error(String.Format("An error ocurred on method {0}, SecurityProcessor.", "CheckUserApplicationAccess"), ex)
             Response.Results = Nothing
             Response.Parameters.Clear()
             Response.MethodProcessed = Request.Method
             Response.Message = "An error ocurred on method {CheckUserApplicationAccess}, SecurityProcessor. " & ex.Message
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ExceptionError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ExceptionError
         End Try
 
         Return Response
 
     End Function
 
-    Private Function CheckUserPermissionAccess(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function CheckUserPermissionAccess(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim UserID As Integer = 0
         Dim PermissionID As Integer = 0
 
@@ -466,18 +466,18 @@ Partial Public Class RequestProcessor
                 Response.Results = Nothing
                 Response.MethodProcessed = Request.Method
                 Response.Message = "No user ID supplied."
-                Response.ResultError = BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                 Return Response
             End If
             If PermissionID <= 0 Then
                 Response.Results = Nothing
                 Response.MethodProcessed = Request.Method
                 Response.Message = "No permission ID supplied."
-                Response.ResultError = BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                 Return Response
             End If
 
-            Dim oSecurity_DAL As New ZenlaFen.BRAMEVEX_DAL.SecurityHandlerDAL
+            Dim oSecurity_DAL As New ZenlaFen.CVPS_DAL.SecurityHandlerDAL
             Dim UserAccessLevel As CommonUtilities.Enums.AccessLevel
             UserAccessLevel = oSecurity_DAL.CheckUserPermissionAccess(UserID, PermissionID)
 
@@ -490,25 +490,25 @@ Partial Public Class RequestProcessor
 
             Response.MethodProcessed = Request.Method
             Response.Message = ""
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError
         Catch ex As Exception
             _log.Error(String.Format("An error ocurred on method {0}, SecurityProcessor.", "CheckUserPermissionAccess"), ex)
             Response.Results = Nothing
             Response.Parameters.Clear()
             Response.MethodProcessed = Request.Method
             Response.Message = "An error ocurred on method {CheckUserPermissionAccess}, SecurityProcessor. " & ex.Message
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ExceptionError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ExceptionError
         End Try
 
         Return Response
 
     End Function
 
-    Private Function RetrievePermissionIDByDesc(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrievePermissionIDByDesc(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
         Dim PermissionDesc As String = String.Empty
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim oSecurity_DAL As New ZenlaFen.BRAMEVEX_DAL.SecurityHandlerDAL
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim oSecurity_DAL As New ZenlaFen.CVPS_DAL.SecurityHandlerDAL
 
         Try
 
@@ -518,7 +518,7 @@ Partial Public Class RequestProcessor
                 Response.Results = Nothing
                 Response.MethodProcessed = Request.Method
                 Response.Message = "No permission description supplied."
-                Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ValidationError
+                Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                 Return Response
             End If
 
@@ -530,13 +530,13 @@ Partial Public Class RequestProcessor
 
             Response.MethodProcessed = Request.Method
             Response.Message = ""
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.NoError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.NoError
         Catch ex As Exception
             _log.Error(String.Format("An error ocurred on method {0}, SecurityProcessor.", "RetrievePermissionIDByDesc"), ex)
             Response.Results = Nothing
             Response.MethodProcessed = Request.Method
             Response.Message = "An error ocurred on method {RetrievePermissionIDByDesc}, SecurityProcessor."
-            Response.ResultError = ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse.ResultErrorCode.ExceptionError
+            Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ExceptionError
         End Try
 
         Return Response

@@ -1,13 +1,13 @@
 Imports CommonUtilities
 Imports CommonUtilities.SerializationHelper
-Imports ZenlaFen.BRAMEVEX_DAL
+Imports ZenlaFen.CVPS_DAL
 
 Partial Public Class RequestProcessor
 
 #Region "Public Security Methods"
 
-    Private Function CheckUserPasswordHistory(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function CheckUserPasswordHistory(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim intResult As Integer
         Dim UserID As Integer = 0
         Dim strPassword As String = String.Empty
@@ -46,7 +46,7 @@ Partial Public Class RequestProcessor
                 Return Response
             End If
 
-            intResult = New BRAMEVEX_DAL.SecurityHandlerDAL().CheckUserPasswordHistory(UserID, strPassword, numberOfPasswords)
+            intResult = New CVPS_DAL.SecurityHandlerDAL().CheckUserPasswordHistory(UserID, strPassword, numberOfPasswords)
 
             If ConfigHandler.GetConfigValue(Of Boolean)("UseWCFCommunication", False) Then
                 Response.Results = SerializationHelpers.Serialize(intResult)
@@ -74,9 +74,9 @@ Partial Public Class RequestProcessor
 #Region "Public Session Methods"
 
 
-    Private Function DeleteSessionKey(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim MyDAL As New BRAMEVEX_DAL.SessionHandler.SessionKeysDAL
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function DeleteSessionKey(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim MyDAL As New CVPS_DAL.SessionHandler.SessionKeysDAL
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim UserID As String = Nothing
 
         Try
@@ -114,9 +114,9 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function SaveSessionKey(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim MyDAL As New BRAMEVEX_DAL.SessionHandler.SessionKeysDAL
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function SaveSessionKey(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim MyDAL As New CVPS_DAL.SessionHandler.SessionKeysDAL
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim UserID As String = Nothing
         Dim SessionKey As String = Nothing
 
@@ -167,9 +167,9 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function RetrieveSessionKey(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim MyDAL As New BRAMEVEX_DAL.SessionHandler.SessionKeysDAL
+    Private Function RetrieveSessionKey(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim MyDAL As New CVPS_DAL.SessionHandler.SessionKeysDAL
         Dim UserID As String = ""
 
         If Request.Parameters.ContainsKey("UserID") Then
@@ -201,10 +201,10 @@ Partial Public Class RequestProcessor
 
 #Region "Public System Methods"
 
-    Private Function RetrieveApplications(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveApplications(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim ApplicationID As Integer = -1
-        Dim MyDAL As New BRAMEVEX_DAL.SystemHandler.ApplicationsDAL
+        Dim MyDAL As New CVPS_DAL.SystemHandler.ApplicationsDAL
 
         Try
             If Request.Parameters.ContainsKey("ApplicationID") Then
@@ -232,13 +232,13 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function RetrievePermissions(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrievePermissions(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim intPermissionID As Integer = -1
         Dim intApplicationID As Integer = -1
         Dim intPermissionParentID As Integer = -1
-        Dim MyDAL As New BRAMEVEX_DAL.SystemHandler.PermissionsDAL
+        Dim MyDAL As New CVPS_DAL.SystemHandler.PermissionsDAL
 
         Try
 
@@ -275,11 +275,11 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function RetrievePermissionByUserProfile(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrievePermissionByUserProfile(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim intUserProfileID As Integer = -1
-        Dim MyDAL As New BRAMEVEX_DAL.SystemHandler.PermissionsDAL
+        Dim MyDAL As New CVPS_DAL.SystemHandler.PermissionsDAL
 
         Try
 
@@ -318,10 +318,10 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function RetrieveAdditionalPermissionByUserID(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveAdditionalPermissionByUserID(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
         Dim intUserID As Integer = -1
-        Dim MyDAL As New BRAMEVEX_DAL.SystemHandler.PermissionsDAL
+        Dim MyDAL As New CVPS_DAL.SystemHandler.PermissionsDAL
 
         Try
             If Request.Parameters.ContainsKey("UserID") Then
@@ -358,13 +358,13 @@ Partial Public Class RequestProcessor
         Return Response
     End Function
 
-    Private Function AddUpdateOrDeletePermissions(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function AddUpdateOrDeletePermissions(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim MyDAL As New BRAMEVEX_DAL.SystemHandler.PermissionsDAL
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim MyDAL As New CVPS_DAL.SystemHandler.PermissionsDAL
         Dim iAction As Integer
-        Dim myPermission As New BRAMEVEX_Objects.Permission
-        Dim myObjUser As New BRAMEVEX_Objects.User
+        Dim myPermission As New CVPS_Objects.Permission
+        Dim myObjUser As New CVPS_Objects.User
 
         Try
 
@@ -401,14 +401,14 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function AddUpdateOrDeleteUserAdditionalPermissions(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function AddUpdateOrDeleteUserAdditionalPermissions(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim MyDAL As New BRAMEVEX_DAL.SystemHandler.PermissionsDAL
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim MyDAL As New CVPS_DAL.SystemHandler.PermissionsDAL
         Dim iAction As Integer
         Dim intUserID As Integer = -1
         Dim dctNewPermissions As New Dictionary(Of Integer, CommonUtilities.Enums.AccessLevel)
-        Dim myObjUser As New BRAMEVEX_Objects.User
+        Dim myObjUser As New CVPS_Objects.User
 
         Try
 
@@ -495,8 +495,8 @@ Partial Public Class RequestProcessor
 
     End Function
 
-    Private Function GetUserApplicationList(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function GetUserApplicationList(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
 
         Dim iUserID As Integer = 0
         Try
@@ -512,7 +512,7 @@ Partial Public Class RequestProcessor
                 Return Response
             End If
 
-            Dim myDAL As New BRAMEVEX_DAL.SystemHandler.ApplicationsDAL
+            Dim myDAL As New CVPS_DAL.SystemHandler.ApplicationsDAL
             If ConfigHandler.GetConfigValue(Of Boolean)("UseWCFCommunication", False) Then
                 Response.Results = SerializationHelpers.Serialize(myDAL.GetUserApplicationList(iUserID))
             Else
@@ -533,8 +533,8 @@ Partial Public Class RequestProcessor
         Return Response
     End Function
 
-    Private Function GetUserPermissionsList(ByVal Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim Response As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function GetUserPermissionsList(ByVal Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim Response As New ZenlaFen.CVPS_Objects.CVPSResponse
 
         Dim iUserID As Integer = 0
         Try
@@ -550,7 +550,7 @@ Partial Public Class RequestProcessor
                 Return Response
             End If
 
-            Dim myDAL As New BRAMEVEX_DAL.SystemHandler.PermissionsDAL
+            Dim myDAL As New CVPS_DAL.SystemHandler.PermissionsDAL
             If ConfigHandler.GetConfigValue(Of Boolean)("UseWCFCommunication", False) Then
                 Response.Results = SerializationHelpers.Serialize(myDAL.GetUserPermissionsList(iUserID))
             Else

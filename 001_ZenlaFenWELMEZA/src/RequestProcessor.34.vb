@@ -13,12 +13,12 @@ Partial Public Class RequestProcessor
     ''' Adds, updates or deletes a user together with the extra permission sets, with the action
     ''' taken from the Action parameter. Password expiration days come from configuration.
     ''' </summary>
-    Private Function AddUpdateOrDeleteUser(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim vResponse As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim vDAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.UserDAL
+    Private Function AddUpdateOrDeleteUser(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim vResponse As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim vDAL As New ZenlaFen.CVPS_DAL.SystemHandler.UserDAL
 
         Dim vAction As Integer
-        Dim vUser As New ZenlaFen.BRAMEVEX_Objects.User
+        Dim vUser As New ZenlaFen.CVPS_Objects.User
         Dim vUpdatePassword As Integer
         Dim vAdditionalPermissions As New Dictionary(Of Integer, CommonUtilities.Enums.AccessLevel)
         Dim vAdditionalReports As New Dictionary(Of Long, CommonUtilities.Enums.AccessLevel)
@@ -48,7 +48,7 @@ Partial Public Class RequestProcessor
 
             ' If PasswordExpirationDays is missing or not an integer, TryParse leaves
             ' iExpirationDays at 0.
-            Integer.TryParse(New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("PasswordExpirationDays", "", -1, Nothing, "").ConfigValue, iExpirationDays)
+            Integer.TryParse(New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("PasswordExpirationDays", "", -1, Nothing, "").ConfigValue, iExpirationDays)
             vResponse.ResultsObject = vDAL.AddUpdateOrDeleteUser(vUser, vAction, vUpdatePassword, iExpirationDays, vAdditionalPermissions,
                                                                  vAdditionalReports, vResultCode, vResult, vAdditionalDiscounts, vAdditionalRates,
                                                                  vAdditionalDiscountReasons, vAdditionalAccessApplication, vAdditionalAccessReports, "")
@@ -109,13 +109,13 @@ Partial Public Class RequestProcessor
     ''' Records a device log-in for a user. UserID and DeviceID are required. Missing input
     ''' returns -2 and exceptions return -1.
     ''' </summary>
-    Private Function InsertLILO(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function InsertLILO(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
         Dim iUserID As Integer = -1
         Dim iDeviceID As Integer = -1
         Dim sLogInDateTime As DateTime = Nothing
 
-        Dim vResponse As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim vDAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.LogInOutDAL
+        Dim vResponse As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim vDAL As New ZenlaFen.CVPS_DAL.SystemHandler.LogInOutDAL
 
         Try
 
@@ -173,14 +173,14 @@ Partial Public Class RequestProcessor
     ''' Records the log-out for a user and device pair, passing both the log-in and log-out
     ''' times to the DAL.
     ''' </summary>
-    Private Function UpdateLILO(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function UpdateLILO(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
         Dim iUserID As Integer = -1
         Dim iDeviceID As Integer = -1
         Dim sLogInDateTime As DateTime = Nothing
         Dim sLogOutDateTime As DateTime = Nothing
 
-        Dim vResponse As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim vDAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.LogInOutDAL
+        Dim vResponse As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim vDAL As New ZenlaFen.CVPS_DAL.SystemHandler.LogInOutDAL
 
         Try
 
@@ -235,10 +235,10 @@ Partial Public Class RequestProcessor
     ''' <summary>
     ''' Looks up device data for the MAC addresses in the MACs parameter.
     ''' </summary>
-    Private Function RetrieveDeviceByMACAddresses(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveDeviceByMACAddresses(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
-        Dim vResponse As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim oDeviceDAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.DeviceDAL
+        Dim vResponse As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim oDeviceDAL As New ZenlaFen.CVPS_DAL.SystemHandler.DeviceDAL
         Dim sMACs As String = ""
 
         Try
@@ -249,7 +249,7 @@ Partial Public Class RequestProcessor
 
             ' A missing MACs key sends an empty string to the lookup.
             If ConfigHandler.GetConfigValue(Of Boolean)("UseWCFCommunication", False) = True Then
-                vResponse.Results = CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(Of ZenlaFen.BRAMEVEX_Objects.Device)(oDeviceDAL.RetrieveDeviceByMACAddresses(sMACs, ""))
+                vResponse.Results = CommonUtilities.SerializationHelper.SerializationHelpers.Serialize(Of ZenlaFen.CVPS_Objects.Device)(oDeviceDAL.RetrieveDeviceByMACAddresses(sMACs, ""))
             Else
                 vResponse.ResultsObject = oDeviceDAL.RetrieveDeviceByMACAddresses(sMACs, "")
             End If
@@ -280,11 +280,11 @@ Partial Public Class RequestProcessor
     ''' Sends an SMS survey request for a ticket to the external request service. This happens
     ''' only when vp_SendSMSSurvey is enabled and the ticket has a phone number.
     ''' </summary>
-    Public Sub SendInfoToAPIForHandleSMSSurvey(oticket As ZenlaFen.BRAMEVEX_Objects.TicketInformation)
+    Public Sub SendInfoToAPIForHandleSMSSurvey(oticket As ZenlaFen.CVPS_Objects.TicketInformation)
         Dim request As New ZenlaFen.WELMEZA.RequestService.SaveExternalRequestRequest
         Dim oclient As New ZenlaFen.WELMEZA.RequestService.RequestServiceGatewayClient
         Dim response As New ZenlaFen.WELMEZA.RequestService.SaveExternalRequestResponse
-        Dim oConfigBLL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim oConfigBLL As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
         Try
             Dim vsendsurvey As String = oConfigBLL.GetConfigByKey("vp_SendSMSSurvey", "false", -1, Nothing, "").ConfigValue
 
@@ -340,10 +340,10 @@ Partial Public Class RequestProcessor
     ''' Mails a temporary password and, only if the mail is sent, saves the user with the new
     ''' expiration data. Returns False when sending fails or throws.
     ''' </summary>
-    Public Function SendForgotPasswordEmail(ByRef user As ZenlaFen.BRAMEVEX_Objects.User, tempPassword As String) As Boolean
-        Dim oConfigDAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+    Public Function SendForgotPasswordEmail(ByRef user As ZenlaFen.CVPS_Objects.User, tempPassword As String) As Boolean
+        Dim oConfigDAL As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
         Dim vEmailBody As String = String.Empty
-        Dim vSystemDAL As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.UserDAL
+        Dim vSystemDAL As New ZenlaFen.CVPS_DAL.SystemHandler.UserDAL
         Dim iResult As Integer
         Dim emailAddresses As New List(Of String)
         Dim result As Boolean = False
@@ -399,7 +399,7 @@ Partial Public Class RequestProcessor
         Dim msc As New WELMEZA.SmsService.SmsServiceClient
         Dim msr As New WELMEZA.SmsService.SendSmsMessageRequest
         Dim msres As New WELMEZA.SmsService.SendSmsMessageResponse
-        Dim configdal As New ZenlaFen.BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim configdal As New ZenlaFen.CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
         Dim success As Boolean = False
 
         Try
@@ -458,11 +458,11 @@ Partial Public Class RequestProcessor
     ''' <summary>
     ''' Returns the transaction ID for a ticket number as the TransID parameter.
     ''' </summary>
-    Private Function RetrieveTicketTransID(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Private Function RetrieveTicketTransID(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
         Dim sTicketNumber As String = String.Empty
 
-        Dim vResponse As New ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim vDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim vResponse As New ZenlaFen.CVPS_Objects.CVPSResponse
+        Dim vDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Try
 

@@ -1,12 +1,12 @@
 Imports CommonUtilities
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_Objects.BRAMEVEX_Reprint_Objects
-Imports ZenlaFen.BRAMEVEX_Objects.Payroll
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_Objects.BRAMEVEX_Reprint_Objects
+Imports ZenlaFen.CVPS_Objects.Payroll
 Imports ZenlaFen.EvvoTia
-Imports ZenlaFen.BRAMEVEX_DAL.ValetHandler
+Imports ZenlaFen.CVPS_DAL.ValetHandler
 Imports ZenlaFen.ElriRiaCardProcessing
-Imports ZenlaFen.BRAMEVEX_DAL.FinanceHandler
-Imports ZenlaFen.BRAMEVEX_DAL.SystemAdminHandler
+Imports ZenlaFen.CVPS_DAL.FinanceHandler
+Imports ZenlaFen.CVPS_DAL.SystemAdminHandler
 
 Partial Public Class RequestProcessor
 
@@ -18,10 +18,10 @@ Partial Public Class RequestProcessor
     ''' Looks up vehicles by plate and state. Both inputs are required: a missing key or an empty
     ''' value returns -2 before the data layer is called.
     ''' </summary>
-    Private Function RetrieveVehicleByLicensePlate(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function RetrieveVehicleByLicensePlate(ByVal Request As CVPSRequest) As CVPSResponse
         Dim licensePlate As String = String.Empty
         Dim licensePlateStateAbbrev As String = String.Empty
-        Dim _rsp as New BRAMEVEXResponse
+        Dim _rsp as New CVPSResponse
         Dim vhd As New VehicleRequestsDAL
 
         Try
@@ -78,11 +78,11 @@ Partial Public Class RequestProcessor
     ''' <summary>
     ''' Saves a new record and retrieves its record id
     ''' </summary>
-    Private Function AddVehicle(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function AddVehicle(ByVal Request As CVPSRequest) As CVPSResponse
         ' Stays Nothing when the "Vehicle" key is absent, which the check below reports as -2.
         Dim _vehicleInformation As Vehicle = Nothing
 
-        Dim _rsp As New BRAMEVEXResponse
+        Dim _rsp As New CVPSResponse
         Dim vhd As New VehicleRequestsDAL
 
         Try
@@ -132,9 +132,9 @@ Partial Public Class RequestProcessor
     ''' <summary>
     ''' Returns the next ticket number for a guest type without opening a ticket.
     ''' </summary>
-    Private Function LookNextTicketNumber(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function LookNextTicketNumber(ByVal Request As CVPSRequest) As CVPSResponse
         Dim GuestTypeId As Integer = 0
-        Dim _rsp As New BRAMEVEXResponse
+        Dim _rsp As New CVPSResponse
         Dim vhd As New TicketsDAL
 
         Try
@@ -178,11 +178,11 @@ Partial Public Class RequestProcessor
     ''' Opens a ticket for a guest type. Guest type, area and state are checked in that order, and
     ''' the first one missing decides the message.
     ''' </summary>
-    Private Function InitializeNewTicketByGuestType(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function InitializeNewTicketByGuestType(ByVal Request As CVPSRequest) As CVPSResponse
         Dim guestTypeId As Integer = 0
         Dim areaId As Integer = 0
         Dim licenseStateAbbrev As String = String.Empty
-        Dim _rsp As New BRAMEVEXResponse
+        Dim _rsp As New CVPSResponse
         Dim tkd As New TicketsDAL
         Dim connectionString As String = ""
 
@@ -244,12 +244,12 @@ Partial Public Class RequestProcessor
     ''' Opens a ticket for a given ticket number. Inputs are checked in the order ticket number,
     ''' area, state, location, and each returns -2 on its own.
     ''' </summary>
-    Private Function InitializeNewTicketByTicketNumber(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function InitializeNewTicketByTicketNumber(ByVal Request As CVPSRequest) As CVPSResponse
         Dim ticketNumber As String = String.Empty
         Dim areaId As Integer = 0
         Dim locationId As Integer = 0
         Dim licenseStateAbbrev As String = String.Empty
-        Dim _rsp As New BRAMEVEXResponse
+        Dim _rsp As New CVPSResponse
         Dim tkd As New TicketsDAL
 
         Try

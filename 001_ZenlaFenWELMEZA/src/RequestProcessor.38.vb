@@ -1,5 +1,5 @@
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_DAL
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_DAL
 Imports CommonUtilities
 Imports ZenlaFen.ElriRiaService
 Imports System.Data.SqlClient
@@ -16,7 +16,7 @@ Imports ZenlaFen.WELMEZA.ValetHandler
 ' Module:    
 '            RequestProcessor
 ' Description: 
-'            This Module serves as a bridge between the WELMEZA and BRAMEVEX_DAL.  This computer
+'            This Module serves as a bridge between the WELMEZA and CVPS_DAL.  This computer
 '            program holds the Valet Control Portable specific processing functions.
 '---------------------------------------------------------------------------------------
 Partial Public Class RequestProcessor
@@ -32,11 +32,11 @@ Partial Public Class RequestProcessor
     'Returns:
     '              TicketInformation
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveTicketByTicketNumber(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function RetrieveTicketByTicketNumber(ByVal Request As CVPSRequest) As CVPSResponse
         Dim TicketNumber As String = String.Empty
 
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oTicketsDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim ReturnObject As New CVPSResponse
+        Dim oTicketsDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Try
             'Parse the parameters
@@ -95,12 +95,12 @@ Partial Public Class RequestProcessor
     'Returns:
     '              TicketInformation
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveTicketByLicense(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function RetrieveTicketByLicense(ByVal Request As CVPSRequest) As CVPSResponse
         Dim License As String = String.Empty
         Dim LicenseStateAbbrev As String = String.Empty
 
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oTicketsDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim ReturnObject As New CVPSResponse
+        Dim oTicketsDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Try
             'Parse the parameters
@@ -169,11 +169,11 @@ Partial Public Class RequestProcessor
     'Returns:
     '              TicketInformation
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveTicketByReservationNumber(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function RetrieveTicketByReservationNumber(ByVal Request As CVPSRequest) As CVPSResponse
         Dim ReservationNumber As String = String.Empty
 
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oTicketsDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim ReturnObject As New CVPSResponse
+        Dim oTicketsDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Try
             'Parse the parameters
@@ -233,12 +233,12 @@ Partial Public Class RequestProcessor
     'Returns:
     '              TicketImageInformation
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveTicketImages(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function RetrieveTicketImages(ByVal Request As CVPSRequest) As CVPSResponse
         Dim TicketNumber As String = String.Empty
         Dim ArrivalDateTime As Date = Nothing
 
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oTicketsDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim ReturnObject As New CVPSResponse
+        Dim oTicketsDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Try
             'Parse the parameters
@@ -301,11 +301,11 @@ Partial Public Class RequestProcessor
     'Returns:
     '              TicketImageInformation
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveTicketImagesByTransID(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function RetrieveTicketImagesByTransID(ByVal Request As CVPSRequest) As CVPSResponse
         Dim ParkingTransID As Long = 0
 
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oTicketsDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+        Dim ReturnObject As New CVPSResponse
+        Dim oTicketsDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Try
             'Parse the parameters
@@ -349,15 +349,15 @@ Partial Public Class RequestProcessor
     'Procedure: RetrieveRequestTypes
     'Description: Retrieve request types from the DB
     'Parameters: Request
-    'Returns:    BRAMEVEXResponse
+    'Returns:    CVPSResponse
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveRequestTypes(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oRequestDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.RequestsDAL
+    Private Function RetrieveRequestTypes(ByVal Request As CVPSRequest) As CVPSResponse
+        Dim ReturnObject As New CVPSResponse
+        Dim oRequestDAL As New ZenlaFen.CVPS_DAL.ValetHandler.RequestsDAL
 
         Try
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of BRAMEVEX_Objects.RequestType))(oRequestDAL.RetrieveRequestTypes())
+                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of CVPS_Objects.RequestType))(oRequestDAL.RetrieveRequestTypes())
             Else
                 ReturnObject.ResultsObject = oRequestDAL.RetrieveRequestTypes()
             End If
@@ -381,15 +381,15 @@ Partial Public Class RequestProcessor
     'Procedure: RetrieveUserSelectedRequestTypes
     'Description: Retrieve user selected request types from the DB
     'Parameters: Request
-    'Returns:    BRAMEVEXResponse
+    'Returns:    CVPSResponse
     '---------------------------------------------------------------------------------------
-    Private Function RetrieveUserSelectedRequestTypes(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oRequestDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.RequestsDAL
+    Private Function RetrieveUserSelectedRequestTypes(ByVal Request As CVPSRequest) As CVPSResponse
+        Dim ReturnObject As New CVPSResponse
+        Dim oRequestDAL As New ZenlaFen.CVPS_DAL.ValetHandler.RequestsDAL
 
         Try
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of BRAMEVEX_Objects.RequestType))(oRequestDAL.RetrieveUserSelectedRequestTypes())
+                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of CVPS_Objects.RequestType))(oRequestDAL.RetrieveUserSelectedRequestTypes())
             Else
                 ReturnObject.ResultsObject = oRequestDAL.RetrieveUserSelectedRequestTypes()
             End If
@@ -413,14 +413,14 @@ Partial Public Class RequestProcessor
     'Procedure: RetrieveAllTimeOrCurrentlyParkedVehicles
     'Description: Retrieve all time or currently parked vehicles from the DB
     'Parameters: Request
-    'Returns:    BRAMEVEXResponse
+    'Returns:    CVPSResponse
     '---------------------------------------------------------------------------------------
-    Public Function RetrieveAllTimeOrCurrentlyParkedVehicles(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Public Function RetrieveAllTimeOrCurrentlyParkedVehicles(ByVal Request As CVPSRequest) As CVPSResponse
         Return RetrieveAllTimeOrCurrentlyParkedVehicles(Request, Nothing)
     End Function
-    Private Function RetrieveAllTimeOrCurrentlyParkedVehicles(ByVal Request As BRAMEVEXRequest, Optional conn As SqlConnection = Nothing) As BRAMEVEXResponse
-        Dim ReturnObject As New BRAMEVEXResponse
-        Dim oTicketsDAL As New ZenlaFen.BRAMEVEX_DAL.ValetHandler.TicketsDAL
+    Private Function RetrieveAllTimeOrCurrentlyParkedVehicles(ByVal Request As CVPSRequest, Optional conn As SqlConnection = Nothing) As CVPSResponse
+        Dim ReturnObject As New CVPSResponse
+        Dim oTicketsDAL As New ZenlaFen.CVPS_DAL.ValetHandler.TicketsDAL
 
         Dim TicketNumber As String
         Dim HotelRoomNumber As String

@@ -7,10 +7,10 @@ Imports System.Xml.Xsl
 Imports System.Xml.Serialization
 Imports System.ServiceModel
 Imports ZenlaFen.EvvoTia
-Imports ZenlaFen.BRAMEVEX_DAL
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_DAL.ParkingHandler
-Imports ZenlaFen.BRAMEVEX_DAL.SystemHandler
+Imports ZenlaFen.CVPS_DAL
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_DAL.ParkingHandler
+Imports ZenlaFen.CVPS_DAL.SystemHandler
 Imports CommonUtilities
 Imports ElriRia
 
@@ -27,9 +27,9 @@ Partial Public Class RequestProcessor
     ''' number or token is also required unless the program reads the card itself. Failed checks
     ''' return InvalidRequestParm.
     ''' </summary>
-    Private Function ProcessCreditCard(ByVal Request As BRAMEVEXRequest) As BRAMEVEXResponse
+    Private Function ProcessCreditCard(ByVal Request As CVPSRequest) As CVPSResponse
 
-        Dim BRAMEVEXResponse As New BRAMEVEXResponse
+        Dim CVPSResponse As New CVPSResponse
         Dim objCreditCardTransaction As CreditCardTransaction = Nothing
         Dim strCardNumber As String = String.Empty
         Dim strTrack2 As String = String.Empty
@@ -188,36 +188,36 @@ Partial Public Class RequestProcessor
 
             If objCreditCardTransaction Is Nothing Then
 
-                BRAMEVEXResponse.Results = Nothing
-                BRAMEVEXResponse.MethodProcessed = Request.Method
-                BRAMEVEXResponse.Message = "No credit card transaction supplied."
-                BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                CVPSResponse.Results = Nothing
+                CVPSResponse.MethodProcessed = Request.Method
+                CVPSResponse.Message = "No credit card transaction supplied."
+                CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                Return BRAMEVEXResponse
+                Return CVPSResponse
 
             End If
 
             ' A device ID of 0 counts as not supplied.
             If intDeviceID = 0 Then
 
-                BRAMEVEXResponse.Results = Nothing
-                BRAMEVEXResponse.MethodProcessed = Request.Method
-                BRAMEVEXResponse.Message = "No device ID supplied."
-                BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                CVPSResponse.Results = Nothing
+                CVPSResponse.MethodProcessed = Request.Method
+                CVPSResponse.Message = "No device ID supplied."
+                CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                Return BRAMEVEXResponse
+                Return CVPSResponse
 
             End If
 
             ' A fee of 0 is rejected as missing; negative values are not checked here.
             If dblTotalFee = 0 Then
 
-                BRAMEVEXResponse.Results = Nothing
-                BRAMEVEXResponse.MethodProcessed = Request.Method
-                BRAMEVEXResponse.Message = "No total fee supplied."
-                BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                CVPSResponse.Results = Nothing
+                CVPSResponse.MethodProcessed = Request.Method
+                CVPSResponse.Message = "No total fee supplied."
+                CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                Return BRAMEVEXResponse
+                Return CVPSResponse
 
             End If
 
@@ -261,12 +261,12 @@ Partial Public Class RequestProcessor
 
             If strCreditCardPOSType <> "Shift4EMV" And strCreditCardPOSType <> "Universal" And strCreditCardPOSType <> "FreedomPay" And strCreditCardPOSType <> "ElavonEMV" And String.IsNullOrEmpty(strCardNumber) And String.IsNullOrEmpty(strToken) Then
 
-                BRAMEVEXResponse.Results = Nothing
-                BRAMEVEXResponse.MethodProcessed = Request.Method
-                BRAMEVEXResponse.Message = "No credit card number or token supplied."
-                BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                CVPSResponse.Results = Nothing
+                CVPSResponse.MethodProcessed = Request.Method
+                CVPSResponse.Message = "No credit card number or token supplied."
+                CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                Return BRAMEVEXResponse
+                Return CVPSResponse
 
             End If
 
@@ -276,12 +276,12 @@ Partial Public Class RequestProcessor
 
                 ' Every processor needs a guest type ID. Like the checks above, this returns
                 ' before anything is written.
-                BRAMEVEXResponse.Results = Nothing
-                BRAMEVEXResponse.MethodProcessed = Request.Method
-                BRAMEVEXResponse.Message = "No guest type ID supplied."
-                BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                CVPSResponse.Results = Nothing
+                CVPSResponse.MethodProcessed = Request.Method
+                CVPSResponse.Message = "No guest type ID supplied."
+                CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                Return BRAMEVEXResponse
+                Return CVPSResponse
 
             End If
 
@@ -499,12 +499,12 @@ Partial Public Class RequestProcessor
             ' fails, nothing is charged.
             If Not CreditCardTransactionDAL.AddUpdateOrDeleteCreditCardTransaction(objCreditCardTransaction, DataOperations.Add, objAUI, Nothing, strConnectString) Then
 
-                BRAMEVEXResponse.Results = Nothing
-                BRAMEVEXResponse.MethodProcessed = Request.Method
-                BRAMEVEXResponse.Message = "Error creating credit card transaction."
-                BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                CVPSResponse.Results = Nothing
+                CVPSResponse.MethodProcessed = Request.Method
+                CVPSResponse.Message = "Error creating credit card transaction."
+                CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                Return BRAMEVEXResponse
+                Return CVPSResponse
 
             End If
 
@@ -622,12 +622,12 @@ Partial Public Class RequestProcessor
 
                     If objConfigItemLocal Is Nothing Then
 
-                        BRAMEVEXResponse.Results = Nothing
-                        BRAMEVEXResponse.MethodProcessed = Request.Method
-                        BRAMEVEXResponse.Message = "No user ID for device."
-                        BRAMEVEXResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
+                        CVPSResponse.Results = Nothing
+                        CVPSResponse.MethodProcessed = Request.Method
+                        CVPSResponse.Message = "No user ID for device."
+                        CVPSResponse.ResultError = BRAMEVEXErrors.InvalidRequestParm
 
-                        Return BRAMEVEXResponse
+                        Return CVPSResponse
 
                     Else
 
@@ -913,7 +913,7 @@ Partial Public Class RequestProcessor
 
                 objCreditCardTransaction.StatusCode = "A"
                 objCreditCardTransaction.TransactionNumber = strTicketNumber
-                BRAMEVEXResponse.Message = strAuth
+                CVPSResponse.Message = strAuth
 
             Else
 
@@ -942,7 +942,7 @@ Partial Public Class RequestProcessor
 
                 End If
 
-                BRAMEVEXResponse.Message = strTicketNumber
+                CVPSResponse.Message = strTicketNumber
 
             End If
 
@@ -1082,7 +1082,7 @@ Partial Public Class RequestProcessor
             If Not CreditCardTransactionDAL.AddUpdateOrDeleteCreditCardTransaction(objCreditCardTransaction, DataOperations.Update, objAUI, Nothing, strConnectString) Then
                 ' A failed update does not change ResultError; only the message text shows that
                 ' the result was not saved.
-                BRAMEVEXResponse.Message &= " - not saved in DB!"
+                CVPSResponse.Message &= " - not saved in DB!"
             End If
 
             If (strCreditCardPOSType = "Shift4P2PE" Or strCreditCardPOSType = "Shift4EMV" Or strCreditCardPOSType = "Universal" Or strCreditCardPOSType = "FreedomPay" Or strCreditCardPOSType = "ElavonEMV") AndAlso Not String.IsNullOrEmpty(strEncodedResponseData) Then
@@ -1114,22 +1114,22 @@ Partial Public Class RequestProcessor
 
             ' NoError is returned for declines too. The outcome is in the stored StatusCode and in
             ' Message, which holds the auth code on approval and strTicketNumber on decline.
-            BRAMEVEXResponse.MethodProcessed = Request.Method
-            BRAMEVEXResponse.ResultError = BRAMEVEXErrors.NoError
+            CVPSResponse.MethodProcessed = Request.Method
+            CVPSResponse.ResultError = BRAMEVEXErrors.NoError
 
         Catch ex As Exception
 
             ' Any unhandled exception returns OtherError, but rows already inserted or updated
             ' remain.
             _log.[Error](String.Format("An error ocurred on method {0}, RatesProcessor.", "ProcessCreditCard"), ex)
-            BRAMEVEXResponse.Results = Nothing
-            BRAMEVEXResponse.MethodProcessed = Request.Method
-            BRAMEVEXResponse.Message = "An error ocurred on method {ProcessCreditCard}, RatesProcessor."
-            BRAMEVEXResponse.ResultError = BRAMEVEXErrors.OtherError
+            CVPSResponse.Results = Nothing
+            CVPSResponse.MethodProcessed = Request.Method
+            CVPSResponse.Message = "An error ocurred on method {ProcessCreditCard}, RatesProcessor."
+            CVPSResponse.ResultError = BRAMEVEXErrors.OtherError
 
         End Try
 
-        Return BRAMEVEXResponse
+        Return CVPSResponse
 
     End Function
 

@@ -1,4 +1,4 @@
-Imports ZenlaFen.BRAMEVEX_Objects
+Imports ZenlaFen.CVPS_Objects
 <ServiceModel.ServiceContract()>
 Public Interface IProcessRequest
 
@@ -7,16 +7,16 @@ Public Interface IProcessRequest
     ''' returned.
     ''' </summary>
     <ServiceModel.OperationContract()>
-    Function ProcessRequestReturnObject(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As Object
+    Function ProcessRequestReturnObject(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As Object
 
     <ServiceModel.OperationContract()>
-    Function ProcessRequest(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse
+    Function ProcessRequest(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse
 
 
     ''' <summary>
     ''' Batch form that takes and returns a list.
     ''' </summary>
     <ServiceModel.OperationContract()>
-    Function ProcessRequests(Request As List(Of ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest)) As List(Of ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse)
+    Function ProcessRequests(Request As List(Of ZenlaFen.CVPS_Objects.CVPSRequest)) As List(Of ZenlaFen.CVPS_Objects.CVPSResponse)
 
 End Interface

@@ -9,14 +9,14 @@ Public Class ProcessRequest
 
     Private _log As CommonUtilities.LogHandler = New CommonUtilities.LogHandler("BRAMEVEX")
 
-    Function ProcessRequestReturnObject(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As Object Implements IProcessRequest.ProcessRequestReturnObject
+    Function ProcessRequestReturnObject(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As Object Implements IProcessRequest.ProcessRequestReturnObject
         Return String.Empty
     End Function
 
-    Function ProcessRequest(Request As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXRequest) As ZenlaFen.BRAMEVEX_Objects.BRAMEVEXResponse Implements IProcessRequest.ProcessRequest
+    Function ProcessRequest(Request As ZenlaFen.CVPS_Objects.CVPSRequest) As ZenlaFen.CVPS_Objects.CVPSResponse Implements IProcessRequest.ProcessRequest
         Dim Processor As New WELMEZA.RequestProcessor
-        Dim Response As New BRAMEVEX_Objects.BRAMEVEXResponse
-        Dim NewResponse As New BRAMEVEX_Objects.BRAMEVEXResponse
+        Dim Response As New CVPS_Objects.CVPSResponse
+        Dim NewResponse As New CVPS_Objects.CVPSResponse
         Try
             ' The processor fills Response in place, so on an exception any values it had already
             ' set are kept and only ResultError and Message are overwritten.
@@ -34,16 +34,16 @@ Public Class ProcessRequest
         Return NewResponse
     End Function
 
-    Public Function ProcessRequests(Requests As List(Of BRAMEVEX_Objects.BRAMEVEXRequest)) As List(Of BRAMEVEX_Objects.BRAMEVEXResponse) _
+    Public Function ProcessRequests(Requests As List(Of CVPS_Objects.CVPSRequest)) As List(Of CVPS_Objects.CVPSResponse) _
         Implements IProcessRequest.ProcessRequests
         ' One processor instance serves every request in the batch.
         Dim Processor As New WELMEZA.RequestProcessor
-        Dim Response As New List(Of BRAMEVEX_Objects.BRAMEVEXResponse)
+        Dim Response As New List(Of CVPS_Objects.CVPSResponse)
         ' Each request has its own try block, so one failure does not stop the rest; results keep
         ' input order, one per request.
         For Each Request In Requests
-            Dim R As New BRAMEVEX_Objects.BRAMEVEXResponse
-            Dim NewResponse As New BRAMEVEX_Objects.BRAMEVEXResponse
+            Dim R As New CVPS_Objects.CVPSResponse
+            Dim NewResponse As New CVPS_Objects.CVPSResponse
             Try
                 Processor.ProcessRequest(Request, R)
             Catch ex As Exception

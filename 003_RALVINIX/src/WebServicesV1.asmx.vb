@@ -8,10 +8,10 @@ Imports CommonUtilities.SerializationHelper
 Imports CommonUtilities.SerializationHelper.SerializationHelpers
 Imports ZenlaFen
 Imports ZenlaFen.WELMEZA
-Imports ZenlaFen.BRAMEVEX_DAL
-Imports ZenlaFen.BRAMEVEX_Objects
-Imports ZenlaFen.BRAMEVEX_DAL.ValetHandler
-Imports ZenlaFen.BRAMEVEX_DAL.SystemHandler
+Imports ZenlaFen.CVPS_DAL
+Imports ZenlaFen.CVPS_Objects
+Imports ZenlaFen.CVPS_DAL.ValetHandler
+Imports ZenlaFen.CVPS_DAL.SystemHandler
 
 <System.Web.Services.WebService(Namespace:="http://tempuri.org/")> _
 <System.Web.Services.WebServiceBinding(ConformsTo:=WsiProfiles.BasicProfile1_1)> _
@@ -53,25 +53,25 @@ Public Class WebServicesV1
         Dim RequestType As String = String.Empty
         Dim DefaultEmployeeID As String = String.Empty
         Dim DeviceName As String = String.Empty
-        Dim DeviceDAO As New BRAMEVEX_DAL.SystemHandler.DeviceDAL
-        Dim RequestsDAO As New BRAMEVEX_DAL.ValetHandler.RequestsDAL
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim UserDAO As New BRAMEVEX_DAL.SystemHandler.UserDAL
+        Dim DeviceDAO As New CVPS_DAL.SystemHandler.DeviceDAL
+        Dim RequestsDAO As New CVPS_DAL.ValetHandler.RequestsDAL
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim UserDAO As New CVPS_DAL.SystemHandler.UserDAL
         Dim IsVIP As Boolean = False
-        Dim ConfigSystemItemsDAO As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim EmployeeDAO As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL
-        Dim CustomProviderDAO As New BRAMEVEX_DAL.SystemHandler.CustomProvidersDAL
-        Dim LocationDAO As New BRAMEVEX_DAL.ParkingHandler.LocationsDAL
-        Dim Location As BRAMEVEX_Objects.Location = Nothing
-        Dim DefaultEmployee As BRAMEVEX_Objects.Employee
+        Dim ConfigSystemItemsDAO As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim EmployeeDAO As New CVPS_DAL.EmployeesHandler.EmployeesDAL
+        Dim CustomProviderDAO As New CVPS_DAL.SystemHandler.CustomProvidersDAL
+        Dim LocationDAO As New CVPS_DAL.ParkingHandler.LocationsDAL
+        Dim Location As CVPS_Objects.Location = Nothing
+        Dim DefaultEmployee As CVPS_Objects.Employee
         Dim IsCreateRequest As Boolean = False
         Dim RequestProcessor As New WELMEZA.RequestProcessor
-        Dim RetTicket As BRAMEVEX_Objects.TicketInformation
-        Dim DiscountDAO As BRAMEVEX_DAL.RatesHandler.DiscountsDAL
+        Dim RetTicket As CVPS_Objects.TicketInformation
+        Dim DiscountDAO As CVPS_DAL.RatesHandler.DiscountsDAL
         Dim AllDates As List(Of String)
         Dim validationCodes As New List(Of String)
-        Dim discountRequest As BRAMEVEXRequest
-        Dim discountResponse As BRAMEVEXResponse
+        Dim discountRequest As CVPSRequest
+        Dim discountResponse As CVPSResponse
 
         Try
 
@@ -124,14 +124,14 @@ Public Class WebServicesV1
                     Return Response
                 End If
 
-                Dim ConfigSystemItem As BRAMEVEX_Objects.ConfigSystemItem
-                Dim DateFormatItem As BRAMEVEX_Objects.ConfigSystemItem
+                Dim ConfigSystemItem As CVPS_Objects.ConfigSystemItem
+                Dim DateFormatItem As CVPS_Objects.ConfigSystemItem
 
                 'Calculate the Parking Fee
 
                 RequestProcessor = New WELMEZA.RequestProcessor
-                Dim request As New BRAMEVEXRequest
-                Dim response2 As New BRAMEVEXResponse
+                Dim request As New CVPSRequest
+                Dim response2 As New CVPSResponse
 
                 request.Method = "CalculateTicketParkingFee"
 
@@ -147,7 +147,7 @@ Public Class WebServicesV1
                 Dim DateFormat As String
 
                 Dim DefaultCustomProviderID As Integer = -1
-                Dim Customproviders As List(Of BRAMEVEX_Objects.CustomProviderItem) = CustomProviderDAO.RetrieveDefaultCustomProviders(Nothing)
+                Dim Customproviders As List(Of CVPS_Objects.CustomProviderItem) = CustomProviderDAO.RetrieveDefaultCustomProviders(Nothing)
                 If Customproviders IsNot Nothing And Customproviders.Count > 0 Then
                     DefaultCustomProviderID = Customproviders.FirstOrDefault.CustomProviderID
                 End If
@@ -192,7 +192,7 @@ Public Class WebServicesV1
                     RetTicket.RequestDateTime = paidDatetime
                 End If
 
-                request.Parameters.Add("Ticket", Serialize(Of BRAMEVEX_Objects.TicketInformation)(RetTicket))
+                request.Parameters.Add("Ticket", Serialize(Of CVPS_Objects.TicketInformation)(RetTicket))
 
                 Dim DiscountsToValidate As String = String.Empty
 
@@ -200,16 +200,16 @@ Public Class WebServicesV1
                     RetTicket.Discounts = New List(Of TicketDiscountInformation)
                 End If
 
-                DiscountDAO = New BRAMEVEX_DAL.RatesHandler.DiscountsDAL
+                DiscountDAO = New CVPS_DAL.RatesHandler.DiscountsDAL
                 AllDates = New List(Of String)
 
                 ' Add rate default discount number
-                Dim rates As List(Of BRAMEVEX_Objects.Rate) =
-            New BRAMEVEX_DAL.RatesHandler.RatesDAL().RetrieveRates(RetTicket.RateID, "", "NORMAL", Nothing)
+                Dim rates As List(Of CVPS_Objects.Rate) =
+            New CVPS_DAL.RatesHandler.RatesDAL().RetrieveRates(RetTicket.RateID, "", "NORMAL", Nothing)
 
 
                 If Not rates Is Nothing AndAlso rates.Count > 0 Then
-                    Dim rate As BRAMEVEX_Objects.Rate = rates(0)
+                    Dim rate As CVPS_Objects.Rate = rates(0)
 
                     If Not rate Is Nothing Then
                         If rate.DefaultDiscountID > 0 Then
@@ -221,7 +221,7 @@ Public Class WebServicesV1
                 ' Look at tickets discounts as well.
                 For Each RateDiscount As String In AllDates
 
-                    Dim Discount As BRAMEVEX_Objects.Discount = DiscountDAO.RetrieveDiscount(RateDiscount, Nothing, "")
+                    Dim Discount As CVPS_Objects.Discount = DiscountDAO.RetrieveDiscount(RateDiscount, Nothing, "")
                     If Discount Is Nothing Then
                         Response = "{""error"":""-1005"", ""message"":""Could not retrieve discount""}"
                         Return Response
@@ -269,15 +269,15 @@ Public Class WebServicesV1
 
                 For Each ValidationCode As String In validationCodes
 
-                    discountRequest = New BRAMEVEXRequest
-                    discountResponse = New BRAMEVEXResponse
+                    discountRequest = New CVPSRequest
+                    discountResponse = New CVPSResponse
 
                     discountRequest.Method = "RetrieveDiscountScan"
                     discountRequest.Parameters.Add("DiscountScan", ValidationCode)
 
                     RequestProcessor.ProcessRequest(discountRequest, discountResponse)
 
-                    Dim RetrievedDiscount As BRAMEVEX_Objects.Discount = Nothing
+                    Dim RetrievedDiscount As CVPS_Objects.Discount = Nothing
 
                     If discountResponse.ResultError <> 0 Then
                         Response = "{""error"":""-1006"", ""message"":""Could not retrieve validation: " & discountResponse.Message & """}"
@@ -340,7 +340,7 @@ Public Class WebServicesV1
 
                 RequestProcessor.ProcessRequest(request, response2)
 
-                Dim AmountDue As BRAMEVEX_Objects.ParkingFee = Nothing
+                Dim AmountDue As CVPS_Objects.ParkingFee = Nothing
 
                 If Not response2 Is Nothing Then
                     If response2.ResultError <> 0 Then
@@ -432,43 +432,43 @@ Public Class WebServicesV1
         Dim DeviceName As String = String.Empty
         Dim DefaultEmployeeID As String = String.Empty
         Dim requestDateTimeStr As String = String.Empty
-        Dim DeviceDAO As New BRAMEVEX_DAL.SystemHandler.DeviceDAL
-        Dim RequestsDAO As New BRAMEVEX_DAL.ValetHandler.RequestsDAL
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim UserDAO As New BRAMEVEX_DAL.SystemHandler.UserDAL
-        Dim Ticket As BRAMEVEX_Objects.TicketInformation
+        Dim DeviceDAO As New CVPS_DAL.SystemHandler.DeviceDAL
+        Dim RequestsDAO As New CVPS_DAL.ValetHandler.RequestsDAL
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim UserDAO As New CVPS_DAL.SystemHandler.UserDAL
+        Dim Ticket As CVPS_Objects.TicketInformation
         Dim IsVIP As Boolean = False
-        Dim ConfigSystemItemsDAO As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim EmployeeDAO As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL
-        Dim CustomProviderDAO As New BRAMEVEX_DAL.SystemHandler.CustomProvidersDAL
-        Dim LocationDAO As New BRAMEVEX_DAL.ParkingHandler.LocationsDAL
+        Dim ConfigSystemItemsDAO As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim EmployeeDAO As New CVPS_DAL.EmployeesHandler.EmployeesDAL
+        Dim CustomProviderDAO As New CVPS_DAL.SystemHandler.CustomProvidersDAL
+        Dim LocationDAO As New CVPS_DAL.ParkingHandler.LocationsDAL
         Dim IsCreateRequest As Boolean = False
         Dim RequestProcessor As New WELMEZA.RequestProcessor
-        Dim ParkingResponse As BRAMEVEXResponse
-        Dim ConfigSystemItem As BRAMEVEX_Objects.ConfigSystemItem
-        Dim _dateFormat As BRAMEVEX_Objects.ConfigSystemItem
+        Dim ParkingResponse As CVPSResponse
+        Dim ConfigSystemItem As CVPS_Objects.ConfigSystemItem
+        Dim _dateFormat As CVPS_Objects.ConfigSystemItem
 
         Dim DefaultCustomProviderID As Integer = -1
-        Dim Customproviders As List(Of BRAMEVEX_Objects.CustomProviderItem)
+        Dim Customproviders As List(Of CVPS_Objects.CustomProviderItem)
         Dim UseCalendarRates As Boolean = False
         Dim UseHybridRates As Boolean = False
         Dim GetBilledAmount As Boolean = False
         Dim CustomLocation As String = String.Empty
         Dim paidDatetime As DateTime
-        Dim DiscountDAO As BRAMEVEX_DAL.RatesHandler.DiscountsDAL
+        Dim DiscountDAO As CVPS_DAL.RatesHandler.DiscountsDAL
         Dim DiscountsToValidate As String
 
         Dim AllDates As List(Of String)
 
         Dim validationCodes As New List(Of String)
 
-        Dim discountRequest As BRAMEVEXRequest
-        Dim discountResponse As BRAMEVEXResponse
+        Dim discountRequest As CVPSRequest
+        Dim discountResponse As CVPSResponse
 
-        Dim AmountDue As BRAMEVEX_Objects.ParkingFee = Nothing
+        Dim AmountDue As CVPS_Objects.ParkingFee = Nothing
         Dim TaxInfo As String = String.Empty
         Dim DiscountInfo As String = String.Empty
-        Dim rates As List(Of BRAMEVEX_Objects.Rate)
+        Dim rates As List(Of CVPS_Objects.Rate)
         Dim CompAllRevenue As Boolean = False
 
         Try
@@ -498,8 +498,8 @@ Public Class WebServicesV1
 
                 'Calculate the Parking Fee
                 RequestProcessor = New WELMEZA.RequestProcessor
-                Dim request As New BRAMEVEXRequest
-                ParkingResponse = New BRAMEVEXResponse
+                Dim request As New CVPSRequest
+                ParkingResponse = New CVPSResponse
 
                 request.Method = "CalculateTicketParkingFee"
 
@@ -560,7 +560,7 @@ Public Class WebServicesV1
                     Ticket.RequestDateTime = paidDatetime
                 End If
 
-                request.Parameters.Add("Ticket", Serialize(Of BRAMEVEX_Objects.TicketInformation)(Ticket))
+                request.Parameters.Add("Ticket", Serialize(Of CVPS_Objects.TicketInformation)(Ticket))
 
                 DiscountsToValidate = String.Empty
 
@@ -577,11 +577,11 @@ Public Class WebServicesV1
 
 
                 ' Add rate default discount number
-                rates = New BRAMEVEX_DAL.RatesHandler.RatesDAL().RetrieveRates(Ticket.RateID, "", "NORMAL", Nothing)
+                rates = New CVPS_DAL.RatesHandler.RatesDAL().RetrieveRates(Ticket.RateID, "", "NORMAL", Nothing)
 
 
                 If Not rates Is Nothing AndAlso rates.Count > 0 Then
-                    Dim rate As BRAMEVEX_Objects.Rate = rates(0)
+                    Dim rate As CVPS_Objects.Rate = rates(0)
 
                     If Not rate Is Nothing Then
                         CompAllRevenue = rate.CompAllRevenue()
@@ -592,12 +592,12 @@ Public Class WebServicesV1
                 End If
 
 
-                DiscountDAO = New BRAMEVEX_DAL.RatesHandler.DiscountsDAL
+                DiscountDAO = New CVPS_DAL.RatesHandler.DiscountsDAL
 
                 ' Look at tickets discounts as well.
                 For Each RateDiscount As String In AllDates
 
-                    Dim Discount As BRAMEVEX_Objects.Discount = DiscountDAO.RetrieveDiscount(RateDiscount, Nothing, "")
+                    Dim Discount As CVPS_Objects.Discount = DiscountDAO.RetrieveDiscount(RateDiscount, Nothing, "")
 
                     If Discount Is Nothing Then
                         Response = "{""error"":""-1005"", ""message"":""Could not retrieve discount""}"
@@ -648,15 +648,15 @@ Public Class WebServicesV1
 
                 For Each ValidationCode As String In validationCodes
 
-                    discountRequest = New BRAMEVEXRequest
-                    discountResponse = New BRAMEVEXResponse
+                    discountRequest = New CVPSRequest
+                    discountResponse = New CVPSResponse
 
                     discountRequest.Method = "RetrieveDiscountScan"
                     discountRequest.Parameters.Add("DiscountScan", ValidationCode)
 
                     RequestProcessor.ProcessRequest(discountRequest, discountResponse)
 
-                    Dim RetrievedDiscount As BRAMEVEX_Objects.Discount = Nothing
+                    Dim RetrievedDiscount As CVPS_Objects.Discount = Nothing
 
                     If discountResponse.ResultError <> 0 Then
                         Response = "{""error"":""-1006"", ""message"":""Could not retrieve validation: " & discountResponse.Message & """}"
@@ -814,12 +814,12 @@ Public Class WebServicesV1
     End Function
 
     <WebMethod()> _
-    Public Function GetTicketInfo(ByVal TicketNumber As String) As BRAMEVEX_Objects.TicketInformation
+    Public Function GetTicketInfo(ByVal TicketNumber As String) As CVPS_Objects.TicketInformation
 
         _log.Info("'GetTicketInfo' called. Request: TicketNumber: " & TicketNumber)
 
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim Ticket As BRAMEVEX_Objects.TicketInformation
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim Ticket As CVPS_Objects.TicketInformation
         Try
 
             If TicketNumber.Equals(String.Empty) Then
@@ -878,14 +878,14 @@ Public Class WebServicesV1
         _log.Info("'ProcessCashPaymentAndRequest' called. Request: TicketNumber" & TicketNumber)
 
         Dim Response As String = "{""error"":""0""}"
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim UserDAO As New BRAMEVEX_DAL.SystemHandler.UserDAL
-        Dim ConfigSystemItemsDAO As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim Ticket As BRAMEVEX_Objects.TicketInformation
-        Dim EmployeeDAO As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL
-        Dim LocationDAO As New BRAMEVEX_DAL.ParkingHandler.LocationsDAL
-        Dim Location As BRAMEVEX_Objects.Location = Nothing
-        Dim Employee As BRAMEVEX_Objects.Employee
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim UserDAO As New CVPS_DAL.SystemHandler.UserDAL
+        Dim ConfigSystemItemsDAO As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim Ticket As CVPS_Objects.TicketInformation
+        Dim EmployeeDAO As New CVPS_DAL.EmployeesHandler.EmployeesDAL
+        Dim LocationDAO As New CVPS_DAL.ParkingHandler.LocationsDAL
+        Dim Location As CVPS_Objects.Location = Nothing
+        Dim Employee As CVPS_Objects.Employee
         Dim RequestProcessor As New WELMEZA.RequestProcessor
         Dim DiscountsToApply As List(Of String)
         Dim ValidationCodesList As New List(Of String)
@@ -1007,14 +1007,14 @@ Public Class WebServicesV1
         _log.Info("'ProcessExternalCreditCardPaymentAndRequest' called. Request: TicketNumber" & TicketNumber)
 
         Dim Response As String = "{""error"":""0""}"
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim UserDAO As New BRAMEVEX_DAL.SystemHandler.UserDAL
-        Dim ConfigSystemItemsDAO As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim Ticket As BRAMEVEX_Objects.TicketInformation
-        Dim EmployeeDAO As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL
-        Dim LocationDAO As New BRAMEVEX_DAL.ParkingHandler.LocationsDAL
-        Dim Location As BRAMEVEX_Objects.Location = Nothing
-        Dim Employee As BRAMEVEX_Objects.Employee
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim UserDAO As New CVPS_DAL.SystemHandler.UserDAL
+        Dim ConfigSystemItemsDAO As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim Ticket As CVPS_Objects.TicketInformation
+        Dim EmployeeDAO As New CVPS_DAL.EmployeesHandler.EmployeesDAL
+        Dim LocationDAO As New CVPS_DAL.ParkingHandler.LocationsDAL
+        Dim Location As CVPS_Objects.Location = Nothing
+        Dim Employee As CVPS_Objects.Employee
         Dim RequestProcessor As New WELMEZA.RequestProcessor
         Dim DiscountsToApply As List(Of String)
         Dim ValidationCodesList As New List(Of String)
@@ -1133,14 +1133,14 @@ Public Class WebServicesV1
         _log.Info("'ProcessPlayerCardPaymentAndRequest' called. Request: TicketNumber" & TicketNumber)
 
         Dim Response As String = "{""error"":""0""}"
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim UserDAO As New BRAMEVEX_DAL.SystemHandler.UserDAL
-        Dim ConfigSystemItemsDAO As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim Ticket As BRAMEVEX_Objects.TicketInformation
-        Dim EmployeeDAO As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL
-        Dim LocationDAO As New BRAMEVEX_DAL.ParkingHandler.LocationsDAL
-        Dim Location As BRAMEVEX_Objects.Location = Nothing
-        Dim Employee As BRAMEVEX_Objects.Employee
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim UserDAO As New CVPS_DAL.SystemHandler.UserDAL
+        Dim ConfigSystemItemsDAO As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim Ticket As CVPS_Objects.TicketInformation
+        Dim EmployeeDAO As New CVPS_DAL.EmployeesHandler.EmployeesDAL
+        Dim LocationDAO As New CVPS_DAL.ParkingHandler.LocationsDAL
+        Dim Location As CVPS_Objects.Location = Nothing
+        Dim Employee As CVPS_Objects.Employee
         Dim RequestProcessor As New WELMEZA.RequestProcessor
         Dim DiscountsToApply As List(Of String)
         Dim ValidationCodesList As New List(Of String)
@@ -1253,14 +1253,14 @@ Public Class WebServicesV1
         _log.Info("'ProcessPostToHotelInterfacePaymentAndRequest' called. Request: TicketNumber" & TicketNumber)
 
         Dim Response As String = "{""error"":""0""}"
-        Dim TicketsDAO As New BRAMEVEX_DAL.ValetHandler.TicketsDAL
-        Dim UserDAO As New BRAMEVEX_DAL.SystemHandler.UserDAL
-        Dim ConfigSystemItemsDAO As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL
-        Dim Ticket As BRAMEVEX_Objects.TicketInformation
-        Dim EmployeeDAO As New BRAMEVEX_DAL.EmployeesHandler.EmployeesDAL
-        Dim LocationDAO As New BRAMEVEX_DAL.ParkingHandler.LocationsDAL
-        Dim Location As BRAMEVEX_Objects.Location = Nothing
-        Dim Employee As BRAMEVEX_Objects.Employee
+        Dim TicketsDAO As New CVPS_DAL.ValetHandler.TicketsDAL
+        Dim UserDAO As New CVPS_DAL.SystemHandler.UserDAL
+        Dim ConfigSystemItemsDAO As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
+        Dim Ticket As CVPS_Objects.TicketInformation
+        Dim EmployeeDAO As New CVPS_DAL.EmployeesHandler.EmployeesDAL
+        Dim LocationDAO As New CVPS_DAL.ParkingHandler.LocationsDAL
+        Dim Location As CVPS_Objects.Location = Nothing
+        Dim Employee As CVPS_Objects.Employee
         Dim RequestProcessor As New WELMEZA.RequestProcessor
         Dim DiscountsToApply As List(Of String)
         Dim ValidationCodesList As New List(Of String)
@@ -1359,19 +1359,19 @@ Public Class WebServicesV1
         _log.Info("'UpdateDriverFromCentralDriver' called. VIPNumber: " & VIPNumber & " IsDelete: " & IsDelete.ToString)
         Dim Result As Boolean = False
 
-        Dim DriversDAL As New BRAMEVEX_DAL.ValetHandler.DriversDAL()
-        Dim RatesDAL As New BRAMEVEX_DAL.RatesHandler.RatesDAL()
-        Dim ContractParkerDAL As New BRAMEVEX_DAL.ValetHandler.ContractParkerDAL()
-        Dim ContractParker As BRAMEVEX_Objects.ContractParker
-        Dim Rates As List(Of BRAMEVEX_Objects.Rate)
+        Dim DriversDAL As New CVPS_DAL.ValetHandler.DriversDAL()
+        Dim RatesDAL As New CVPS_DAL.RatesHandler.RatesDAL()
+        Dim ContractParkerDAL As New CVPS_DAL.ValetHandler.ContractParkerDAL()
+        Dim ContractParker As CVPS_Objects.ContractParker
+        Dim Rates As List(Of CVPS_Objects.Rate)
         Dim outObjectID As Integer
 
         Try
             If String.IsNullOrEmpty(VIPNumber) Then
                 _log.Info("VIPNumber is empty.")
             Else
-                Dim Driver As BRAMEVEX_Objects.Driver = Nothing
-                Dim CentralDriver As BRAMEVEX_Objects.Driver = DriversDAL.RetrieveDriverByVIPNumber(VIPNumber)
+                Dim Driver As CVPS_Objects.Driver = Nothing
+                Dim CentralDriver As CVPS_Objects.Driver = DriversDAL.RetrieveDriverByVIPNumber(VIPNumber)
 
                 If Not CentralDriver Is Nothing Then
                     Driver = DriversDAL.RetrieveDriver(CentralDriver.DriverID, "", "")
@@ -1393,7 +1393,7 @@ Public Class WebServicesV1
                             Result = ContractParkerDAL.AddUpdateOrDeleteContractParker(ContractParker, Enums.Actions.Update, Username, _
                                                                                        outObjectID, "", "", "", "")
                         Else
-                            ContractParker = New BRAMEVEX_Objects.ContractParker
+                            ContractParker = New CVPS_Objects.ContractParker
 
                             ContractParker.DriverID = Driver.DriverID
 
@@ -1407,7 +1407,7 @@ Public Class WebServicesV1
                     End If
                 Else
                     If Driver Is Nothing Then
-                        Driver = New BRAMEVEX_Objects.Driver()
+                        Driver = New CVPS_Objects.Driver()
                         Driver.VIPNumber = VIPNumber
                     End If
 
@@ -1449,7 +1449,7 @@ Public Class WebServicesV1
                                                                                            outObjectID, "", "", "", "")
                             End If
                         Else
-                            ContractParker = New BRAMEVEX_Objects.ContractParker
+                            ContractParker = New CVPS_Objects.ContractParker
                             ContractParker.Driver = Nothing
                             ContractParker.Vehicle = Nothing
                             ContractParker.DriverID = Driver.DriverID
@@ -1480,7 +1480,7 @@ Public Class WebServicesV1
                                                                                                outObjectID, "", "", "", "")
                                 End If
                             Else
-                                ContractParker = New BRAMEVEX_Objects.ContractParker
+                                ContractParker = New CVPS_Objects.ContractParker
                                 ContractParker.Driver = Nothing
                                 ContractParker.Vehicle = Nothing
                                 ContractParker.DriverID = Driver.DriverID
@@ -1525,7 +1525,7 @@ Public Class WebServicesV1
 
         _log.Info("'UpdateDriverFromPlayer' called. PlayerCard: " + PlayerCard)
         Dim Result As Boolean = False
-        Dim DriversDAL As New BRAMEVEX_DAL.ValetHandler.DriversDAL()
+        Dim DriversDAL As New CVPS_DAL.ValetHandler.DriversDAL()
         Dim outObjectID As Integer
         Dim LicenseStateAbbrev As String = String.Empty
 
@@ -1534,29 +1534,29 @@ Public Class WebServicesV1
             If String.IsNullOrEmpty(PlayerCard) Then
                 _log.Info("PlayerCard is empty.")
             Else
-                Dim DefaultLicenseState As BRAMEVEX_Objects.ConfigSystemItem = New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("arrival_defaultLicenseState", "", -1, Nothing, "")
+                Dim DefaultLicenseState As CVPS_Objects.ConfigSystemItem = New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("arrival_defaultLicenseState", "", -1, Nothing, "")
 
                 If DefaultLicenseState IsNot Nothing Then
                     LicenseStateAbbrev = DefaultLicenseState.ConfigValue
                 End If
 
-                Dim Driver As BRAMEVEX_Objects.Driver = Nothing
-                Dim Drivers As List(Of BRAMEVEX_Objects.Driver) = DriversDAL.RetrieveDriverByLicensePlate(License, LicenseStateAbbrev)
+                Dim Driver As CVPS_Objects.Driver = Nothing
+                Dim Drivers As List(Of CVPS_Objects.Driver) = DriversDAL.RetrieveDriverByLicensePlate(License, LicenseStateAbbrev)
                 If Not Drivers Is Nothing AndAlso Drivers.Count > 0 Then
                     If IsDelete Then
-                        For Each CurrentDriver As BRAMEVEX_Objects.Driver In Drivers
+                        For Each CurrentDriver As CVPS_Objects.Driver In Drivers
                             CurrentDriver.IsActive = False
                             _log.Info(String.Format("Setting IsActive to False for driver {0}.", CurrentDriver.DriverID))
                             Result = DriversDAL.AddUpdateOrDeleteDriver(CurrentDriver, Enums.Actions.Update, Username, outObjectID, Nothing, Nothing)
                         Next
                     End If
                 Else
-                    Drivers = New List(Of BRAMEVEX_Objects.Driver)()
-                    Driver = New BRAMEVEX_Objects.Driver()
+                    Drivers = New List(Of CVPS_Objects.Driver)()
+                    Driver = New CVPS_Objects.Driver()
                     Drivers.Add(Driver)
                 End If
                 If Not IsDelete Then
-                    For Each CurrentDriver As BRAMEVEX_Objects.Driver In Drivers
+                    For Each CurrentDriver As CVPS_Objects.Driver In Drivers
 
                         CurrentDriver.VIPNumber = VIPNumber
 
@@ -1602,7 +1602,7 @@ Public Class WebServicesV1
 
         Dim APIPropertyID As Integer = 0
 
-        Dim configDAL As New BRAMEVEX_DAL.SystemHandler.ConfigSystemItemsDAL()
+        Dim configDAL As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL()
 
         Try
 
@@ -1621,7 +1621,7 @@ Public Class WebServicesV1
     End Function
 
     Private Shared Function GetServerDateTime() As DateTime
-        Dim Applications As New BRAMEVEX_DAL.SystemHandler.ApplicationsDAL
+        Dim Applications As New CVPS_DAL.SystemHandler.ApplicationsDAL
 
         Try
 
