@@ -67,6 +67,7 @@ Public Class SyncService
         Dim mDal As New OnlineValidationsDAL()
 
         Try
+            lSubmittedValidation = mDal.RetrieveSubmittedValidations(ClientID)
 
         Catch ex As Exception
         Finally
@@ -803,7 +804,7 @@ Public Class SyncService
 
                     If dt.Rows.Count > 0 Then
 
-                        Dim _table As String = CStr(dt.Rows(0).Item("[TableName]"))
+                        Dim _table As String = CStr(dt.Rows(0).Item("TableName"))
                         dt.TableName = _table
                         m_log.Debug(String.Format("{0} : {1}", "TableName", _table))
 
@@ -815,7 +816,7 @@ Public Class SyncService
 
                                 m_log.Info(String.Format("Row {0}", _dr(0).ToString))
 
-                                If mDal.ExecuteStatement(_dr(0).ToString, strResult, Nothing) Then
+                                If mDal.ExecuteStatement(_dr(3).ToString, strResult, Nothing) Then
 
                                     m_log.Info(String.Format("{0}", _dr(0).ToString))
 
