@@ -1,6 +1,6 @@
 Imports System.ComponentModel
 
-Imports EvvoTia.UserService
+Imports ZenlaFen.WELMEZA.UserService
 
 Namespace EventHandlingService
 

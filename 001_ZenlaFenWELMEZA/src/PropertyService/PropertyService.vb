@@ -1,4 +1,4 @@
-Imports EvvoTia.UserService
+Imports ZenlaFen.WELMEZA.UserService
 
 Namespace PropertyService
 

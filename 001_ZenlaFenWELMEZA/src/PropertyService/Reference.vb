@@ -107,7 +107,7 @@ Namespace PropertyService
         "rvices.Contracts.PropertiesSvc"),  _
      System.SerializableAttribute()>  _
     Public Class GetPropertiesResponse
-        Inherits EvvoTia.UserService.BaseResponse
+        Inherits UserService.BaseResponse
         
         ''' <summary>
         ''' Stays Nothing when the element is absent from the reply. An empty list and a missing
@@ -488,7 +488,7 @@ Namespace PropertyService
         "rvices.Contracts.PropertiesSvc"),  _
      System.SerializableAttribute()>  _
     Public Class GetPropertyResponse
-        Inherits EvvoTia.UserService.BaseResponse
+        Inherits UserService.BaseResponse
         
         ''' <summary>
         ''' Stays Nothing when the reply has no property element. Callers must check before reading
@@ -521,7 +521,7 @@ Namespace PropertyService
         "rvices.Contracts.PropertiesSvc"),  _
      System.SerializableAttribute()>  _
     Public Class ResolveTicketToPropertyResponse
-        Inherits EvvoTia.UserService.BaseResponse
+        Inherits UserService.BaseResponse
         
         ''' <summary>
         ''' An Integer cannot be Nothing, so a reply without this element reads as 0.

@@ -10,7 +10,7 @@ Namespace ReservationService
         ".Reservations"),  _
      System.SerializableAttribute()>  _
     Partial Public Class GetReservationsForPropertyResponse
-        Inherits EvvoTia.UserService.BaseResponse
+        Inherits UserService.BaseResponse
         
         ''' <summary>
         ''' Marked optional, so a payload without this member still deserializes. The array then
@@ -38,7 +38,7 @@ Namespace ReservationService
         ".Reservations"),  _
      System.SerializableAttribute()>  _
     Partial Public Class GetReservationsForSinglePropertyResponse
-        Inherits EvvoTia.UserService.BaseResponse
+        Inherits UserService.BaseResponse
         
         ''' <summary>
         ''' Same shape as GetReservationsForPropertyResponse; only the contract name differs, and

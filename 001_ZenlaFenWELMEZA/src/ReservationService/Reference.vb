@@ -10,7 +10,7 @@ Namespace ReservationService
      System.Runtime.Serialization.DataContractAttribute(Name:="GetReservationsForCustomerRequest", [Namespace]:="http://schemas.datacontract.org/2004/07/STS.Directory.Web.Services.Contracts.Reservations"),  _
      System.SerializableAttribute()>  _
     Public Class GetReservationsForCustomerRequest
-        Inherits EvvoTia.UserService.SecuredRequest
+        Inherits UserService.SecuredRequest
         
         ''' <summary>
         ''' OptionalField only affects the Serializable formatter path, where it lets older payloads
@@ -60,7 +60,7 @@ Namespace ReservationService
      System.Runtime.Serialization.DataContractAttribute(Name:="GetReservationDetailsRequest", [Namespace]:="http://schemas.datacontract.org/2004/07/STS.Directory.Web.Services.Contracts.Reservations"),  _
      System.SerializableAttribute()>  _
     Public Class GetReservationDetailsRequest
-        Inherits EvvoTia.UserService.SecuredRequest
+        Inherits UserService.SecuredRequest
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private BarcodeField As String
@@ -94,7 +94,7 @@ Namespace ReservationService
      System.Runtime.Serialization.DataContractAttribute(Name:="ReservationCheckInRequest", [Namespace]:="http://schemas.datacontract.org/2004/07/STS.Directory.Web.Services.Contracts.Reservations"),  _
      System.SerializableAttribute()>  _
     Public Class ReservationCheckInRequest
-        Inherits EvvoTia.UserService.SecuredRequest
+        Inherits UserService.SecuredRequest
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private BarcodeField As String
@@ -128,7 +128,7 @@ Namespace ReservationService
      System.Runtime.Serialization.DataContractAttribute(Name:="ReservationCheckOutRequest", [Namespace]:="http://schemas.datacontract.org/2004/07/STS.Directory.Web.Services.Contracts.Reservations"),  _
      System.SerializableAttribute()>  _
     Public Class ReservationCheckOutRequest
-        Inherits EvvoTia.UserService.SecuredRequest
+        Inherits UserService.SecuredRequest
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private BarcodeField As String
@@ -188,7 +188,7 @@ Namespace ReservationService
      System.Runtime.Serialization.DataContractAttribute(Name:="ReservationCheckInOutRequest", [Namespace]:="http://schemas.datacontract.org/2004/07/STS.Directory.Web.Services.Contracts.Reservations"),  _
      System.SerializableAttribute()>  _
     Public Class ReservationCheckInOutRequest
-        Inherits EvvoTia.UserService.SecuredRequest
+        Inherits UserService.SecuredRequest
         
         <System.Runtime.Serialization.OptionalFieldAttribute()>  _
         Private BarcodeField As String
