@@ -1,0 +1,1 @@
+<%@ Page Language="VB" Inherits="RALVINIX.WebServicesV11" %>
