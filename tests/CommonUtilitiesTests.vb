@@ -6,7 +6,7 @@ Public Class CommonUtilitiesTests
     <Fact>
     Public Sub ConfigHandler_ConvertsSettingsAndFallsBackToTheDefault()
         Assert.Equal(2525, ConfigHandler.GetConfigValue(Of Integer)("MailPort"))
-        Assert.True(ConfigHandler.GetConfigValue(Of Boolean)("UseWCFCommunication", True))
+        Assert.Equal(25, ConfigHandler.GetConfigValue(Of Integer)("MailPort_Alerts", 25))
         Assert.Equal("smtp", ConfigHandler.GetConfigValue(Of String)("MailServer", "smtp"))
         Assert.Equal("1", ConfigHandler.GetConfigValue(Of String)("PropertyID"))
     End Sub

@@ -10,3 +10,30 @@ Module ErrorCodes
     Public Const cInvalidParameterValue As Integer = -2
     Public Const cMissingRequiredField As Integer = -3
 End Module
+
+''' <summary>
+''' Result codes of the card, receipt and vehicle handlers: 0 success, -1 an exception, -2 a
+''' missing or invalid input, as CVPSResponse.ResultErrorCode.
+''' </summary>
+Public Enum BRAMEVEXErrors
+    NoError = 0
+    OtherError = -1
+    InvalidRequestParm = -2
+End Enum
+
+Public Enum CVPSServicesErrorIds
+    None = 0
+    OperationError = -1
+    InvalidParameterValue = -2
+End Enum
+
+Public Enum CVPSErrorCode
+    Success = 0
+    InnerException = -1
+    InvalidDataReturned = -2
+End Enum
+
+Public Enum ErrorLevel
+    NoError = 0
+    SystemError = -1
+End Enum

@@ -184,7 +184,7 @@ Partial Public Class RequestProcessor
                 oPostD = Nothing
             Else
                 _log.Info("Else Not bGetOneNightFe.")
-                oTI.PaymentMethodID = PaymentMethods.HotelAccount
+                oTI.PaymentMethodID = Enums.PaymentMethods.RoomCharge
                 pF.TotalRoomCharges = 0
                 oTI.PaidDateTime = oTI.CheckInDateTime.AddMinutes(1)
             End If
@@ -425,7 +425,7 @@ Partial Public Class RequestProcessor
             pF.FreeDays = _RateCalc_FreeDays
 
             _log.Info("12.......")
-            If oTI.SystemGuestTypeID = SystemGuestTypes.DayUser Then
+            If oTI.SystemGuestTypeID = CVPS_Objects.SystemGuestTypes.DayUser Then
                 ''added 01Aug2009 - PaidUntil change
                 If pF.TotalFee = 0D Then
                     pF.PaidUntil = _RateCalc_PaidUntilDate
@@ -460,7 +460,7 @@ Partial Public Class RequestProcessor
                 End If
             Else
                 'added 11OCT2014
-                If oTI.SystemGuestTypeID = SystemGuestTypes.ContractParker Then
+                If oTI.SystemGuestTypeID = CVPS_Objects.SystemGuestTypes.ContractParker Then
                     Try
                         Dim oDAL As New CVPS_DAL.ValetHandler.ContractParkerDAL
                         Dim oCParker As CVPS_Objects.ContractParker = _

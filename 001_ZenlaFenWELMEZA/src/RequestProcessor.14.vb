@@ -4,6 +4,7 @@ Imports ZenlaFen.CVPS_Objects
 Imports ZenlaFen.CVPS_DAL.OperatorsHandler
 Imports ZenlaFen.EvvoTia
 Imports CommonUtilities
+Imports CommonUtilities.Enums
 Imports System.Device.Location
 Imports ZenlaFen.CVPS_DAL.SystemHandler
 Imports ZenlaFen.CVPS_DAL.CCProcessorHandler
@@ -93,7 +94,7 @@ Partial Public Class RequestProcessor
                 ' sLocalConnectionString empty; the empty Catch below keeps that from aborting
                 ' the send.
                 If Request.Parameters.ContainsKey("ConnectionString") Then
-                    sLocalConnectionString = SerializationHelper.Deserialize(Of String)(Request.Parameters("ConnectionString")).ToString
+                    sLocalConnectionString = SerializationHelper.SerializationHelpers.Deserialize(Of String)(Request.Parameters("ConnectionString")).ToString
                 End If
             Catch ex As Exception
 
@@ -429,7 +430,7 @@ Partial Public Class RequestProcessor
                 ' as ResultsObject otherwise. The service error message is logged only on the
                 ' ResultsObject path.
                 If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                    smarkingResponse.Results = SerializationHelper.Serialize(str_Response.IsSuccess)
+                    smarkingResponse.Results = SerializationHelper.SerializationHelpers.Serialize(str_Response.IsSuccess)
                 Else
                     smarkingResponse.ResultsObject = str_Response.IsSuccess
                     If Not str_Response.IsSuccess Then
@@ -534,7 +535,7 @@ Partial Public Class RequestProcessor
                 resp.ResultError = CVPSResponse.ResponseResults.Success
 
                 If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                    resp.Results = SerializationHelper.Serialize(str_Response.IsSuccess)
+                    resp.Results = SerializationHelper.SerializationHelpers.Serialize(str_Response.IsSuccess)
                 Else
                     resp.ResultsObject = str_Response.IsSuccess
                 End If
@@ -569,7 +570,7 @@ Partial Public Class RequestProcessor
     ''' are loaded.
     ''' </summary>
     Private Function CalculateFeeFromRate(
-        ByVal bGetBilledAmount As Boolean, Optional ByVal ConnectionString As String = "", Optional ByVal conn As SqlConnection = Nothing) As Decimal
+        Optional ByVal bGetBilledAmount As Boolean = False, Optional ByVal ConnectionString As String = "", Optional ByVal conn As SqlConnection = Nothing) As Decimal
 
         Dim dParkingFee As Decimal
 

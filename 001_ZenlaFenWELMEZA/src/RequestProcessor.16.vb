@@ -182,12 +182,6 @@ Partial Public Class RequestProcessor
     End Function
 
     ''' <summary>
-    ''' This is shared by all instances. It is cleared at the end of every outstanding-amount
-    ''' lookup, so it has to be set again before each call.
-    ''' </summary>
-    Public Shared Property ParcsTicketNumber As String
-
-    ''' <summary>
     ''' Returns 0 whenever the health check fails, a response is empty or reports an error, or a
     ''' call throws. A zero therefore does not distinguish "nothing due" from "no answer".
     ''' </summary>

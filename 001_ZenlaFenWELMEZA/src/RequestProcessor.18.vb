@@ -1,4 +1,5 @@
 Imports CommonUtilities.SerializationHelper
+Imports CommonUtilities.SerializationHelper.SerializationHelpers
 
 Imports System.Data.Common
 Imports ZenlaFen.CVPS_Objects
@@ -147,14 +148,14 @@ Partial Public Class RequestProcessor
 
               Parkonectpmt.LocationID = LocationID
 
-              pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, ObjectDAL.ObjectDAL.ObjectActions.Create_Record, New AuthenticatedUserInformation, conn, "")
+              pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, Enums.Actions.Insert, New AuthenticatedUserInformation, conn, "")
 
             End If
           End If
         Else
 
           If Not Parkonectpmt Is Nothing Then
-            pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, ObjectDAL.ObjectDAL.ObjectActions.Delete_Record, New AuthenticatedUserInformation, conn, "")
+            pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, Enums.Actions.Delete, New AuthenticatedUserInformation, conn, "")
           End If
 
         End If

@@ -8,7 +8,7 @@ Imports ZenlaFen.CVPS_DAL.ValetHandler
 Partial Public Class RequestProcessor
 
     Private Shared _SASC As SimpleApiApplicationContext
-    Private Shared SASCLock As Object
+    Private Shared SASCLock As New Object
 
     Public Function VoidTransactionToRENVIREL(ExternalID As Long, PaymentMethodID As Integer, ByRef ResultMessage As String, Optional conn As SqlClient.SqlConnection = Nothing) As Boolean
         Dim tps As New TransactionPublishingService.TransactionPublishingService

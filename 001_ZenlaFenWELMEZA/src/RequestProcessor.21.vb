@@ -121,7 +121,7 @@ Partial Public Class RequestProcessor
                 Return response
             End If
 
-            Dim oReturnValue As CallInRequest = rDAL.SetRequestCallIn(_vtktid, _empid, _loctnid, _rqstdttm, _rqsttypid,
+            Dim oReturnValue As Boolean = rDAL.SetRequestCallIn(_vtktid, _empid, _loctnid, _rqstdttm, _rqsttypid,
                  True, False, "", _tipamount, _EmployeeIDForRetrieval)
             response.ResultsObject = oReturnValue
 
@@ -203,7 +203,7 @@ Partial Public Class RequestProcessor
                 response.ResultError = -2
                 Return response
             End If
-            Dim oReturnValue As GenericRequest = rDAL.SetRequestWithoutPayment(_vtktid, _empid, _loctnid, _rqstdttm, _rqsttypid,
+            Dim oReturnValue As Boolean = rDAL.SetRequestWithoutPayment(_vtktid, _empid, _loctnid, _rqstdttm, _rqsttypid,
                  True, False)
             response.ResultsObject = oReturnValue
 
@@ -312,7 +312,7 @@ Partial Public Class RequestProcessor
             End If
 
             ' A missing UserName is passed as String.Empty.
-            Dim oReturnValue As GenericRequest = rDAL.SetRequestByTicketNumberWithoutPayment(_ticketnumber, _empid, _loctnid, _rqstdttm, _rqsttypid, _username,
+            Dim oReturnValue As Boolean = rDAL.SetRequestByTicketNumberWithoutPayment(_ticketnumber, _empid, _loctnid, _rqstdttm, _rqsttypid, _username,
                  _cancel, 0, String.Empty, _HotelIsCheckedOut, _UseGetDate)
             response.ResultsObject = oReturnValue
 

@@ -278,7 +278,7 @@ Partial Public Class RequestProcessor
                             ' The format "$###,###.00" has no required digit before the point:
                             ' 0.50 prints "$.50" and 1234.5 prints "$1,234.50". A failure to write
                             ' the log entry is swallowed so the void still stands.
-                            oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"Cash {oCashTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
+                            oManLogDAL.AddManagersEventLog(CInt(ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"Cash {oCashTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                         Catch
                         Finally
                             oManLogDAL = Nothing
@@ -318,7 +318,7 @@ Partial Public Class RequestProcessor
 
                         Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                         Try
-                            oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"Comp {oCompCardTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
+                            oManLogDAL.AddManagersEventLog(CInt(ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"Comp {oCompCardTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                         Catch
                         Finally
                             oManLogDAL = Nothing
@@ -365,7 +365,7 @@ Partial Public Class RequestProcessor
 
                         Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                         Try
-                            oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"EFTPOS {oEftposTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
+                            oManLogDAL.AddManagersEventLog(CInt(ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"EFTPOS {oEftposTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                         Catch
                         Finally
                             oManLogDAL = Nothing
@@ -784,7 +784,7 @@ Partial Public Class RequestProcessor
 
                             Dim oManLogDAL As New ZenlaFen.CVPS_DAL.ParkingHandler.ManagersLogEventDAL
                             Try
-                                oManLogDAL.AddManagersEventLog(CInt(ZenlaFen.WELMEZA.Enums.ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"{oCreditCardTransactionIn.CardTypeDesc} {oCreditCardTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
+                                oManLogDAL.AddManagersEventLog(CInt(ManagerEventTypes.VoidCashCredit), nEmployeeID, oTicketIn.TicketNumber, $"{oCreditCardTransactionIn.CardTypeDesc} {oCreditCardTransactionIn.Amount.ToString("$###,###.00")}", Nothing)
                             Catch
                             Finally
                                 oManLogDAL = Nothing

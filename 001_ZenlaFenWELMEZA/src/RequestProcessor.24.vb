@@ -6,6 +6,7 @@ Imports System.Text
 Imports ZenlaFen.CVPS_Objects
 Imports ZenlaFen.CVPS_DAL
 Imports CommonUtilities.Enums
+Imports CommonUtilities.InterfaceHandler
 
 Imports System.Threading
 Imports System.Threading.Thread

@@ -394,7 +394,7 @@ Partial Public Class RequestProcessor
             Dim DesignaWSConfigItem As ConfigSystemItem = New DAL.SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("DESIGNAWS", "", 1)
             Dim designa_custom_provider As Boolean = False
             Dim customproviders_dal As DAL.CustomHandler.CustomMappingsDAL = New DAL.CustomHandler.CustomMappingsDAL
-            Dim mapped_custom_providers As List(Of CustomProvider) = customproviders_dal.RetrieveCustomProviders(0, True)
+            Dim mapped_custom_providers As List(Of CustomProviderItem) = customproviders_dal.RetrieveCustomProviders(0, True)
             If (Not mapped_custom_providers Is Nothing AndAlso mapped_custom_providers.Count > 0) _
                 AndAlso mapped_custom_providers(0).CustomName = "DESIGNA" Then
                 designa_custom_provider = True
@@ -469,7 +469,7 @@ Partial Public Class RequestProcessor
                                             UserName, t.HotelIsCheckedOut, 1,
                                             New List(Of CreditCardTransaction),
                                             New List(Of MobilePaymentTransaction),
-                                            0, "", , , , , TipAmount)
+                                            0, "", , , , TipAmount)
                                 End If
                             Else
                                 bRequestAdded = m_requests_dal.SetRequestWithPayment(
@@ -480,7 +480,7 @@ Partial Public Class RequestProcessor
                                         UserName, t.HotelIsCheckedOut, 1,
                                         New List(Of CreditCardTransaction),
                                         New List(Of MobilePaymentTransaction),
-                                        0, "", , , , , TipAmount)
+                                        0, "", , , , TipAmount)
                             End If
                         Else
                             bRequestAdded = m_requests_dal.SetRequestWithPayment(
@@ -491,7 +491,7 @@ Partial Public Class RequestProcessor
                                     UserName, t.HotelIsCheckedOut, 1,
                                     New List(Of CreditCardTransaction),
                                     New List(Of MobilePaymentTransaction),
-                                    0, "", , , , , TipAmount)
+                                    0, "", , , , TipAmount)
                         End If
 
                         If bRequestAdded Then
@@ -528,7 +528,7 @@ Partial Public Class RequestProcessor
 
                             Dim isCashTransactionUpdated As Boolean = True
                             If AddZeroCashTransAfterPrepayBol Then
-                                isCashTransactionUpdated = cash_dal.AddUpdateOrDeleteCashTransaction(cash_trans, CInt(DBHelper.Actions.Insert), auth_info)
+                                isCashTransactionUpdated = cash_dal.AddUpdateOrDeleteCashTransaction(cash_trans, CInt(Enums.Actions.Insert), auth_info)
 
                                 'SMARKING
                                 SendTransactionToSmarkingLocal(t, m_oParkingFee.Discounts, PrepayBool, cash_trans, Nothing, Nothing, Nothing)
@@ -602,7 +602,7 @@ Partial Public Class RequestProcessor
                                             UserName, t.HotelIsCheckedOut, 1,
                                             New List(Of CreditCardTransaction),
                                             New List(Of MobilePaymentTransaction),
-                                            0, "", , , , , TipAmount)
+                                            0, "", , , , TipAmount)
                                 End If
                             Else
                                 bRequestAdded = m_requests_dal.SetRequestWithPayment(
@@ -613,7 +613,7 @@ Partial Public Class RequestProcessor
                                         UserName, t.HotelIsCheckedOut, 1,
                                         New List(Of CreditCardTransaction),
                                         New List(Of MobilePaymentTransaction),
-                                        0, "", , , , , TipAmount)
+                                        0, "", , , , TipAmount)
                             End If
                         Else
                             bRequestAdded = m_requests_dal.SetRequestWithPayment(
@@ -624,7 +624,7 @@ Partial Public Class RequestProcessor
                                     UserName, t.HotelIsCheckedOut, 1,
                                     New List(Of CreditCardTransaction),
                                     New List(Of MobilePaymentTransaction),
-                                    0, "", , , , , TipAmount)
+                                    0, "", , , , TipAmount)
 
                         End If
 
@@ -661,7 +661,7 @@ Partial Public Class RequestProcessor
                             End If
 
                             If AddZeroCashTransAfterPrepayBol Then
-                                UpdateTaxesBol = cash_dal.AddUpdateOrDeleteCashTransaction(cash_trans, CInt(DBHelper.Actions.Insert), auth_info)
+                                UpdateTaxesBol = cash_dal.AddUpdateOrDeleteCashTransaction(cash_trans, CInt(Enums.Actions.Insert), auth_info)
 
                                 'SMARKING
                                 SendTransactionToSmarkingLocal(t, m_oParkingFee.Discounts, PrepayBool, cash_trans, Nothing, Nothing, Nothing)
@@ -732,7 +732,7 @@ Partial Public Class RequestProcessor
                 cash_trans.UserID = auth_info.UserID
                 cash_trans.TipAmount = TipAmount
 
-                Dim isCashTransactionUpdated As Boolean = cash_dal.AddUpdateOrDeleteCashTransaction(cash_trans, CInt(DBHelper.Actions.Insert), auth_info)
+                Dim isCashTransactionUpdated As Boolean = cash_dal.AddUpdateOrDeleteCashTransaction(cash_trans, CInt(Enums.Actions.Insert), auth_info)
 
                 'SMARKING
                 SendTransactionToSmarkingLocal(t, m_oParkingFee.Discounts, PrepayBool, cash_trans, Nothing, Nothing, Nothing)

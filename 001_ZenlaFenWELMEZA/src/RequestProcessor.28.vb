@@ -5,6 +5,7 @@ Imports ZenlaFen.CVPS_DAL
 Imports CommonUtilities
 Imports CommonUtilities.CalendarUtilities
 Imports CommonUtilities.SerializationHelper
+Imports CommonUtilities.SerializationHelper.SerializationHelpers
 Imports ZenlaFen.EvvoTia
 Imports ZenlaFen.WELMEZA.SmartphoneServiceReference
 Imports System.Runtime.Serialization.Json
@@ -55,7 +56,7 @@ Partial Public Class RequestProcessor
         Dim cftDateTime As DateTime
         Dim cardTransaction As CVPS_Objects.CreditCardTransaction = New CVPS_Objects.CreditCardTransaction
         Dim customMappingsDAL As New CVPS_DAL.CustomHandler.CustomMappingsDAL
-        Dim customProviderMAPS As List(Of CVPS_Objects.CustomProvider)
+        Dim customProviderMAPS As List(Of CVPS_Objects.CustomProviderItem)
         Dim useMis As Boolean = False
         Dim configWS As CVPS_Objects.ConfigSystemItem
         Dim requestsDAL As New CVPS_DAL.ValetHandler.RequestsDAL

@@ -60,7 +60,7 @@ Partial Public Class RequestProcessor
         Dim serverDateTime As DateTime
         Dim tentativePlayerCardTransaction As New PlayerCardTransaction
         Dim customMappingsDAL As New CustomHandler.CustomMappingsDAL
-        Dim customProvider As List(Of CustomProvider)
+        Dim customProvider As List(Of CustomProviderItem)
         Dim isDesigna As Boolean = False
         Dim custConfigItemDesignaWS As ConfigSystemItem
 
@@ -139,13 +139,13 @@ Partial Public Class RequestProcessor
                 customLocation = configItem.ConfigValue.ToString
             End If
 
-            parkFeeRequest.Parameters.Add("CustomProvider", SerializationHelper.Serialize(Of Integer)(currentCustomProviderID))
+            parkFeeRequest.Parameters.Add("CustomProvider", SerializationHelper.SerializationHelpers.Serialize(Of Integer)(currentCustomProviderID))
             'Calendar Rates
-            parkFeeRequest.Parameters.Add("UseCalendarRates", SerializationHelper.Serialize(Of Boolean)(useCalendarRates))
-            parkFeeRequest.Parameters.Add("UseHybridRates", SerializationHelper.Serialize(Of Boolean)(useHybridRates))
+            parkFeeRequest.Parameters.Add("UseCalendarRates", SerializationHelper.SerializationHelpers.Serialize(Of Boolean)(useCalendarRates))
+            parkFeeRequest.Parameters.Add("UseHybridRates", SerializationHelper.SerializationHelpers.Serialize(Of Boolean)(useHybridRates))
 
-            parkFeeRequest.Parameters.Add("GetBilledAmount", SerializationHelper.Serialize(Of Boolean)(getBilledAmount))
-            parkFeeRequest.Parameters.Add("CustomLocation", SerializationHelper.Serialize(Of String)(customLocation))
+            parkFeeRequest.Parameters.Add("GetBilledAmount", SerializationHelper.SerializationHelpers.Serialize(Of Boolean)(getBilledAmount))
+            parkFeeRequest.Parameters.Add("CustomLocation", SerializationHelper.SerializationHelpers.Serialize(Of String)(customLocation))
 
             If custConfigItem IsNot Nothing Then
 
@@ -313,15 +313,15 @@ Partial Public Class RequestProcessor
                 ticket.Services = New List(Of TicketServiceInformation)
             End If
 
-            parkFeeRequest.Parameters.Add("Discounts", SerializationHelper.Serialize(Of List(Of TicketDiscountInformation))(ticket.Discounts))
-            parkFeeRequest.Parameters.Add("Services", SerializationHelper.Serialize(Of List(Of TicketServiceInformation))(ticket.Services))
+            parkFeeRequest.Parameters.Add("Discounts", SerializationHelper.SerializationHelpers.Serialize(Of List(Of TicketDiscountInformation))(ticket.Discounts))
+            parkFeeRequest.Parameters.Add("Services", SerializationHelper.SerializationHelpers.Serialize(Of List(Of TicketServiceInformation))(ticket.Services))
 
             'a discount can switch the ticket rate
             If IsNumeric(rateIdNew) Then
                 ticket.RateID = rateIdNew
             End If
 
-            parkFeeRequest.Parameters.Add("Ticket", SerializationHelper.Serialize(Of TicketInformation)(ticket))
+            parkFeeRequest.Parameters.Add("Ticket", SerializationHelper.SerializationHelpers.Serialize(Of TicketInformation)(ticket))
             processor = New RequestProcessor
             parkFeeResponse = processor.ReturnParkingFeeObjectWithRateSwitch(ticket, RequestDateTime, "Total", True)
 

@@ -22,7 +22,7 @@ Partial Public Class RequestProcessor
         Dim spotHeroUrl As ConfigSystemItem = oConfig.GetConfigByKey("arrival_LocalSpotHeroWSURL", "", -1, Nothing, "")
         Dim parkMobileUrl As ConfigSystemItem = oConfig.GetConfigByKey("arrival_LocalParkMobileWSURL", "", -1, Nothing, "")
 
-        Dim oReservation As Reservation = Nothing
+        Dim oReservation As CVPS_Objects.Reservation = Nothing
         Dim oParkingFee As ParkingFee = Nothing
         Dim oTicket As TicketInformation = Nothing
         Dim eventType As String = ""
@@ -32,7 +32,7 @@ Partial Public Class RequestProcessor
         Try
 
             If Request.Parameters.ContainsKey("Reservation") Then
-                oReservation = CType(Request.Parameters("Reservation"), Reservation)
+                oReservation = CType(Request.Parameters("Reservation"), CVPS_Objects.Reservation)
             End If
 
             If Request.Parameters.ContainsKey("ParkingFee") Then

@@ -61,7 +61,7 @@ Partial Public Class RequestProcessor
                 ReturnObject.Results = Nothing
             Else
                 If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                    ReturnObject.Results = SerializationHelper.Serialize(Of TicketInformation)(oTicket)
+                    ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of TicketInformation)(oTicket)
                 Else
                     ReturnObject.ResultsObject = oTicket
                 End If
@@ -138,7 +138,7 @@ Partial Public Class RequestProcessor
                 ReturnObject.Results = Nothing
             Else
                 If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                    ReturnObject.Results = SerializationHelper.Serialize(Of TicketInformation)(oTicketsDAL.RetrieveTicketByLicensePlate(License, LicenseStateAbbrev, "", Nothing))
+                    ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of TicketInformation)(oTicketsDAL.RetrieveTicketByLicensePlate(License, LicenseStateAbbrev, "", Nothing))
                 Else
                     ReturnObject.ResultsObject = oTicketsDAL.RetrieveTicketByLicensePlate(License, LicenseStateAbbrev, "", Nothing)
                 End If
@@ -199,7 +199,7 @@ Partial Public Class RequestProcessor
                 ReturnObject.ResultsObject = Nothing
             Else
                 If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                    ReturnObject.Results = SerializationHelper.Serialize(Of TicketInformation)(oTicket)
+                    ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of TicketInformation)(oTicket)
                 Else
                     ReturnObject.ResultsObject = oTicket
                 End If
@@ -270,7 +270,7 @@ Partial Public Class RequestProcessor
             End If
 
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of TicketImageInformation)(oTicketsDAL.RetrieveTicketImages(TicketNumber, ArrivalDateTime))
+                ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of TicketImageInformation)(oTicketsDAL.RetrieveTicketImages(TicketNumber, ArrivalDateTime))
             Else
                 ReturnObject.ResultsObject = oTicketsDAL.RetrieveTicketImages(TicketNumber, ArrivalDateTime)
             End If
@@ -324,7 +324,7 @@ Partial Public Class RequestProcessor
             End If
 
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of TicketImageInformation)(oTicketsDAL.RetrieveTicketImagesByTransID(ParkingTransID, Nothing, Nothing))
+                ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of TicketImageInformation)(oTicketsDAL.RetrieveTicketImagesByTransID(ParkingTransID, Nothing, Nothing))
             Else
                 ReturnObject.ResultsObject = oTicketsDAL.RetrieveTicketImagesByTransID(ParkingTransID, Nothing, Nothing)
             End If
@@ -357,7 +357,7 @@ Partial Public Class RequestProcessor
 
         Try
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of CVPS_Objects.RequestType))(oRequestDAL.RetrieveRequestTypes())
+                ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of List(Of CVPS_Objects.RequestType))(oRequestDAL.RetrieveRequestTypes())
             Else
                 ReturnObject.ResultsObject = oRequestDAL.RetrieveRequestTypes()
             End If
@@ -389,7 +389,7 @@ Partial Public Class RequestProcessor
 
         Try
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of CVPS_Objects.RequestType))(oRequestDAL.RetrieveUserSelectedRequestTypes())
+                ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of List(Of CVPS_Objects.RequestType))(oRequestDAL.RetrieveUserSelectedRequestTypes())
             Else
                 ReturnObject.ResultsObject = oRequestDAL.RetrieveUserSelectedRequestTypes()
             End If
@@ -554,7 +554,7 @@ Partial Public Class RequestProcessor
 
 
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                ReturnObject.Results = SerializationHelper.Serialize(Of List(Of TicketInformation))(oTicketsDAL.RetrieveAllTimeOrCurrentlyParkedVehicles(TicketNumber, HotelRoomNumber, License, VehicleModelDesc, VehicleMakeDesc, Color, ParkedAreaID, GuestTypeID, FirstName, LastName, AllTimeOrCurrentlyOrHistory, BeginDate, EndDate, PageNumber, PageSize, SortFields, SortOrder, RecordCount, String.Empty, conn.ConnectionString))
+                ReturnObject.Results = SerializationHelper.SerializationHelpers.Serialize(Of List(Of TicketInformation))(oTicketsDAL.RetrieveAllTimeOrCurrentlyParkedVehicles(TicketNumber, HotelRoomNumber, License, VehicleModelDesc, VehicleMakeDesc, Color, ParkedAreaID, GuestTypeID, FirstName, LastName, AllTimeOrCurrentlyOrHistory, BeginDate, EndDate, PageNumber, PageSize, SortFields, SortOrder, RecordCount, String.Empty, conn.ConnectionString))
             Else
                 ReturnObject.ResultsObject = oTicketsDAL.RetrieveAllTimeOrCurrentlyParkedVehicles(TicketNumber, HotelRoomNumber, License, VehicleModelDesc, VehicleMakeDesc, Color, ParkedAreaID, GuestTypeID, FirstName, LastName, AllTimeOrCurrentlyOrHistory, BeginDate, EndDate, PageNumber, PageSize, SortFields, SortOrder, RecordCount, String.Empty, conn.ConnectionString)
             End If

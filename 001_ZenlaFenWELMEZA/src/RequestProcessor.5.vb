@@ -1,4 +1,5 @@
 Imports CommonUtilities
+Imports CommonUtilities.InterfaceHandler
 Imports CommonUtilities.SerializationHelper
 Imports ZenlaFen.CVPS_DAL
 Imports ZenlaFen.CVPS_DAL.ParkingHandler

@@ -5,7 +5,7 @@ Imports CommonUtilities.SerializationHelper
 
 Partial Public Class RequestProcessor
 
-    Private _log As LogHandler
+    Private _log As New LogHandler("CVPS")
 
 #Region "Parking"
 

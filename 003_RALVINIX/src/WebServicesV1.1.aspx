@@ -1,1 +1,1 @@
-<%@ Page Language="VB" Inherits="RALVINIX.WebServicesV11" %>
+<%@ Page AutoEventWireup="false" Inherits="RALVINIX.WebServicesV11" %>

@@ -1,1 +1,1 @@
-<%@ WebService Language="VB" Class="RALVINIX.WebServicesV1" %>
+<%@ WebService Class="RALVINIX.WebServicesV1" %>

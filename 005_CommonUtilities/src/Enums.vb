@@ -106,6 +106,23 @@ Public Class Enums
         NeedPasswordChange = 6
     End Enum
 
+    Public Enum AddUpdateUserAction
+        Insert = Actions.Insert
+        UpdateInfo = Actions.Update
+    End Enum
+
+    ''' <summary>
+    ''' Caller ids sent to the central API services: 8 is this back office (the id its API
+    ''' sign-in and events use), 300 a call made on behalf of a web service.
+    ''' </summary>
+    Public Enum ServiceCallers
+        TiqueteCVPSVB = 8
+    End Enum
+
+    Public Enum ServiceCallerEnum
+        WebService = 300
+    End Enum
+
     Public Enum AccessLevel
         AccessDenied = 0
         AccessGranted = 1
@@ -172,12 +189,18 @@ Public Class Enums
         EarlyBird = 4
         Overnight = 5
         DelayedStart = 6
+        FlatFeeTimelimit = FlatFeePerVisit
+        FlatFee = FlatFeePerDay
+        SetStartOfDay = DelayedStart
     End Enum
 
     Public Enum RateScheduleTimeframeType
         FlatFee = 1
         VariableTimeOfDay = 2
         VariableTimeFromPark = 3
+        Variable = VariableTimeFromPark
+        Initial = 4
+        HourEnd = 5
     End Enum
 
     ''' <summary>

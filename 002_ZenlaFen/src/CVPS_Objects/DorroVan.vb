@@ -379,6 +379,7 @@ Namespace CVPS_Objects
     ''' </summary>
     <Serializable()> _
     Public Class RequestType
+        Public Const Payment As Integer = 9
         Private _RequestTypeID As Integer
         Private _RequestTypeDesc As String
         Private _RequestTypeAbbrv As String

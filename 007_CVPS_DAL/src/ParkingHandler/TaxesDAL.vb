@@ -21,6 +21,19 @@ Namespace ParkingHandler
             GetValueNonQueryFromCommand(ParkingSql.TaxRows("ParkingTransID", ParkingTransID, Taxes, Nothing), ConnectionString)
         End Sub
 
+        ''' <summary>
+        ''' The taxes paid with the payments of the ticket TicketNumber made up to PaidDateTime (its active cash, card
+        ''' and mobile payments and its player-card payments), one row per TaxID with the amounts added up.
+        ''' </summary>
+        Public Function RetrievePrepaidTaxes(TicketNumber As String, PaidDateTime As Date, Optional ConnectionString As String = "", Optional conn As SqlConnection = Nothing) As List(Of TicketTaxesInformation)
+            Dim paid As String = " IN (SELECT p.TransactionID FROM {0} p WHERE p.TicketNumber = @TicketNumber AND p.TransactionDateTime <= @PaidDateTime{1})"
+            Dim active As String = " AND p.StatusCode = 'A'"
+            Return GetListFromCommand(ParkingSql.Command("SELECT t.TaxID, MAX(t.TaxDesc) AS TaxDesc, SUM(t.Amount) AS Amount, MAX(t.ApplyOrder) AS ApplyOrder FROM TicketTaxesInformation t " &
+                "WHERE t.CashTransactionID" & String.Format(paid, "CashTransaction", active) & " OR t.CreditCardTransactionID" & String.Format(paid, "CreditCardTransaction", active) &
+                " OR t.MobilePaymentTransactionID" & String.Format(paid, "MobilePaymentTransaction", active) & " OR t.PlayerCardTransactionID" & String.Format(paid, "PlayerCardTransaction", "") &
+                " GROUP BY t.TaxID ORDER BY MAX(t.ApplyOrder), t.TaxID", conn, "@TicketNumber", If(TicketNumber, ""), "@PaidDateTime", PaidDateTime), ConnectionString)
+        End Function
+
     End Class
 
 End Namespace
