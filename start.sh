@@ -15,7 +15,7 @@ PG_BIN=/usr/lib/postgresql/15/bin
 export MONO_IOMAP=all
 
 stop() {
-  for name in nginx fastcgi sqlserver; do
+  for name in nginx fastcgi listeners sqlserver; do
     if [ -f "$RUN/$name.pid" ]; then kill "$(cat "$RUN/$name.pid")" 2>/dev/null || true; rm -f "$RUN/$name.pid"; fi
   done
   if [ -f "$RUN/pg/postmaster.pid" ]; then runuser -u postgres -- "$PG_BIN/pg_ctl" -D "$RUN/pg" -m fast stop >/dev/null || true; fi
@@ -46,14 +46,23 @@ runuser -u postgres -- "$PG_BIN/pg_ctl" -D "$RUN/pg" -l "$RUN/pg/server.log" -o 
 wait_port "$PG_PORT" PostgreSQL
 psql -q -h 127.0.0.1 -p "$PG_PORT" -U postgres -c "CREATE DATABASE cvps" >/dev/null
 PGOPTIONS=--client-min-messages=warning psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -p "$PG_PORT" -U postgres -d cvps -f 007_CVPS_DAL/src/Schema.sql >/dev/null
+# The settings that point the product at the stand-ins of the outside services.
+PGOPTIONS=--client-min-messages=warning psql -q -v ON_ERROR_STOP=1 -h 127.0.0.1 -p "$PG_PORT" -U postgres -d cvps -f 007_CVPS_DAL/src/Seed.sql >/dev/null
 
 # The SQL Server stand-in in front of it.
 dotnet stubs/SqlServer/bin/Debug/SqlServer.dll "$SQL_PORT" "Host=127.0.0.1;Port=$PG_PORT;Username=postgres;Database=cvps" 007_CVPS_DAL/src/Schema.sql >"$RUN/sqlserver.log" 2>&1 &
 echo $! >"$RUN/sqlserver.pid"
 wait_port "$SQL_PORT" "SQL Server stand-in"
 
+# The stand-ins of the outside services: SMTP on 2525, the hotel PMS on 5005, the card processors on 5010 (their
+# certificate is added to Mono's trust store), and the SOAP/REST ones in the web application under /stubs.
+OPENSSL_CONF="$ROOT/stubs/Services/Listeners/openssl.cnf" VALET_RUN_DIR="$RUN" dotnet stubs/Services/Listeners/bin/Listeners.dll 2525 5005 5010 >"$RUN/listeners.log" 2>&1 &
+echo $! >"$RUN/listeners.pid"
+wait_port 5010 "stand-ins of the outside services"
+cert-sync --quiet --user "$RUN/stubs/stand-in.crt"
+
 # The web application.
-fastcgi-mono-server4 --applications=/:"$ROOT/003_RALVINIX/src" --socket=tcp:127.0.0.1:"$FCGI_PORT" >"$RUN/fastcgi.log" 2>&1 &
+VALET_RUN_DIR="$RUN" fastcgi-mono-server4 --applications=/:"$ROOT/003_RALVINIX/src",/stubs:"$ROOT/stubs/Services" --socket=tcp:127.0.0.1:"$FCGI_PORT" >"$RUN/fastcgi.log" 2>&1 &
 echo $! >"$RUN/fastcgi.pid"
 wait_port "$FCGI_PORT" fastcgi-mono-server4
 cat >"$RUN/nginx.conf" <<CONF

@@ -28,6 +28,19 @@ Public Class CommonUtilitiesTests
         Assert.Throws(Of MissingMethodException)(Function() InvokeHelper.RunInstanceMethod(GetType(Target), "Nope", New Target(), New Object() {}))
     End Sub
 
+    <Fact>
+    Public Sub CacheSimple_KeepsReplacesAndDropsItems()
+        Dim cache As New CacheSimple()
+        Dim key As String = "test-" & Guid.NewGuid().ToString("N")
+        cache.CacheData(key, "first", 5)
+        cache.CacheData(key, "second", 5)
+        Assert.Equal("second", cache.GetCacheData(key))
+        Assert.Contains(key, CacheSimple.GetCacheKeyList())
+        cache.CacheRemove(key)
+        Assert.False(cache.CacheContains(key))
+        Assert.Null(cache.GetCacheData(key))
+    End Sub
+
     Private Class Target
         Private Function Join(a As String, Optional b As Integer = 3) As String
             Return a & "-" & b
