@@ -6,8 +6,8 @@ Public Class CommonUtilitiesTests
     <Fact>
     Public Sub ConfigHandler_ConvertsSettingsAndFallsBackToTheDefault()
         Assert.Equal(2525, ConfigHandler.GetConfigValue(Of Integer)("MailPort"))
-        Assert.Equal(25, ConfigHandler.GetConfigValue(Of Integer)("MailPort_Alerts", 25))
-        Assert.Equal("smtp", ConfigHandler.GetConfigValue(Of String)("MailServer", "smtp"))
+        Assert.Equal(25, ConfigHandler.GetConfigValue(Of Integer)("MailServer", 25))
+        Assert.Equal("smtp", ConfigHandler.GetConfigValue(Of String)("NoSuchSetting", "smtp"))
         Assert.Equal("1", ConfigHandler.GetConfigValue(Of String)("PropertyID"))
     End Sub
 

@@ -5,18 +5,14 @@ Imports CommonUtilities.SerializationHelper
 Imports RALVINIX
 Imports ZenlaFen.CVPS_Objects
 
+' The tests share the program's settings rows (api_propertyid, reservation_system, …), so they run one at a time.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' J1: requests dispatched by method name through ProcessRequest, as the WCF host calls it, to RequestProcessor.
 ''' </summary>
 Public Class ProcessRequestTests
 
-    Private Shared Function Request(method As String, ParamArray parameters() As Object) As CVPSRequest
-        Dim r As New CVPSRequest(method)
-        For i As Integer = 0 To parameters.Length - 1 Step 2
-            r.Parameters.Add(CStr(parameters(i)), parameters(i + 1))
-        Next
-        Return r
-    End Function
 
     <Fact>
     Public Sub RunsTheHandlerNamedByTheRequest()

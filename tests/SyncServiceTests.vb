@@ -13,13 +13,6 @@ Public Class SyncServiceTests
     Private ReadOnly Lot As String = "lot-" & Guid.NewGuid().ToString("N").Substring(0, 8)
     Private ReadOnly Service As New SyncService()
 
-    Private Shared Function Scalar(sql As String, ParamArray values() As Object) As String
-        Dim cmd As New SqlCommand(sql)
-        For i As Integer = 0 To values.Length - 1
-            cmd.Parameters.AddWithValue("@p" & i, values(i))
-        Next
-        Return ConnectionHelper.ExecuteValueReturningCommand(cmd)
-    End Function
 
     Private Shared Function ToXml(table As DataTable) As DataSetXML
         Dim ds As New DataSet()

@@ -421,6 +421,9 @@ Partial Public Class RequestProcessor
                 RequestLocationIDs = CInt(Request.Parameters("RequestLocationID"))
             End If
 
+            EndDateTime = New CVPS_DAL.SystemHandler.ApplicationsDAL().GetServerDateTime(Nothing, "")
+            StartDateTime = EndDateTime.AddMinutes(-MinutesForGenerateGraph)
+            deliveries = requestsDAL.RetrieveDeliveries(StartDateTime, EndDateTime, ParkedAreaIDs, RequestLocationIDs)
             CurrentDateTime = StartDateTime
             averageDeliveryTimes.Add(New CVPS_Objects.AverageDeliveryTime(CurrentDateTime, 5))
             While CurrentDateTime < EndDateTime

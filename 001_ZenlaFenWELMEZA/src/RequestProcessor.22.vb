@@ -223,7 +223,7 @@ Partial Public Class RequestProcessor
             oRequest.Parameters.Add("ParkingTransID", oTicketIn.ParkingTransID)
             oResponse2 = RetrieveTicketServices(oRequest)
             If oResponse2 IsNot Nothing AndAlso oResponse2.ResultError = 0 Then
-                lTS = oResponse2.ResultsObject
+                lTS = If(oResponse2.ResultsObject, SerializationHelper.SerializationHelpers.Deserialize(Of List(Of TicketServiceInformation))(oResponse2.Results))
                 For i As Integer = 0 To lTS.Count - 1
                     ' Every service's FixAmount takes its ActualAmount. This list is what
                     ' UpdateTicketServices receives if any payment link is cleared. If the lookup

@@ -320,6 +320,7 @@ Partial Public Class RequestProcessor
                             End If
                             'MOM Log 9 - Ticket scrubbed
                             ManagersLogEventDAL.AddManagersEventLog(9, EmployeeID, oTicketInformation.TicketNumber, "Scrub Ticket.", conn)
+                            procStatusScrub = False
                         End If
                         _log.Info("Calling TicketsDAL.RetrieveTicketByTicketNumber")
                         _log.Info(String.Format("Ticket : {0}", TicketNumberInCurrentlyParked))

@@ -145,7 +145,7 @@ Partial Public Class RequestProcessor
                     oResponse.Message = "Error checking validation."
                     oResponse.ResultError = -1
                     Return oResponse
-                ElseIf CBool(oResponseQuery.ResultsObject) = False Then
+                ElseIf CBool(If(oResponseQuery.ResultsObject, SerializationHelpers.Deserialize(Of Boolean)(oResponseQuery.Results))) = False Then
                     oResponse.Message = "Validation is not valid"
                     oResponse.ResultError = 0
                     Return oResponse

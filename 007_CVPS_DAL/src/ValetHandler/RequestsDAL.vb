@@ -221,6 +221,24 @@ Namespace ValetHandler
             Return GetDataSetFromCommand(IncomingRequestsCommand(ParkedAreaIDs, RequestLocationIDs, RemoveRequestsAfter), "").Tables(0)
         End Function
 
+        ''' <summary>
+        ''' The cars delivered after StartDateTime up to EndDateTime that were parked in ParkedAreaIDs and requested at
+        ''' RequestLocationIDs (as RetreiveIncomingRequestStagingParging reads them), in order of delivery, each with its
+        ''' DeliveryTime: the minutes from its request to its delivery.
+        ''' </summary>
+        Public Function RetrieveDeliveries(StartDateTime As Date, EndDateTime As Date, ParkedAreaIDs As String, RequestLocationIDs As String) As List(Of Deliveries)
+            Dim cmd As New SqlCommand("SELECT t.RequestDateTime, t.DeliveryDateTime FROM TicketInformation t WHERE t.VoidDateTime IS NULL AND t.RequestDateTime IS NOT NULL " &
+                "AND t.DeliveryDateTime > @StartDateTime AND t.DeliveryDateTime <= @EndDateTime" &
+                " AND (@ParkedAreaIDs = '-1' OR concat(',', @ParkedAreaIDs, ',') LIKE concat('%,', t.AreaID, ',%'))" &
+                " AND (@RequestLocationIDs = '-1' OR concat(',', @RequestLocationIDs, ',') LIKE concat('%,', t.RequestLocationID, ',%')) ORDER BY t.DeliveryDateTime")
+            cmd.Parameters.AddWithValue("@StartDateTime", StartDateTime)
+            cmd.Parameters.AddWithValue("@EndDateTime", EndDateTime)
+            cmd.Parameters.AddWithValue("@ParkedAreaIDs", If(ParkedAreaIDs, "-1").Replace(" ", ""))
+            cmd.Parameters.AddWithValue("@RequestLocationIDs", If(RequestLocationIDs, "-1").Replace(" ", ""))
+            Return GetDataSetFromCommand(cmd, "").Tables(0).Rows.Cast(Of DataRow)().Select(Function(r, i) New Deliveries With {.DeliveryOrder = i + 1, .RequestDateTime = CDate(r("RequestDateTime")),
+                .DeliveryDateTime = CDate(r("DeliveryDateTime")), .DeliveryTime = CDec((CDate(r("DeliveryDateTime")) - CDate(r("RequestDateTime"))).TotalMinutes)}).ToList()
+        End Function
+
         Private Function IncomingRequestsCommand(ParkedAreaIDs As String, RequestLocationIDs As String, RemoveRequestsAfter As Integer) As SqlCommand
             Dim cmd As New SqlCommand("SELECT t.ParkingTransID, t.TicketNumber, t.ParkedSpace, t.RequestDateTime, r.RequestTypeDesc, r.ImagePath AS RequestTypeImagePath, r.SoundFilename, " &
                 "t.HotelRoomNumber, t.HotelRegistrationNumber, t.GuestTypeDesc, t.IsPaid, t.License, t.License AS LicensePlate, t.MakeDesc, t.ModelDesc, t.ColorDesc, t.Timestamp, " &

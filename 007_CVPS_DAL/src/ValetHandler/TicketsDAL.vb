@@ -60,14 +60,19 @@ Namespace ValetHandler
             Dim cmd As New SqlCommand("SELECT i.* FROM TicketImageInformation i WHERE i.TicketNumber = @TicketNumber AND i.ArrivalDateTime = @ArrivalDateTime") With {.Connection = conn}
             cmd.Parameters.AddWithValue("@TicketNumber", TicketNumber)
             cmd.Parameters.AddWithValue("@ArrivalDateTime", ArrivalDateTime)
-            Return GetItemFromCommand(Of TicketImageInformation)(cmd, ConnectionString)
+            Return ReadImages(cmd, ConnectionString)
         End Function
 
         ''' <summary>The photos of the transaction, or Nothing.</summary>
         Public Function RetrieveTicketImagesByTransID(ParkingTransID As Long, Optional conn As SqlConnection = Nothing, Optional ConnectionString As String = "") As TicketImageInformation
             Dim cmd As New SqlCommand("SELECT i.* FROM TicketImageInformation i WHERE i.ParkingTransID = @ParkingTransID") With {.Connection = conn}
             cmd.Parameters.AddWithValue("@ParkingTransID", ParkingTransID)
-            Return GetItemFromCommand(Of TicketImageInformation)(cmd, ConnectionString)
+            Return ReadImages(cmd, ConnectionString)
+        End Function
+
+        ' The first row as photos, or Nothing: ConvertToList fills the images (Byte()), which the other mapping helpers leave out.
+        Private Function ReadImages(cmd As SqlCommand, ConnectionString As String) As TicketImageInformation
+            Return New ConnectionHelperV2().ConvertToList(Of TicketImageInformation)(GetDataSetFromCommand(cmd, ConnectionString).Tables(0)).FirstOrDefault()
         End Function
 
 #Region "Ticket state"
@@ -163,9 +168,11 @@ Namespace ValetHandler
 
         ''' <summary>
         ''' Saves the new ticket as a new transaction (IsNewTicket then False, Timestamp 1, ArrivalDateTime the server
-        ''' time when not given) and returns its ParkingTransID. CheckEmployeeTime and IsDashPass are not read.
+        ''' time when not given, OriginalTicketNumber its number when not given: the number its payments and room
+        ''' charges are found by) and returns its ParkingTransID. CheckEmployeeTime and IsDashPass are not read.
         ''' </summary>
         Public Function SaveNewTicket(Ticket As TicketInformation, Optional CheckEmployeeTime As Boolean = False, Optional IsDashPass As Boolean = False, Optional ConnectionString As String = "") As Long
+            If String.IsNullOrEmpty(Ticket.OriginalTicketNumber) Then Ticket.OriginalTicketNumber = Ticket.TicketNumber
             Dim extra As New Dictionary(Of String, Object) From {{"IsNewTicket", False}, {"Timestamp", 1L}}
             If Not DBHelper.IsValidSqlDateTime(Ticket.ArrivalDateTime) Then extra("ArrivalDateTime") = New SystemHandler.ApplicationsDAL().GetServerDateTime(Nothing, ConnectionString)
             Dim ParkingTransID As Long = CLng(GetValueFromCommand(SaveCommand(Ticket, "TicketInformation", "ParkingTransID", Enums.Actions.Insert, extra, Nothing), ConnectionString))
