@@ -15,7 +15,7 @@ Public Class ParkingFeeTests
     Private Shared ReadOnly CheckIn As New Date(2024, 3, 4, 8, 0, 0)
 
     Shared Sub New()
-        AsmxClients.KeepTestConfiguration()
+        AccountsTests.KeepClientConfiguration()
     End Sub
 
     ' A schedule of the type with its timeframes, used on every day of a new rate with the taxes; the rate's id.

@@ -18,7 +18,7 @@ Public Class ValetFlowTests
     Private ReadOnly Service As New ProcessRequest()
 
     Shared Sub New()
-        AsmxClients.KeepTestConfiguration()
+        AccountsTests.KeepClientConfiguration()
     End Sub
 
 
@@ -369,24 +369,3 @@ Public Class ValetFlowTests
     End Sub
 
 End Class
-
-''' <summary>
-''' Under Mono the first ASMX client made in a process puts System.Web's configuration in place of the tests' App.config
-''' (the connection strings then read empty). KeepTestConfiguration has that happen at once and keeps the tests' own;
-''' a test class that reaches an ASMX client (the outside services' SOAP proxies) calls it from its shared constructor.
-''' </summary>
-Friend Module AsmxClients
-    Private ReadOnly Lock As New Object
-    Private Kept As Boolean
-
-    Sub KeepTestConfiguration()
-        SyncLock Lock
-            If Kept Then Return
-            Dim system As Reflection.FieldInfo = GetType(Configuration.ConfigurationManager).GetField("configSystem", Reflection.BindingFlags.Static Or Reflection.BindingFlags.NonPublic)
-            Dim own As Object = system.GetValue(Nothing)
-            Dim section As Object = Web.Services.Configuration.WebServicesSection.Current
-            system.SetValue(Nothing, own)
-            Kept = True
-        End SyncLock
-    End Sub
-End Module
