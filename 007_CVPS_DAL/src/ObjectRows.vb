@@ -37,7 +37,10 @@ Friend Module ObjectRows
         p.SetValue(Item, Convert.ChangeType(NewID, p.PropertyType))
     End Sub
 
-    Private Function Values(Item As Object, IdColumn As String, Extra As Dictionary(Of String, Object), Skip As String()) As Dictionary(Of String, Object)
+    ''' <summary>
+    ''' The column values of Item, by property name: all but IdColumn, with Extra added and the Skip ones as NULL.
+    ''' </summary>
+    Function Values(Item As Object, IdColumn As String, Extra As Dictionary(Of String, Object), Skip As String()) As Dictionary(Of String, Object)
         Dim result As New Dictionary(Of String, Object)(StringComparer.OrdinalIgnoreCase)
         Dim seen As New HashSet(Of String)(StringComparer.OrdinalIgnoreCase)
         For Each p As PropertyInfo In Item.GetType().GetProperties(BindingFlags.Public Or BindingFlags.Instance)

@@ -24,22 +24,15 @@ Namespace RatesHandler
         End Class
 
         ''' <summary>
-        ''' Adds @Name for each column property of item and returns the names. Nothing, dates before 1753 (which
-        ''' SqlClient cannot send) and Decimal.MinValue (the "unset" mark) go as NULL, enums as their number.
+        ''' Adds @Name for each column value of item (ObjectRows.Values) and returns the names; Decimal.MinValue (the
+        ''' "unset" mark) goes as NULL.
         ''' </summary>
         Function AddParameters(cmd As SqlCommand, item As Object) As List(Of String)
-            Dim names As New List(Of String)
-            For Each p As PropertyInfo In item.GetType().GetProperties()
-                Dim t As Type = If(Nullable.GetUnderlyingType(p.PropertyType), p.PropertyType)
-                If Not p.CanWrite OrElse p.GetIndexParameters().Length > 0 OrElse names.Contains(p.Name) OrElse
-                    Not (t.IsPrimitive OrElse t.IsEnum OrElse t Is GetType(String) OrElse t Is GetType(Decimal) OrElse t Is GetType(Date)) Then Continue For
-                Dim v As Object = p.GetValue(item, Nothing)
-                If t.IsEnum AndAlso v IsNot Nothing Then v = CInt(v)
-                If (TypeOf v Is Date AndAlso CDate(v).Year < 1753) OrElse (TypeOf v Is Decimal AndAlso CDec(v) = Decimal.MinValue) Then v = Nothing
-                cmd.Parameters.AddWithValue("@" & p.Name, If(v, DBNull.Value))
-                names.Add(p.Name)
+            Dim values As Dictionary(Of String, Object) = ObjectRows.Values(item, "", New Dictionary(Of String, Object), Nothing)
+            For Each kv As KeyValuePair(Of String, Object) In values
+                cmd.Parameters.AddWithValue("@" & kv.Key, If(TypeOf kv.Value Is Decimal AndAlso CDec(kv.Value) = Decimal.MinValue, DBNull.Value, kv.Value))
             Next
-            Return names
+            Return values.Keys.ToList()
         End Function
 
         ''' <summary>
