@@ -108,6 +108,20 @@ Public Class AccountsTests
     End Sub
 
     <Fact>
+    Public Sub J48_TheRunningProgramTakesAndAnswersTheHandlersObjectsOverWcf()
+        Dim aui As New AuthenticatedUserInformation With {.FirstName = "Ann", .LastName = Tag}
+        Dim added As CVPSResponse = MasterDataTests.Remote("AddUpdateOrDeleteLocation", "Action", CInt(Actions.Insert), "Location", New Location With {.LocationDesc = "Gate " & Tag}, "AUI", aui)
+        Assert.True(added.ResultError = 0, added.Message)
+        Assert.Contains(MasterDataTests.Result(Of List(Of Location))(MasterDataTests.Remote("RetrieveLocations")), Function(l) l.LocationDesc = "Gate " & Tag)
+
+        Dim app As Integer = NewApplication()
+        Dim profile As Integer = NewProfile()
+        Grant(profile, NewPermission(app, "Open gate " & Tag), AccessLevel.ViewOnlyAccessGranted)
+        Dim access As CVPSResponse = MasterDataTests.Remote("CheckUserApplicationAccess", "UserID", NewUser("pw", profile), "ApplicationID", app)
+        Assert.Equal(AccessLevel.ViewOnlyAccessGranted, access.Parameters("AccessLevel"))
+    End Sub
+
+    <Fact>
     Public Sub J48_RefusesAWrongPasswordADisabledAccountAndAnUnknownUser()
         Dim userID As Integer = NewUser("right")
         Dim login = CType(Run("AuthenticateUser", "Username", "u" & Tag, "Password", "wrong").ResultsObject, AuthenticatedUserInformation)

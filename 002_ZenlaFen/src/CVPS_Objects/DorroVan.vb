@@ -11,6 +11,7 @@ Namespace CVPS_Objects
     ''' same way, Method and UserName come back Nothing, not empty, when they are absent.
     ''' </summary>
     <DataContract()> _
+    <KnownType("KnownTypes")> _
     Public Class CVPSRequest
         Private _Method As String = String.Empty
         ''' <summary>
@@ -94,6 +95,23 @@ Namespace CVPS_Objects
             End Try
         End Function
 
+        ''' <summary>
+        ''' The types of the values that the handlers read from a request's Parameters or write into a
+        ''' response's Parameters, beyond those the serializer already knows.
+        ''' </summary>
+        Public Shared Function KnownTypes() As IEnumerable(Of Type)
+            Return {GetType(AuthenticatedUserInformation), GetType(FrontingArea), GetType(Location), GetType(Party),
+                GetType(TicketInformation), GetType(Reservation), GetType(FrequentParkerReservation), GetType(CashMachineActivity),
+                GetType(AccessGroup), GetType(Posting), GetType(DiscountSold), GetType(DiscountSoldPrinted), GetType(HotelGroup),
+                GetType(DiscountGroup), GetType(DiscountReason), GetType(Discount), GetType(DiscountCompany), GetType(Rate),
+                GetType(RateSchedule), GetType(RateScheduleTimeframe), GetType(ServiceGroup), GetType(Service),
+                GetType(CreditCardTransaction), GetType(CashTransaction), GetType(PlayerCardTransaction), GetType(CompTransaction),
+                GetType(Permission), GetType(User), GetType(UserProfile), GetType(ParkingFee), GetType(Vehicle),
+                GetType(List(Of TicketTaxesInformation)), GetType(List(Of TicketDiscountInformation)),
+                GetType(CommonUtilities.Enums.AccessLevel), GetType(Dictionary(Of Integer, CommonUtilities.Enums.AccessLevel)),
+                GetType(Dictionary(Of Long, CommonUtilities.Enums.AccessLevel))}
+        End Function
+
     End Class
 
     ''' <summary>
@@ -103,6 +121,7 @@ Namespace CVPS_Objects
     ''' written before a field is renamed will not map onto the new name.
     ''' </summary>
     <Serializable()> _
+    <KnownType("KnownTypes")> _
     Public Class CVPSResponse
         ''' <summary>
         ''' A new response reports 0 here until a code is set.
@@ -205,6 +224,10 @@ Namespace CVPS_Objects
                 _ResultsListObjects = value
             End Set
         End Property
+
+        Private Shared Function KnownTypes() As IEnumerable(Of Type)
+            Return CVPSRequest.KnownTypes()
+        End Function
     End Class
 
     ''' <summary>
