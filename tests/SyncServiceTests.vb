@@ -50,6 +50,31 @@ Public Class SyncServiceTests
     End Sub
 
     <Fact>
+    Public Sub J11_UploadsSeveralLotTablesInOneBatch()
+        Dim ds As New DataSet()
+        Dim drivers As DataTable = ds.Tables.Add("Drivers")
+        drivers.Columns.Add("TableName") : drivers.Columns.Add("LocationNumber") : drivers.Columns.Add("LastName")
+        drivers.Rows.Add("val.Drivers", Lot, "Ames") : drivers.Rows.Add("val.Drivers", Lot, "Bell")
+        Dim rates As DataTable = ds.Tables.Add("Rates")
+        rates.Columns.Add("TableName") : rates.Columns.Add("LocationNumber") : rates.Columns.Add("RateID", GetType(Integer))
+        rates.Rows.Add("prk.Rates", Lot, 1) : rates.Rows.Add("prk.Rates", Lot, 2)
+        Assert.Equal("", Service.SyncData(Lot, ds.GetXmlSchema(), ds.GetXml()))
+        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM val.Drivers WHERE LocationNumber = @p0", Lot))
+        Assert.Equal("2", Scalar("SELECT COUNT(*) FROM prk.Rates WHERE LocationNumber = @p0", Lot))
+    End Sub
+
+    <Fact>
+    Public Sub J11_MinesTheLotsDriversWithTheirSyncColumns()
+        Dim drivers As New DataTable("Mining")
+        drivers.Columns.Add("TableName") : drivers.Columns.Add("LocationNumber") : drivers.Columns.Add("DriverID", GetType(Long))
+        drivers.Columns.Add("LastName") : drivers.Columns.Add("Sync", GetType(Boolean)) : drivers.Columns.Add("TimeStamp", GetType(Long))
+        drivers.Rows.Add("val.Drivers", Lot, 3, "Cole", True, 42)
+        Dim upload As DataSetXML = ToXml(drivers)
+        Service.SyncDataMining(Lot, upload.XMLSchema, upload.XML)
+        Assert.Equal("Cole", Scalar("SELECT LastName FROM val.Drivers WHERE LocationNumber = @p0", Lot))
+    End Sub
+
+    <Fact>
     Public Sub J12_HandsOnlineValidationsToTheLotUntilCompleted()
         Dim id As String = Scalar("INSERT INTO SubmittedValidation (ClientID, TicketNumber, DiscountID) VALUES (@p0, @p1, @p2); SELECT SCOPE_IDENTITY()", Lot, "T-12", 3)
 

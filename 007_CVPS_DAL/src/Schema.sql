@@ -1956,3 +1956,7 @@ CREATE TABLE IF NOT EXISTS val.Parking (LIKE melbelix.TicketInformation INCLUDIN
 CREATE TABLE IF NOT EXISTS htl.Postings (LIKE melbelix.Posting INCLUDING IDENTITY);
 CREATE TABLE IF NOT EXISTS val.Drivers (LIKE melbelix.Driver INCLUDING IDENTITY);
 CREATE TABLE IF NOT EXISTS prk.Rates (LIKE melbelix.Rate INCLUDING IDENTITY);
+-- SyncDataMining inserts the lots' Sync and TimeStamp columns too.
+ALTER TABLE val.Drivers ADD COLUMN IF NOT EXISTS Sync boolean, ADD COLUMN IF NOT EXISTS TimeStamp bigint;
+ALTER TABLE htl.Postings ADD COLUMN IF NOT EXISTS TimeStamp bigint;
+ALTER TABLE prk.Rates ADD COLUMN IF NOT EXISTS TimeStamp bigint;

@@ -14,6 +14,8 @@
 '   [name] -> "name" in lower case (as PostgreSQL folds unquoted names); N'..' -> '..'; @@IDENTITY -> lastval();
 '   session SETs are dropped: SET <option> [table] ON|OFF, SET TRANSACTION ISOLATION LEVEL .., SET LOCK_TIMEOUT n
 '   and the like (SET NOCOUNT is kept in mind for the row counts of DONE).
+'   A batch whose statements follow each other on new lines without a semicolon, as SQL Server runs them, gets
+'   one before an INSERT, UPDATE or DELETE that begins a line outside parentheses.
 '   @name parameters go to Npgsql as named parameters with the type they came in (nvarchar -> text,
 '   int -> integer, datetime -> timestamp, date -> date, ...); NULL values are written in as NULL instead,
 '   so that PostgreSQL types them from their place, as SQL Server converts them.
@@ -70,9 +72,17 @@ Module Program
     ' The few generic rewrites listed at the top. String literals and comments pass unchanged; identifiers
     ' met on the way are noted in names; parameters named in nulls are written as NULL.
     Function Translate(sql As String, names As Dictionary(Of String, String), nulls As HashSet(Of String)) As String
-        Dim sb As New StringBuilder(), i = 0, n = sql.Length
+        Dim sb As New StringBuilder(), i = 0, n = sql.Length, depth = 0, lineStart = False, ended = True
         While i < n
             Dim c = sql(i), j = i + 1
+            If c = ChrW(10) Then
+                lineStart = True
+            ElseIf Not Char.IsWhiteSpace(c) AndAlso Not (j < n AndAlso (c = "-"c AndAlso sql(j) = "-"c OrElse c = "/"c AndAlso sql(j) = "*"c)) Then
+                If lineStart AndAlso depth = 0 AndAlso Not ended AndAlso Regex.IsMatch(sql.Substring(i, Math.Min(7, n - i)), "^(INSERT|UPDATE|DELETE)\b", RegexOptions.IgnoreCase) Then sb.Append(";"c)
+                lineStart = False
+                ended = c = ";"c
+                depth += If(c = "("c, 1, If(c = ")"c, -1, 0))
+            End If
             If c = "'"c Then
                 Do While j < n AndAlso (sql(j) <> "'"c OrElse (j + 1 < n AndAlso sql(j + 1) = "'"c))
                     j += If(sql(j) = "'"c, 2, 1)
