@@ -199,6 +199,7 @@ Public Class TicketsTests
         Dim mail As String = Mails(Prefix).Single()
         Assert.Contains("Thank you for your purchase!", mail)
         Assert.Contains(Tag & "@example.com", mail)
+        Assert.Contains("Content-Type: text/html", mail)
         Assert.Matches("Change Due:</td>\s*<td[^>]*>(&nbsp;)*8\.00</td>", mail)
     End Sub
 

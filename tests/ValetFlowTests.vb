@@ -355,17 +355,21 @@ Public Class ValetFlowTests
     Public Sub J34_PublishesTheEventsOfTheCar()
         Dim parked As TicketInformation = Park()
         Dim published = Function() IO.File.ReadAllLines(IO.Path.Combine(If(Environment.GetEnvironmentVariable("VALET_RUN_DIR"), "/tmp/valet-run"), "stubs", "EventHandlingService.log")).
-            Where(Function(l) l.Contains("TicketNumber=" & parked.TicketNumber & ";") AndAlso l.Contains(vbTab & "True" & vbTab)).Select(Function(l) l.Split(vbTab)(2)).ToList()
+            Where(Function(l) l.Contains("TicketNumber=" & parked.TicketNumber & ";") AndAlso l.Contains(vbTab & "True" & vbTab)).Select(Function(l) l.Split(vbTab)).ToList()
+        Dim valet As Integer = CInt(Scalar("INSERT INTO Employee (FirstName, LastName) VALUES ('Rae', 'Cole'); SELECT SCOPE_IDENTITY()"))
         Dim previous As Object = Scalar("SELECT ConfigValue FROM syst.ConfigSystem WHERE ConfigKey = 'api_sendevents' AND DeviceID = -1")
         SetConfig("api_sendevents", "True")
         Try
-            Assert.Equal(0, OverSoap("SetRetrieval", "EmployeeID", 8, "ParkingTransId", parked.ParkingTransID, "RetrieveLocationId", 6, "Timestamp", 1))
-            Assert.Equal(0, OverSoap("SetDelivery", "EmployeeId", 9, "ParkingTransId", parked.ParkingTransID, "DeliveryLocationId", 4))
+            Assert.Equal(0, OverSoap("SetRetrieval", "EmployeeID", valet, "ParkingTransId", parked.ParkingTransID, "RetrieveLocationId", 6, "Timestamp", 1))
+            Assert.Equal(0, OverSoap("SetDelivery", "EmployeeId", valet, "ParkingTransId", parked.ParkingTransID, "DeliveryLocationId", 4))
             Assert.Equal(0, OverSoap("SetGarageExit", "EmployeeId", 10, "ParkingTransId", parked.ParkingTransID, "GarageExitLocationId", 11))
         Finally
             SetConfig("api_sendevents", If(CStr(previous), "False"))
         End Try
-        Assert.Equal({"Ticket Retrieved", "Ticket Delivered", "Ticket Garage Exit"}, published())
+        Dim events As List(Of String()) = published()
+        Assert.Equal({"Ticket Retrieved", "Ticket Delivered", "Ticket Garage Exit"}, events.Select(Function(e) e(2)))
+        Assert.Contains(";EmployeeName=Rae Cole;", events(0)(6))
+        Assert.EndsWith(";EmployeeName=Rae Cole", events(1)(6))
     End Sub
 
 End Class

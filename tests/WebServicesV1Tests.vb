@@ -154,6 +154,20 @@ Public Class WebServicesV1Tests
     End Sub
 
     <Fact>
+    Public Sub J3_AReusedTicketNumberOwesTheFeeOfItsNewVisit()
+        Dim earlier As TicketInformation = ParkTicket()
+        Assert.Equal("0", Field(Service.ProcessCashPaymentAndRequest(earlier.TicketNumber, EmployeeNumber, Date.Now, LocationID, UserName, 11D, "", "", "", False, False, 0D, 20D, 9D), "error"))
+        Scalar("UPDATE TicketInformation SET DeliveryDateTime = getdate() WHERE ParkingTransID = @p0", earlier.ParkingTransID)
+        Dim tickets As New TicketsDAL()
+        Dim ticket As TicketInformation = tickets.InitializeNewTicketByGuestType(GuestTypeID, 1, "NV")
+        ticket.TicketNumber = earlier.TicketNumber
+        ticket.CheckInDateTime = Date.Now
+        ticket.ArrivalLocationID = LocationID
+        tickets.SaveNewTicket(ticket)
+        Assert.Equal(11D, Amount(CStr(Service.CalculateFee(ticket.TicketNumber, Date.Now.AddHours(1))), "TotalFee"))
+    End Sub
+
+    <Fact>
     Public Sub J4_GetTicketInfo_FindsTheTicketByNumber()
         Dim ticket As TicketInformation = ParkTicket()
         Dim found As TicketInformation = Service.GetTicketInfo(ticket.TicketNumber)

@@ -542,12 +542,13 @@ Partial Public Class RequestProcessor
     End Function
 
     ''' <summary>
-    ''' E-mails a receipt (the HTML of CreateReceipt) to EmailAddress from the MailFrom address (SendMail); a failure
-    ''' is logged.
+    ''' E-mails a receipt (the HTML of CreateReceipt) to EmailAddress from the MailFrom address (SendMail, which sends a
+    ''' body as HTML when it holds "<table>": the receipt goes in one); a failure is logged.
     ''' </summary>
     Private Sub SendReceipt(ByVal EmailAddress As String, ByVal Subject As String, ByVal Receipt As String)
         If String.IsNullOrEmpty(EmailAddress) OrElse String.IsNullOrEmpty(Receipt) Then Return
-        If Not SendMail(ConfigHandler.GetConfigValue(Of String)("MailFrom", "noreply@mailer.example"), New List(Of String) From {EmailAddress}, String.Empty, Subject, Receipt, Nothing) Then
+        Dim Body As String = "<table><tr><td>" & Receipt & "</td></tr></table>"
+        If Not SendMail(ConfigHandler.GetConfigValue(Of String)("MailFrom", "noreply@mailer.example"), New List(Of String) From {EmailAddress}, String.Empty, Subject, Body, Nothing) Then
             _log.Info(String.Format("The receipt to {0} was not sent.", EmailAddress))
         End If
     End Sub

@@ -28,12 +28,21 @@ Namespace ParkingHandler
         End Function
 
         ''' <summary>
-        ''' The sum of the amounts of the payments in Table of the ticket made up to PaidDateTime: the active ones
-        ''' (StatusCode A), or, where the table has no status (Active False), all.
+        ''' The sum of the amounts of the payments in Table of the ticket made on its current visit up to PaidDateTime: the
+        ''' active ones (StatusCode A), or, where the table has no status (Active False), all.
         ''' </summary>
         Function Prepaid(Table As String, TicketNumber As String, PaidDateTime As Date, conn As SqlConnection, Optional Active As Boolean = True) As SqlCommand
             Return Command("SELECT COALESCE(SUM(Amount), 0) FROM " & Table & " WHERE TicketNumber = @TicketNumber AND TransactionDateTime <= @PaidDateTime" &
-                           If(Active, " AND StatusCode = 'A'", ""), conn, "@TicketNumber", TicketNumber, "@PaidDateTime", PaidDateTime)
+                           InCurrentVisit("TransactionDateTime") & If(Active, " AND StatusCode = 'A'", ""), conn, "@TicketNumber", TicketNumber, "@PaidDateTime", PaidDateTime)
+        End Function
+
+        ''' <summary>
+        ''' The condition that the time in Column falls in the current visit of the ticket @TicketNumber (a ticket number is
+        ''' used again on later visits): from the check-in time of its latest transaction that is not voided.
+        ''' </summary>
+        Function InCurrentVisit(Column As String) As String
+            Return " AND " & Column & " >= COALESCE((SELECT MAX(v.CheckInDateTime) FROM TicketInformation v WHERE (v.TicketNumber = @TicketNumber " &
+                   "OR v.OriginalTicketNumber = @TicketNumber) AND v.VoidDateTime IS NULL), " & Column & ")"
         End Function
 
         ''' <summary>

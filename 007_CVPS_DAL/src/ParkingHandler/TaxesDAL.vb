@@ -22,11 +22,11 @@ Namespace ParkingHandler
         End Sub
 
         ''' <summary>
-        ''' The taxes paid with the payments of the ticket TicketNumber made up to PaidDateTime (its active cash, card
+        ''' The taxes paid with the payments of the ticket TicketNumber made on its current visit up to PaidDateTime (its active cash, card
         ''' and mobile payments and its player-card payments), one row per TaxID with the amounts added up.
         ''' </summary>
         Public Function RetrievePrepaidTaxes(TicketNumber As String, PaidDateTime As Date, Optional ConnectionString As String = "", Optional conn As SqlConnection = Nothing) As List(Of TicketTaxesInformation)
-            Dim paid As String = " IN (SELECT p.TransactionID FROM {0} p WHERE p.TicketNumber = @TicketNumber AND p.TransactionDateTime <= @PaidDateTime{1})"
+            Dim paid As String = " IN (SELECT p.TransactionID FROM {0} p WHERE p.TicketNumber = @TicketNumber AND p.TransactionDateTime <= @PaidDateTime" & ParkingSql.InCurrentVisit("p.TransactionDateTime") & "{1})"
             Dim active As String = " AND p.StatusCode = 'A'"
             Return GetListFromCommand(ParkingSql.Command("SELECT t.TaxID, MAX(t.TaxDesc) AS TaxDesc, SUM(t.Amount) AS Amount, MAX(t.ApplyOrder) AS ApplyOrder FROM TicketTaxesInformation t " &
                 "WHERE t.CashTransactionID" & String.Format(paid, "CashTransaction", active) & " OR t.CreditCardTransactionID" & String.Format(paid, "CreditCardTransaction", active) &

@@ -29,11 +29,11 @@ Namespace RatesHandler
 
         ''' <summary>
         ''' The room charges posted (Posted = 1) for the ticket TicketNumber (as its TicketNumber or
-        ''' OriginalTicketNumber) up to PaidDateTime (all of them when PaidDateTime is not set).
+        ''' OriginalTicketNumber) on its current visit up to PaidDateTime (all of them when PaidDateTime is not set).
         ''' </summary>
         Public Function GetHotelPostingAmount(TicketNumber As String, PaidDateTime As Date, Optional ConnectionString As String = "", Optional conn As SqlConnection = Nothing) As Decimal
             Dim cmd As New SqlCommand("SELECT COALESCE(SUM(p.PostingAmount), 0) FROM Posting p WHERE (p.TicketNumber = @TicketNumber OR p.OriginalTicketNumber = @TicketNumber) " &
-                                      "AND p.Posted = @Posted AND (@PaidDateTime IS NULL OR p.PostedDateTime <= @PaidDateTime)") With {.Connection = conn}
+                                      "AND p.Posted = @Posted AND (@PaidDateTime IS NULL OR p.PostedDateTime <= @PaidDateTime)" & ParkingHandler.ParkingSql.InCurrentVisit("p.PostedDateTime")) With {.Connection = conn}
             cmd.Parameters.AddWithValue("@TicketNumber", If(TicketNumber, ""))
             cmd.Parameters.AddWithValue("@Posted", 1)
             cmd.Parameters.AddWithValue("@PaidDateTime", If(PaidDateTime.Year < 1753, DBNull.Value, CObj(PaidDateTime)))

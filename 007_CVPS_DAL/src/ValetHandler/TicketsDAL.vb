@@ -11,24 +11,30 @@ Namespace ValetHandler
         ''' <summary>The condition: t is the latest transaction of its ticket number that is not voided.</summary>
         Friend Const Latest As String = "t.VoidDateTime IS NULL AND t.ParkingTransID = (SELECT max(x.ParkingTransID) FROM TicketInformation x WHERE x.TicketNumber = t.TicketNumber AND x.VoidDateTime IS NULL)"
         Friend Const IsOpen As String = "t.DeliveryDateTime IS NULL AND t.GarageExitDateTime IS NULL"
+        ''' <summary>
+        ''' The columns of a ticket t with the names of its retrieval and delivery employees from Employee (a row is mapped
+        ''' by column name, and the first column of a name counts, so these come before t.*).
+        ''' </summary>
+        Friend Const WithEmployeeNames As String = "SELECT (SELECT CONCAT(e.FirstName, ' ', e.LastName) FROM Employee e WHERE e.EmployeeID = t.RetrievalByEmployeeID) AS RetrievalByEmployeeFullName, " &
+            "(SELECT CONCAT(e.FirstName, ' ', e.LastName) FROM Employee e WHERE e.EmployeeID = t.DeliveryByEmployeeID) AS DeliveryByEmployeeFullName, t.*"
 
         ''' <summary>The ticket by its number, or Nothing.</summary>
         Public Function RetrieveTicketByTicketNumber(TicketNumber As String, Optional ConnectionString As String = "", Optional conn As SqlConnection = Nothing) As TicketInformation
-            Dim cmd As New SqlCommand("SELECT t.* FROM TicketInformation t WHERE t.TicketNumber = @TicketNumber AND " & Latest) With {.Connection = conn}
+            Dim cmd As New SqlCommand(WithEmployeeNames & " FROM TicketInformation t WHERE t.TicketNumber = @TicketNumber AND " & Latest) With {.Connection = conn}
             cmd.Parameters.AddWithValue("@TicketNumber", TicketNumber)
             Return GetItemFromCommand(cmd, ConnectionString)
         End Function
 
         ''' <summary>The transaction ParkingTransID (voided or not), or Nothing.</summary>
         Public Function RetrieveTicketByParkingTransID(ParkingTransID As Long, Optional ConnectionString As String = "", Optional conn As SqlConnection = Nothing) As TicketInformation
-            Dim cmd As New SqlCommand("SELECT t.* FROM TicketInformation t WHERE t.ParkingTransID = @ParkingTransID") With {.Connection = conn}
+            Dim cmd As New SqlCommand(WithEmployeeNames & " FROM TicketInformation t WHERE t.ParkingTransID = @ParkingTransID") With {.Connection = conn}
             cmd.Parameters.AddWithValue("@ParkingTransID", ParkingTransID)
             Return GetItemFromCommand(cmd, ConnectionString)
         End Function
 
         ''' <summary>The latest ticket (not voided) of the plate, or Nothing.</summary>
         Public Function RetrieveTicketByLicensePlate(License As String, LicenseStateAbbrev As String, Optional ConnectionString As String = "", Optional conn As SqlConnection = Nothing) As TicketInformation
-            Dim cmd As New SqlCommand("SELECT t.* FROM TicketInformation t WHERE t.License = @License AND t.LicenseStateAbbrev = @LicenseStateAbbrev AND t.VoidDateTime IS NULL ORDER BY t.ParkingTransID DESC") With {.Connection = conn}
+            Dim cmd As New SqlCommand(WithEmployeeNames & " FROM TicketInformation t WHERE t.License = @License AND t.LicenseStateAbbrev = @LicenseStateAbbrev AND t.VoidDateTime IS NULL ORDER BY t.ParkingTransID DESC") With {.Connection = conn}
             cmd.Parameters.AddWithValue("@License", License)
             cmd.Parameters.AddWithValue("@LicenseStateAbbrev", LicenseStateAbbrev)
             Return GetItemFromCommand(cmd, ConnectionString)
@@ -36,7 +42,7 @@ Namespace ValetHandler
 
         ''' <summary>The latest ticket (not voided) of the reservation, or Nothing.</summary>
         Public Function RetrieveTicketByReservation(ReservationNumber As String, Optional ConnectionString As String = "") As TicketInformation
-            Dim cmd As New SqlCommand("SELECT t.* FROM TicketInformation t WHERE t.ReservationNumber = @ReservationNumber AND t.VoidDateTime IS NULL ORDER BY t.ParkingTransID DESC")
+            Dim cmd As New SqlCommand(WithEmployeeNames & " FROM TicketInformation t WHERE t.ReservationNumber = @ReservationNumber AND t.VoidDateTime IS NULL ORDER BY t.ParkingTransID DESC")
             cmd.Parameters.AddWithValue("@ReservationNumber", ReservationNumber)
             Return GetItemFromCommand(cmd, ConnectionString)
         End Function
