@@ -139,7 +139,7 @@ Partial Public Class RequestProcessor
                     HostIpAddress = ConfigItemTerminalIpAddress.ConfigValue
                 End If
                 Dim ConfigItemTerminalPort = _SystemConfigDAL.GetConfigByKey("cc_terminal_port", "", DeviceID, Nothing, HashKey)
-                If Not String.IsNullOrEmpty(ConfigItemTerminalPort.ConfigValue) AndAlso IsNumeric(ConfigItemTerminalPort.ConfigValue) Then
+                If ConfigItemTerminalPort IsNot Nothing AndAlso Not String.IsNullOrEmpty(ConfigItemTerminalPort.ConfigValue) AndAlso IsNumeric(ConfigItemTerminalPort.ConfigValue) Then
                     PortNumber = CInt(ConfigItemTerminalPort.ConfigValue)
                 Else
                     PortNumber = 0
@@ -400,7 +400,7 @@ Partial Public Class RequestProcessor
                     HostIpAddress = ConfigItemTerminalIpAddress.ConfigValue
                 End If
                 Dim ConfigItemTerminalPort = _SystemConfigDAL.GetConfigByKey("cc_terminal_port", "", DeviceID, Nothing, HashKey)
-                If Not String.IsNullOrEmpty(ConfigItemTerminalPort.ConfigValue) AndAlso IsNumeric(ConfigItemTerminalPort.ConfigValue) Then
+                If ConfigItemTerminalPort IsNot Nothing AndAlso Not String.IsNullOrEmpty(ConfigItemTerminalPort.ConfigValue) AndAlso IsNumeric(ConfigItemTerminalPort.ConfigValue) Then
                     PortNumber = CInt(ConfigItemTerminalPort.ConfigValue)
                 Else
                     PortNumber = 0
