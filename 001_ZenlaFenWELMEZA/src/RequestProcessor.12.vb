@@ -56,7 +56,7 @@ Partial Public Class RequestProcessor
             If confItem IsNot Nothing Then
                 Processor = confItem.ConfigValue
             End If
-            If String.IsNullOrEmpty(Processor) Then
+            If String.IsNullOrEmpty(Processor) AndAlso confItem2 IsNot Nothing Then
                 Processor = confItem2.ConfigValue
             End If
 
@@ -127,7 +127,9 @@ Partial Public Class RequestProcessor
             End If
 
             ccTransaction.TransactionDateTime = Now
-            ccTransaction.UserID = user.UserID
+            If user IsNot Nothing Then
+                ccTransaction.UserID = user.UserID
+            End If
             ccTransaction.TicketNumber = "SETTLE"
             ccTransaction.CardTypeID = 1  'Visa/MC/Disc
 
@@ -158,7 +160,7 @@ Partial Public Class RequestProcessor
     Public Function CalculateParkingFee(ByVal Request As CVPSRequest, Optional conn As SqlConnection = Nothing) As CVPSResponse
         _log.Info("Calling CalculateParkingFee....")
 
-        Dim c As New TicketInformation
+        Dim c As TicketInformation = Nothing
         Dim oReservation As Reservation = Nothing
         Dim r As New CVPSResponse
         Dim scDAL As New CVPS_DAL.SystemHandler.ConfigSystemItemsDAL
@@ -176,7 +178,7 @@ Partial Public Class RequestProcessor
                     sConn = CommonUtilities.SerializationHelper.SerializationHelpers.Deserialize(Of String)(Request.Parameters("ConnectionString")).ToString
                 End If
             Catch ex As Exception
-
+                _log.Error("Error reading the ConnectionString parameter in CalculateParkingFee.", ex)
             End Try
             If conn Is Nothing Then
                 conn = New SqlConnection(sConn)
