@@ -119,6 +119,24 @@ Public Class ParkingFeeTests
     End Sub
 
     <Fact>
+    Public Sub ATicketWhoseRateWasSwitchedPaysTheSurchargeOnce()
+        Dim originalRateID As Integer = NewRate(FlatPerDay(10D), {})
+        Dim ticket As TicketInformation = NewTicket(NewRate(FlatPerDay(15D), {}), New TimeSpan(2, 3, 0, 0))
+        Scalar("UPDATE Rate SET UseOriginalRateBeforeSwitch = @p0 WHERE RateID = @p1", True, ticket.RateID)
+        Dim split = Function(surcharge As Decimal)
+                        Dim request As CVPSRequest = FeeRequest("CalculateTicketParkingFee", ticket)
+                        request.Parameters.Add("OriginalRateID", SerializationHelpers.Serialize(originalRateID))
+                        request.Parameters.Add("RateSplitDateTime", SerializationHelpers.Serialize(CheckIn.AddDays(1)))
+                        request.Parameters.Add("Surcharge", SerializationHelpers.Serialize(surcharge))
+                        Dim response As New CVPSResponse
+                        Call New ZenlaFen.WELMEZA.RequestProcessor().ProcessRequest(request, response)
+                        Assert.True(response.ResultError = 0, response.Message)
+                        Return CType(response.ResultsObject, ParkingFee).TotalFee
+                    End Function
+        Assert.Equal(split(0D) + 5D, split(5D))
+    End Sub
+
+    <Fact>
     Public Sub AVariableRateChargesTheStepOfTheTimeParkedUpToTheDailyMaximum()
         Dim ladder As New RateSchedule With {.RateScheduleTypeID = Enums.RateScheduleType.Variable, .MaxAmount = 20D, .MaxTotalHrs = 24}
         Dim [step] = Function(hours As String, minutes As String, amount As Decimal) New RateScheduleTimeframe With {

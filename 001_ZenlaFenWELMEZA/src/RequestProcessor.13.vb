@@ -274,7 +274,7 @@ Partial Public Class RequestProcessor
                         _RateCalc_ParkTime = _RateCalc_ParkEnd - _RateCalc_ParkStart
                         _RateCalc_NumSchedules = GetNumberOfSchedules(_RateCalc_ParkStart, _RateCalc_ParkEnd, iCustomProviderID, bUseCalendarRates, bUseHybridRates)
                         pF.ParkingFee +=
-                            CalculateFeeFromCalendarRate(strConnectionString, conn) + decSurcharge
+                            CalculateFeeFromCalendarRate(strConnectionString, conn)
                         _RateCalc_ParkStart = oTI.CheckInDateTime
                         If _RateCalc_RemoveSecondsInTimesForFeeCalculation Then _RateCalc_ParkStart = New DateTime(_RateCalc_ParkStart.Year, _RateCalc_ParkStart.Month, _RateCalc_ParkStart.Day, _RateCalc_ParkStart.Hour, _RateCalc_ParkStart.Minute, 0)
                         _RateCalc_ParkTime = _RateCalc_ParkEnd - _RateCalc_ParkStart
@@ -312,7 +312,7 @@ Partial Public Class RequestProcessor
                         If _RateCalc_RemoveSecondsInTimesForFeeCalculation Then _RateCalc_ParkEnd = New DateTime(_RateCalc_ParkEnd.Year, _RateCalc_ParkEnd.Month, _RateCalc_ParkEnd.Day, _RateCalc_ParkEnd.Hour, _RateCalc_ParkEnd.Minute, 0)
                         _RateCalc_ParkTime = _RateCalc_ParkEnd - _RateCalc_ParkStart
                         _RateCalc_NumSchedules = GetNumberOfSchedules(_RateCalc_ParkStart, _RateCalc_ParkEnd, iCustomProviderID, bUseCalendarRates, bUseHybridRates)
-                        pF.ParkingFee = CalculateFeeFromRate(, strConnectionString) + decSurcharge
+                        pF.ParkingFee = CalculateFeeFromRate(, strConnectionString, conn) + decSurcharge
                         _RateCalc_Rate = _RateCalc_DAL.RetrieveRates(oTI.RateID, strConnectionString, "NORMAL", conn)(0)
                         _RateCalc_ParkStart = dtRateSplitDateTime
                         If _RateCalc_RemoveSecondsInTimesForFeeCalculation Then _RateCalc_ParkStart = New DateTime(_RateCalc_ParkStart.Year, _RateCalc_ParkStart.Month, _RateCalc_ParkStart.Day, _RateCalc_ParkStart.Hour, _RateCalc_ParkStart.Minute, 0)
@@ -325,7 +325,7 @@ Partial Public Class RequestProcessor
                         _RateCalc_ParkTime = _RateCalc_ParkEnd - _RateCalc_ParkStart
                         _RateCalc_NumSchedules = GetNumberOfSchedules(_RateCalc_ParkStart, _RateCalc_ParkEnd, iCustomProviderID, bUseCalendarRates, bUseHybridRates)
                         pF.ParkingFee += _
-                            CalculateFeeFromRate(, strConnectionString, conn) + decSurcharge
+                            CalculateFeeFromRate(, strConnectionString, conn)
                         _RateCalc_ParkStart = oTI.CheckInDateTime
                         If _RateCalc_RemoveSecondsInTimesForFeeCalculation Then _RateCalc_ParkStart = New DateTime(_RateCalc_ParkStart.Year, _RateCalc_ParkStart.Month, _RateCalc_ParkStart.Day, _RateCalc_ParkStart.Hour, _RateCalc_ParkStart.Minute, 0)
                         _RateCalc_ParkTime = _RateCalc_ParkEnd - _RateCalc_ParkStart
