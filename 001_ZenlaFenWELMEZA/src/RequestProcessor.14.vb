@@ -286,7 +286,7 @@ Partial Public Class RequestProcessor
                 requesttime = ticket.PaidDateTime
 
                 'Discount on transaction.
-                If discounts IsNot Nothing Then
+                If discounts IsNot Nothing AndAlso ccTrans IsNot Nothing Then
                     For Each discount As TicketDiscountInformation In discounts
                         If discount.CreditCard_TransactionID = ccTrans.TransactionID Then
                             discountamount = discountamount + discount.ActualAmount
@@ -313,7 +313,7 @@ Partial Public Class RequestProcessor
                 requesttime = ticket.PaidDateTime
 
                 'Discount on transaction.
-                If discounts IsNot Nothing Then
+                If discounts IsNot Nothing AndAlso ccTrans IsNot Nothing Then
                     For Each discount As TicketDiscountInformation In discounts
                         If discount.CreditCard_TransactionID = ccTrans.TransactionID Then
                             discountamount = discountamount + discount.ActualAmount
@@ -646,7 +646,7 @@ Partial Public Class RequestProcessor
                 End If
 
                 'did we hit the end of the rate's schedule, if so add last value  to our pfee
-                If idx = (_RateCalc_NumSchedules - 1) Then
+                If idx = (_RateCalc_NumSchedules - 1) OrElse bParkingFeeEnd Then
                     dParkingFee += dTempDailyFee
                 End If
             Else
@@ -778,7 +778,7 @@ Partial Public Class RequestProcessor
 
         ElseIf oSchedule.RateScheduleTypeID = RateScheduleType.SetStartOfDay Then
             'set start of day
-            If bGetBilledAmount Then
+            If Not bGetBilledAmount Then
                 dParkingFee = CalculateFeeSetStartOfDay(iScheduleIndex, oSchedule, bParkingFeeEnd)
                 _RateCalc_PaidDays += 1
             Else
