@@ -566,7 +566,11 @@ Partial Public Class RequestProcessor
                 CurTimeframe <= CDbl(liView(iDay).TimeframeEnd) Then
 
                 curParkingFee += liView(iDay).Amount
-                CurTimeframe += liView(iDay).TimeframeRecurrenceMinutes
+                If liView(iDay).TimeframeRecurrenceMinutes <> 0 Then
+                    CurTimeframe += liView(iDay).TimeframeRecurrenceMinutes
+                Else
+                    iDay += 1
+                End If
             Else
                 iDay += 1
             End If
@@ -618,7 +622,11 @@ Partial Public Class RequestProcessor
         End If
         ' A timeframe whose ID is 1 takes its Amount whole, with no proration.
         If oTimeframe.RateScheduleTimeFrameID = 1 Then
-            decTimeframeAmount = oTimeframe.Amount
+            If Not bGetBilledAmount Then
+                decTimeframeAmount = oTimeframe.Amount
+            Else
+                decTimeframeAmount = oTimeframe.BilledAmount
+            End If
         Else
             If oTimeframe.TimeframeRecurrenceMinutes > 0 Then
                 Dim dMinutesNeeded As Double
