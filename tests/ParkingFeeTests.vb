@@ -165,6 +165,8 @@ Public Class ParkingFeeTests
         Assert.Equal(2.25D, fee.TotalTax)
         Assert.Equal(tax.TaxID, fee.Taxes.Single().TaxID)
         Assert.Equal(24.75D, fee.TotalFee)
+        ' A discount with no amount, percentage or hours of its own takes nothing off.
+        Assert.Equal(22.5D, Quote(ticket, halfOff, New TicketDiscountInformation With {.DiscountID = 2, .DiscountDesc = "rate switch", .UseInCalculation = True}).TotalDiscounts)
     End Sub
 
     <Fact>

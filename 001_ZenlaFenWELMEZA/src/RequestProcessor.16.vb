@@ -31,6 +31,7 @@ Partial Public Class RequestProcessor
             ' Only discounts with no payment transaction of any kind are recalculated. The others
             ' keep their ActualAmount as supplied and are still totalled below.
             If oDiscounts(i).Cash_TransactionID <= 0 And oDiscounts(i).CreditCard_TransactionID <= 0 And oDiscounts(i).MobilePayment_TransactionID <= 0 And oDiscounts(i).PlayerCard_TransactionID <= 0 And oDiscounts(i).Posting_TransactionID <= 0 And oDiscounts(i).Eftpos_TransactionID <= 0 And oDiscounts(i).Comp_TransactionID <= 0 Then
+                decDiscountAmount = 0
                 If CDbl(oDiscounts(i).ConfigFlatFee) > 0 Then
                     decDiscountAmount = oDiscounts(i).ConfigAmount
                 ElseIf CDbl(oDiscounts(i).ConfigPercentage) > 0 Then
@@ -163,6 +164,7 @@ Partial Public Class RequestProcessor
                 End If
             End If
         Catch ex As Exception
+            _log.Error("Error retrieving hosted party amount.", ex)
         Finally
             oParty = Nothing
             oPartyDal = Nothing
