@@ -212,7 +212,16 @@ Partial Public Class RequestProcessor
             If Response IsNot Nothing Then
                 If Response.ResultError = 0 Then
                     pFeeBefore = Response.ResultsObject
+                Else
+                    Return Response
                 End If
+            Else
+                Response = New CVPSResponse
+                Response.Results = Nothing
+                Response.MethodProcessed = Request.Method
+                Response.Message = "No response from fee calculation."
+                Response.ResultError = -1
+                Return Response
             End If
 
             Dim dec_surcharge As Decimal
