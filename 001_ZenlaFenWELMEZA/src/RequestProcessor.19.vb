@@ -170,6 +170,7 @@ Partial Public Class RequestProcessor
                 locationRequest.Name = cashierRecord.RequestLocationID
 
                 gtypeContract.Name = ticket.GuestTypeDesc
+                gtypeContract.ExternalGuestTypeId = ticket.GuestTypeID
                 gtypeContract.ExternalGuestTypeIdSpecified = True
 
                 employeeObj = empdao.RetrieveEmployee(cashierRecord.EmployeeID, conn)
