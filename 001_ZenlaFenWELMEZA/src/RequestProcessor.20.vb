@@ -100,6 +100,8 @@ Partial Public Class RequestProcessor
             Return False
 
         Catch ex As Exception
+            _log.Error($"{MethodBase.GetCurrentMethod().ReflectedType.FullName} - {MethodBase.GetCurrentMethod().Name}", ex)
+            ResultMessage = ex.Message
             Return False
         End Try
     End Function
