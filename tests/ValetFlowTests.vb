@@ -99,6 +99,9 @@ Public Class ValetFlowTests
         Dim byNumber As TicketInformation = Park()
         Run("SetRequestByTicketNumberWithoutPayment", "TicketNumber", byNumber.TicketNumber, "EmployeeID", 7, "LocationID", 5, "RequestDateTime", requested, "RequestTypeID", 2)
         Assert.Equal(5, Ticket(byNumber.ParkingTransID).RequestLocationID)
+        Dim notCancelled As TicketInformation = Park()
+        Run("SetRequestByTicketNumberWithoutPayment", "TicketNumber", notCancelled.TicketNumber, "EmployeeID", 7, "LocationID", 5, "RequestDateTime", requested, "RequestTypeID", 2, "CancelRequest", False)
+        Assert.Equal(5, Ticket(notCancelled.ParkingTransID).RequestLocationID)
 
         Dim missing As CVPSResponse = Service.ProcessRequest(Request("SetRequestCallIn", "ParkingTransID", callIn.ParkingTransID, "LocationID", 3, "RequestDateTime", requested, "RequestTypeID", 2))
         Assert.Equal(-2, missing.ResultError)

@@ -254,10 +254,9 @@ Partial Public Class RequestProcessor
             If Request.Parameters.ContainsKey("RequestTypeID") Then
                 _rqsttypid = CInt(Request.Parameters("RequestTypeID"))
             End If
-            ' Only the presence of CancelRequest matters. Its value is never read, so even "false"
-            ' sets cancel to True.
+            ' The cancel flag stays False unless CancelRequest is present, and then takes its value.
             If Request.Parameters.ContainsKey("CancelRequest") Then
-                _cancel = True
+                _cancel = CBool(Request.Parameters("CancelRequest"))
             End If
             If Request.Parameters.ContainsKey("UserName") Then
                 _username = CStr(Request.Parameters("UserName"))
