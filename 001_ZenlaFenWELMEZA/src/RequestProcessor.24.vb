@@ -208,12 +208,10 @@ Partial Public Class RequestProcessor
                             ' Fixed-width record of 137 characters before the "<EOF>" marker:
                             ' post code 3, guest name 40, room 8, registration 12, amount 10,
                             ' a fixed "0000000001" 10, comment 18, blanks 16, bucket 10 and
-                            ' fee 10. Name and room are cut to width, but a registration
-                            ' number longer than 12 characters widens its field and moves
-                            ' every field after it. The room comes from the ticket, not from
-                            ' the posting.
+                            ' fee 10. Name, room and registration number are cut to width.
+                            ' The room comes from the ticket, not from the posting.
                             sMessage = sPostCodeType & Trim(Mid(Posting.GuestName, 1, 40)).PadRight(40, " "c) & Trim(Mid(Ticket.HotelRoomNumber, 1, 8)).PadRight(8, " "c) _
-                                & Trim(Posting.RegistrationNumber).PadRight(12, " "c) & sPostingAmount _
+                                & Trim(Mid(Posting.RegistrationNumber, 1, 12)).PadRight(12, " "c) & sPostingAmount _
                                 & "0000000001" & sDBComment & Space(16) & iBucket.ToString.PadLeft(10, "0"c) & sTotalFeeAmount _
                                 & "<EOF>"
                             If bBatchMode = False Then
@@ -384,6 +382,9 @@ Partial Public Class RequestProcessor
                     End If
                 Catch ex As Exception
                     _log.Error("Error processing void transaction. ", ex)
+                    If Not oTcpClient Is Nothing Then
+                        oTcpClient.Close()
+                    End If
                 End Try
             End If
         End If
@@ -461,7 +462,7 @@ Partial Public Class RequestProcessor
     ''' <remarks></remarks>
     Private Function VoidElavonEMVTransaction(ByVal sHostIPAddress As String, ByVal iPortNumber As Integer, ByVal sTerminalId As String, ByVal sLocationCode As String, ByVal sChainCode As String,
                                               ByVal Transaction As CreditCardTransaction, ByVal oAUI As AuthenticatedUserInformation, ByRef sResponse As String,
-                                              ByRef sShortResponse As String, ByVal sFullResponse As String) As Boolean
+                                              ByRef sShortResponse As String, ByRef sFullResponse As String) As Boolean
         Dim bSuccess As Boolean = False
         Dim oTcpClient As New TcpClient
         Dim oStream As NetworkStream
@@ -513,6 +514,8 @@ Partial Public Class RequestProcessor
             sShortResponse = "Error"
             sResponse = String.Format("Error voiding transaction. {0}", ex.Message)
             bSuccess = False
+        Finally
+            oTcpClient.Close()
         End Try
         Return bSuccess
     End Function
@@ -542,8 +545,8 @@ Partial Public Class RequestProcessor
             ' timeout it returns False and leaves the response outputs unchanged.
             Do While iOrigLen < 45000
                 If nwStream.DataAvailable = True Then
-                    nwStream.Read(bBufferToRead, 0, CInt(TcpClient.ReceiveBufferSize))
-                    sEMVResponse = Trim(Encoding.ASCII().GetString(bBufferToRead))
+                    Dim iBytesRead As Integer = nwStream.Read(bBufferToRead, 0, CInt(TcpClient.ReceiveBufferSize))
+                    sEMVResponse = Trim(Encoding.ASCII().GetString(bBufferToRead, 0, iBytesRead))
                     _log.Info(String.Format("Elavon response: {0}", sEMVResponse))
                     ' A reply with 0001 equal to "36" is only logged and never ends the loop.
                     ' Only a reply with 0001 equal to "11" decides the result.
