@@ -267,7 +267,7 @@ Partial Public Class RequestProcessor
                 Throw New Exception("Parameter RetrieveLocationId is not present.")
             End If
             If Request.Parameters.ContainsKey("Timestamp") Then
-                lDeviceTimestamp = CType(Request.Parameters("Timestamp"), Integer)
+                lDeviceTimestamp = CType(Request.Parameters("Timestamp"), Long)
             Else
                 Throw New Exception("Parameter Timestamp is not present.")
 
@@ -277,7 +277,7 @@ Partial Public Class RequestProcessor
                 CheckEmployeeTime = CType(Request.Parameters("CheckEmployeeTime"), Boolean)
             End If
             Dim ErrorCode As Integer
-            If requestBLL.SetRetrieval(EmployeeNumber, ParkingTransID, RetrieveLocationId, EmployeeID, lDeviceTimestamp, ErrorCode, CheckEmployeeTime, False, Nothing, "") Then
+            If requestBLL.SetRetrieval(EmployeeNumber, ParkingTransID, RetrieveLocationId, EmployeeID, lDeviceTimestamp, ErrorCode, CheckEmployeeTime, False, Nothing, rq) Then
                 objResponse.ResultError = 0
                 objResponse.Message = ""
             Else
@@ -374,7 +374,13 @@ Partial Public Class RequestProcessor
                         psr.EventData = lisIvsd.ToArray()
 
                         ' A rejected or empty publish reply is only logged.
-                        psa = ehs.Publish(psr)
+                        Try
+                            psa = ehs.Publish(psr)
+                            ehs.Close()
+                        Catch
+                            ehs.Abort()
+                            Throw
+                        End Try
 
                         If psa IsNot Nothing Then
                             If psa.IsSuccess = True Then
@@ -562,7 +568,13 @@ Partial Public Class RequestProcessor
                         ' not the area was found.
                         psr.EventData = lisIvsd.ToArray()
 
-                        psa = ehs.Publish(psr)
+                        Try
+                            psa = ehs.Publish(psr)
+                            ehs.Close()
+                        Catch
+                            ehs.Abort()
+                            Throw
+                        End Try
 
                         If psa IsNot Nothing Then
                             If psa.IsSuccess = True Then
