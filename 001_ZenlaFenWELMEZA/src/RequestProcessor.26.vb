@@ -100,7 +100,13 @@ Partial Public Class RequestProcessor
                             vEventDataList.Add(vAreaIdData)
 
                             vEventHandlingServiceRequest.EventData = vEventDataList.ToArray()
-                            vEventHandlingServiceResponse = vEventHandlingServiceClient.Publish(vEventHandlingServiceRequest)
+                            Try
+                                vEventHandlingServiceResponse = vEventHandlingServiceClient.Publish(vEventHandlingServiceRequest)
+                                vEventHandlingServiceClient.Close()
+                            Catch
+                                vEventHandlingServiceClient.Abort()
+                                Throw
+                            End Try
                             If Not vEventHandlingServiceResponse Is Nothing Then
                                 If vEventHandlingServiceResponse.IsSuccess = True Then
                                     _log.Info("Publish successful - ticket exited garage")
@@ -440,7 +446,13 @@ Partial Public Class RequestProcessor
                             End If
 
                             vEventHandlingServiceRequest.EventData = vEventDataList.ToArray()
-                            vEventHandlingServiceResponse = vEventHandlingServiceClient.Publish(vEventHandlingServiceRequest)
+                            Try
+                                vEventHandlingServiceResponse = vEventHandlingServiceClient.Publish(vEventHandlingServiceRequest)
+                                vEventHandlingServiceClient.Close()
+                            Catch
+                                vEventHandlingServiceClient.Abort()
+                                Throw
+                            End Try
                             If Not vEventHandlingServiceResponse Is Nothing Then
                                 If vEventHandlingServiceResponse.IsSuccess = True Then
                                     _log.Info("Publish successful - ticket requested")
