@@ -30,8 +30,8 @@ Partial Public Class RequestProcessor
         result = "{""error"":""0""}"
 
         '1. make sure if there are discounts to apply for validations
-        Dim discountsList As New List(Of String)
-        Dim validationsList As New List(Of String)
+        Dim discountsList As New List(Of String)(If(DiscountIDs, New List(Of String)))
+        Dim validationsList As New List(Of String)(If(ValidationCodes, New List(Of String)))
         Dim amountDue As Double = 0
 
         Dim tm_dal As DAL.ValetHandler.TicketsDAL = New DAL.ValetHandler.TicketsDAL
@@ -154,7 +154,7 @@ Partial Public Class RequestProcessor
 
             If Not m_dateConfig Is Nothing Then
                 If (m_dateConfig.ConfigValue <> "") Then
-                    Dim m_sDate As String = m_config.ConfigValue
+                    Dim m_sDate As String = m_dateConfig.ConfigValue
                 End If
             End If
 
@@ -454,6 +454,7 @@ Partial Public Class RequestProcessor
                                 End If
                             End If
                         Catch ex As Exception
+                            Throw
                         End Try
                     Else
                         If (m_checkoutConfig.ConfigValue.ToLower = "false") Then
@@ -799,7 +800,8 @@ Partial Public Class RequestProcessor
             End If
 
         Catch ex As Exception
-            result = ("{""error"":""" & "-911" & """,""message"":""" & ex.ToString & """}")
+            _log.Error(ex.ToString)
+            result = ("{""error"":""" & "-911" & """,""message"":""" & HttpUtility.JavaScriptStringEncode(ex.Message) & """}")
             Return False
         Finally
             discountsList = Nothing
