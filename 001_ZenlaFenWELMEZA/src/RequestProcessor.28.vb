@@ -95,7 +95,7 @@ Partial Public Class RequestProcessor
             End If
 
             customProviders = customProvidersDAL.RetrieveDefaultCustomProviders(Nothing)
-            If (Not customProviders Is Nothing) And (customProviders.Count > 0) Then
+            If (Not customProviders Is Nothing) AndAlso (customProviders.Count > 0) Then
                 customProviderID = customProviders.FirstOrDefault.CustomProviderID
             End If
 
@@ -293,7 +293,7 @@ Partial Public Class RequestProcessor
             taxesString = String.Empty
             For Each taxItem As TicketTaxesInformation In fee.Taxes
                 If String.IsNullOrEmpty(taxesString) Then
-                    taxesString = String.Format("{0}:{1},", taxItem.TaxDesc, taxItem.Amount)
+                    taxesString = String.Format("{0}:{1}", taxItem.TaxDesc, taxItem.Amount)
                 Else
                     taxesString &= String.Format(",{0}:{1}", taxItem.TaxDesc, taxItem.Amount)
                 End If
@@ -404,6 +404,11 @@ Partial Public Class RequestProcessor
                 creditCardTransactions.Add(cardTransaction)
                 ticket.CreditCardTransactions = creditCardTransactions
 
+                If Not IsPrepaid AndAlso fee.TotalFee > PaymentAmount Then
+                    result = "{" & Chr(34) & "error" & Chr(34) & ":" & Chr(34) & "-1028" & Chr(34) & ", " & Chr(34) & "message" & Chr(34) & ":" & Chr(34) & "Payment has to be greater than the TotalFee" & Chr(34) & "}"
+                    Return False
+                End If
+
                 If fee.Taxes.Count > 0 Then
 
                     Call taxesDAL.UpdateTicketTaxes(ParkingTransID, fee.Taxes, "")
@@ -426,11 +431,6 @@ Partial Public Class RequestProcessor
 
                 If Not isPrepaidHolder Then
 
-                    If fee.TotalFee > PaymentAmount Then
-                        result = "{" & Chr(34) & "error" & Chr(34) & ":" & Chr(34) & "-1028" & Chr(34) & ", " & Chr(34) & "message" & Chr(34) & ":" & Chr(34) & "Payment has to be greater than the TotalFee" & Chr(34) & "}"
-                        Return False
-                    End If
-
                     If requestsDAL.SetRequestWithPayment(ParkingTransID, RequestByEmployeeID, RequestLocationID, RequestDateTime, RequestTypeID, RequestDateTime, fee, ticket.GuestTypeID, UserName, ticket.HotelIsCheckedOut, 2, creditCardTransactions, New List(Of CVPS_Objects.MobilePaymentTransaction), 0, "", False, -1, "", TipAmount, Nothing) Then
 
                         Dim isUpdated As Boolean
@@ -442,7 +442,7 @@ Partial Public Class RequestProcessor
 
                         End If
 
-                        If fee.Discounts.Count > 0 AndAlso discountIDArray.Count > 0 Then
+                        If fee.Discounts.Count > 0 AndAlso (discountIDArray.Count > 0 OrElse validationCodeArray.Count > 0) Then
 
                             For Each disc As TicketDiscountInformation In fee.Discounts
                                 If disc.CreditCard_TransactionID <= 0 Then disc.CreditCard_TransactionID = cardTransaction.TransactionID
@@ -498,6 +498,7 @@ Partial Public Class RequestProcessor
 
                     Else
                         result = "{" & Chr(34) & "error" & Chr(34) & ":" & Chr(34) & "-1024" & Chr(34) & "," & Chr(34) & "message" & Chr(34) & ":" & Chr(34) & "Credit card approved and processed, but request transaction failed. Please request vehicle from workstation." & Chr(34) & "}"
+                        Return False
                     End If
 
                 Else
@@ -550,7 +551,7 @@ Partial Public Class RequestProcessor
         Catch ex As Exception
 
             _log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
-            result = "{" & Chr(34) & "error" & Chr(34) & ":" & Chr(34) & "-911" & Chr(34) & "," & Chr(34) & "message" & Chr(34) & ":" & Chr(34) & ex.ToString & Chr(34) & "}"
+            result = "{" & Chr(34) & "error" & Chr(34) & ":" & Chr(34) & "-911" & Chr(34) & "," & Chr(34) & "message" & Chr(34) & ":" & Chr(34) & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message) & Chr(34) & "}"
             Return False
 
         Finally
