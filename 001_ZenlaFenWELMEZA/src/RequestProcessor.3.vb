@@ -81,7 +81,7 @@ Partial Public Class RequestProcessor
 
             End If
 
-			If iPoints = 0 Then
+			If Not IsNumeric(iPoints) OrElse CDbl(iPoints) = 0 Then
                 response.Parameters.Clear()
                 response.Results = Nothing
                 response.MethodProcessed = Request.Method
@@ -130,6 +130,8 @@ Partial Public Class RequestProcessor
             Dim resultText As String = HttpPostNoContent("GET", parkoPropertyUrl & "AddExternalRedeem", sArgs.ToString)
 
             _log.Info(resultText)
+
+            If resultText IsNot Nothing AndAlso resultText.StartsWith("Error - ") Then Throw New WebException(resultText)
 
             'Since the webservice is returning a string "Success", we pass either true or false.
             If resultText.ToLower = """success""" Then
@@ -186,7 +188,7 @@ Partial Public Class RequestProcessor
                 sCalculateToPaidDateTime = "FALSE"
             End If
 
-            If sTicketNumber < 1 Then
+            If Not IsNumeric(sTicketNumber) OrElse CDbl(sTicketNumber) < 1 Then
                 response.Parameters.Clear()
                 response.Results = Nothing
                 response.MethodProcessed = Request.Method
@@ -241,6 +243,8 @@ Partial Public Class RequestProcessor
                 response.Message = String.Format("An error ocurred on method {0}, ParkingProcessor.", "GetTicketFeeAPI")
                 response.ResultError = -1
 
+            Finally
+                CloseServiceClient(request_service_client)
             End Try
 
         Catch ex As Exception
@@ -380,6 +384,8 @@ Partial Public Class RequestProcessor
                 response.Message = String.Format("An error ocurred on method {0}, ParkingProcessor.", "GarageAccessAPI")
                 response.ResultError = -1
 
+            Finally
+                CloseServiceClient(request_service_client)
             End Try
 
         Catch ex As Exception
@@ -406,6 +412,7 @@ Partial Public Class RequestProcessor
                          ByVal args As String) As String
         Dim request As HttpWebRequest = WebRequest.Create(url & args)
         Dim results As String = ""
+        Dim response As HttpWebResponse = Nothing
 
         Try
 
@@ -416,7 +423,7 @@ Partial Public Class RequestProcessor
             request.KeepAlive = False
 
             'Get response  
-            Dim response As HttpWebResponse = request.GetResponse()
+            response = request.GetResponse()
 
             ' Check if response is nothing
             If response Is Nothing Then Return Nothing
@@ -433,12 +440,26 @@ Partial Public Class RequestProcessor
         Catch ex As Exception
             results = String.Format("Error - {0}", ex.ToString)
         Finally
+            If response IsNot Nothing Then response.Close()
             request = Nothing
         End Try
 
         'Return string of site response
         Return results
     End Function
+
+    Private Sub CloseServiceClient(ByVal client As System.ServiceModel.ICommunicationObject)
+        If client Is Nothing Then Return
+        Try
+            If client.State = System.ServiceModel.CommunicationState.Faulted Then
+                client.Abort()
+            Else
+                client.Close()
+            End If
+        Catch ex As Exception
+            client.Abort()
+        End Try
+    End Sub
 
 
     Public Function SendSMSTicketless(ByVal newTicket As ZenlaFen.CVPS_Objects.TicketInformation, Optional ByRef ErrorOut As String = "") As Boolean
@@ -558,7 +579,7 @@ Partial Public Class RequestProcessor
                                                 _log.Info(String.Format("{0}={1}", "msres.ErrorMessage", smsResponse.ErrorMessage))
                                                 ErrorOut = "NO able to send the ticketless. Please ask the administrator."
 
-                                                bSMSSent = True
+                                                bSMSSent = False
 
                                             Else
                                                 _log.Info("msres.IsSuccess = True")
@@ -605,7 +626,11 @@ Partial Public Class RequestProcessor
 
         Catch ex As Exception
             _log.Error("An error ocurred sending the sms for ValetPlease.", ex)
+            ErrorOut = "NO able to send the ticketless. Please ask the administrator."
         Finally
+            CloseServiceClient(sc)
+            CloseServiceClient(rsc)
+            CloseServiceClient(usc)
             sc = Nothing
             smsRequest = Nothing
             smsResponse = Nothing
