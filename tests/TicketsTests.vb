@@ -79,7 +79,7 @@ Public Class TicketsTests
         Assert.Equal("7", Latest("ArrivalLocationID", Prefix))
         Assert.True(String.IsNullOrEmpty(Latest("DeliveryDateTime", Prefix)))
 
-        Send("CancelRequest", "TicketNumber", SerializationHelpers.Serialize(Prefix & "x"))
+        Assert.Equal(CVPSResponse.ResultErrorCode.ValidationError, CType(Run("CancelRequest", "TicketNumber", SerializationHelpers.Serialize(Prefix & "x")).ResultError, CVPSResponse.ResultErrorCode))
         Assert.Equal("0", Scalar("SELECT count(*) FROM TicketInformation WHERE TicketNumber = @p0", Prefix & "x"))
     End Sub
 

@@ -135,6 +135,9 @@ Partial Public Class RequestProcessor
                 End If
             Else
                 CancelResult = False
+                Response.MethodProcessed = Request.Method
+                Response.Message = "Ticket not found."
+                Response.ResultError = ZenlaFen.CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
             End If
 
         Catch ex As Exception
@@ -185,50 +188,55 @@ Partial Public Class RequestProcessor
             _log.Info(String.Format("strFrom {0}", strFrom))
 
 
-            Dim insMail As New System.Net.Mail.MailMessage
-            insMail.From = New System.Net.Mail.MailAddress(strFrom)
-            For Each mailTo As String In strTo
-                insMail.To.Add(mailTo)
-            Next
-            insMail.Subject = strSubject
-            insMail.Body = strBody
-
-            If strAttachments IsNot Nothing Then
-                For Each attach As String In strAttachments
-                    insMail.Attachments.Add(New System.Net.Mail.Attachment(attach))
+            Using insMail As New System.Net.Mail.MailMessage
+                insMail.From = New System.Net.Mail.MailAddress(strFrom)
+                For Each mailTo As String In strTo
+                    insMail.To.Add(mailTo)
                 Next
-            End If
+                If Not String.IsNullOrEmpty(strCC) Then
+                    insMail.CC.Add(strCC)
+                End If
+                insMail.Subject = strSubject
+                insMail.Body = strBody
 
-            If Not strSMTPServer.Equals(String.Empty) Then
-                Dim smtp As New System.Net.Mail.SmtpClient
-                If Not String.IsNullOrEmpty(strPassword) Then
-                    _log.Info(String.Format(" smtp.UseDefaultCredentials = False"))
-                    smtp.UseDefaultCredentials = False
-                    smtp.Credentials = New Net.NetworkCredential(strUsername, strPassword)
-                    smtp.EnableSsl = True
+                If strAttachments IsNot Nothing Then
+                    For Each attach As String In strAttachments
+                        insMail.Attachments.Add(New System.Net.Mail.Attachment(attach))
+                    Next
+                End If
+
+                If Not strSMTPServer.Equals(String.Empty) Then
+                    Using smtp As New System.Net.Mail.SmtpClient
+                        If Not String.IsNullOrEmpty(strPassword) Then
+                            _log.Info(String.Format(" smtp.UseDefaultCredentials = False"))
+                            smtp.UseDefaultCredentials = False
+                            smtp.Credentials = New Net.NetworkCredential(strUsername, strPassword)
+                            smtp.EnableSsl = True
+                        Else
+                            _log.Info(String.Format(" smtp.UseDefaultCredentials = True"))
+                            smtp.UseDefaultCredentials = True
+                        End If
+                        If String.IsNullOrEmpty(strSMTPServer) Then
+                            _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
+                            Return False
+                        Else
+                            smtp.Host = strSMTPServer
+                        End If
+                        If String.IsNullOrEmpty(strPort) Then
+                            _log.Info("WARNING: The Port is empty. will use 2525 by default")
+                            strPort = "2525"
+                        End If
+                        smtp.Port = CInt(strPort)
+                        _log.Info("Going to smtp.Send(insMail)")
+                        smtp.Send(insMail)
+                    End Using
                 Else
-                    _log.Info(String.Format(" smtp.UseDefaultCredentials = True"))
-                    smtp.UseDefaultCredentials = True
+                    If String.IsNullOrEmpty(strSMTPServer) Then
+                        _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
+                        Return False
+                    End If
                 End If
-                If String.IsNullOrEmpty(strSMTPServer) Then
-                    _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
-                    Return False
-                Else
-                    smtp.Host = strSMTPServer
-                End If
-                If String.IsNullOrEmpty(strPort) Then
-                    _log.Info("WARNING: The Port is empty. will use 2525 by default")
-                    strPort = "2525"
-                End If
-                smtp.Port = CInt(strPort)
-                _log.Info("Going to smtp.Send(insMail)")
-                smtp.Send(insMail)
-            Else
-                If String.IsNullOrEmpty(strSMTPServer) Then
-                    _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
-                    Return False
-                End If
-            End If
+            End Using
 
             Return True
 
@@ -263,50 +271,55 @@ Partial Public Class RequestProcessor
             String.Format("strPort = {0}", strPort)
             String.Format("strFrom = {0}", strFrom)
 
-            Dim insMail As New System.Net.Mail.MailMessage
-            insMail.From = New System.Net.Mail.MailAddress(strFrom)
-            For Each mailTo As String In strTo
-                insMail.To.Add(mailTo)
-            Next
-            insMail.Subject = strSubject
-            insMail.Body = strBody
-
-            If strAttachments IsNot Nothing Then
-                For Each attach As String In strAttachments
-                    insMail.Attachments.Add(New System.Net.Mail.Attachment(attach))
+            Using insMail As New System.Net.Mail.MailMessage
+                insMail.From = New System.Net.Mail.MailAddress(strFrom)
+                For Each mailTo As String In strTo
+                    insMail.To.Add(mailTo)
                 Next
-            End If
+                If Not String.IsNullOrEmpty(strCC) Then
+                    insMail.CC.Add(strCC)
+                End If
+                insMail.Subject = strSubject
+                insMail.Body = strBody
 
-            If strBody.Contains("<table>") Then
-                insMail.IsBodyHtml = True
-            End If
-            If Not strSMTPServer.Equals(String.Empty) Then
-                Dim smtp As New System.Net.Mail.SmtpClient
-                If Not String.IsNullOrEmpty(strPassword) Then
-                    smtp.UseDefaultCredentials = False
-                    smtp.EnableSsl = True
-                    smtp.Credentials = New Net.NetworkCredential(strUsername, strPassword)
+                If strAttachments IsNot Nothing Then
+                    For Each attach As String In strAttachments
+                        insMail.Attachments.Add(New System.Net.Mail.Attachment(attach))
+                    Next
+                End If
+
+                If strBody.Contains("<table>") Then
+                    insMail.IsBodyHtml = True
+                End If
+                If Not strSMTPServer.Equals(String.Empty) Then
+                    Using smtp As New System.Net.Mail.SmtpClient
+                        If Not String.IsNullOrEmpty(strPassword) Then
+                            smtp.UseDefaultCredentials = False
+                            smtp.EnableSsl = True
+                            smtp.Credentials = New Net.NetworkCredential(strUsername, strPassword)
+                        Else
+                            smtp.UseDefaultCredentials = True
+                        End If
+                        If String.IsNullOrEmpty(strSMTPServer) Then
+                            _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
+                            Return False
+                        Else
+                            smtp.Host = strSMTPServer
+                        End If
+                        If String.IsNullOrEmpty(strPort) Then
+                            _log.Info("WARNING: The Port is empty. will use 2525 by default")
+                            strPort = "2525"
+                        End If
+                        smtp.Port = CInt(strPort)
+                        smtp.Send(insMail)
+                    End Using
                 Else
-                    smtp.UseDefaultCredentials = True
+                    If String.IsNullOrEmpty(strSMTPServer) Then
+                        _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
+                        Return False
+                    End If
                 End If
-                If String.IsNullOrEmpty(strSMTPServer) Then
-                    _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
-                    Return False
-                Else
-                    smtp.Host = strSMTPServer
-                End If
-                If String.IsNullOrEmpty(strPort) Then
-                    _log.Info("WARNING: The Port is empty. will use 2525 by default")
-                    strPort = "2525"
-                End If
-                smtp.Port = CInt(strPort)
-                smtp.Send(insMail)
-            Else
-                If String.IsNullOrEmpty(strSMTPServer) Then
-                    _log.Info("WARNING: The strSMTPServer is empty. Email won't be sent")
-                    Return False
-                End If
-            End If
+            End Using
 
             Return True
 
@@ -375,7 +388,7 @@ Partial Public Class RequestProcessor
                 If resp Is Nothing Then
                     Response.Results = Nothing
                     Response.MethodProcessed = Request.Method
-                    Response.Message = "Password could not be hashed. " & resp.Message
+                    Response.Message = "Password could not be hashed. "
                     Response.ResultError = CVPS_Objects.CVPSResponse.ResultErrorCode.ValidationError
                     Return Response
                 End If
