@@ -41,7 +41,7 @@ Partial Public Class RequestProcessor
             oResponse.Results = Nothing
             oResponse.Parameters.Clear()
             oResponse.MethodProcessed = Request.Method
-            oResponse.Message = "An error ocurred on method {GetConfigSystemByPrefix}, SystemProcessor. " & ex.Message
+            oResponse.Message = $"An error ocurred on method {NameOf(GetConfigSystemByPrefix)}, SystemProcessor. " & ex.Message
             oResponse.ResultError = -1
         End Try
 
@@ -87,7 +87,7 @@ Partial Public Class RequestProcessor
             oResponse.Results = Nothing
             oResponse.Parameters.Clear()
             oResponse.MethodProcessed = Request.Method
-            oResponse.Message = "An error ocurred on method {GetConfigSystemByKey}, SystemProcessor. " & ex.Message
+            oResponse.Message = $"An error ocurred on method {NameOf(GetConfigSystemByKey)}, SystemProcessor. " & ex.Message
             oResponse.ResultError = -1
         End Try
 
