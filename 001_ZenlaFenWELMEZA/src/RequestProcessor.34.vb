@@ -329,6 +329,11 @@ Partial Public Class RequestProcessor
             ' request was not saved.
             _log.Error($"{System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName} - {System.Reflection.MethodBase.GetCurrentMethod().Name}", ex)
         Finally
+            Try
+                oclient.Close()
+            Catch
+                oclient.Abort()
+            End Try
             request = Nothing
             oclient = Nothing
             response = Nothing
@@ -446,6 +451,11 @@ Partial Public Class RequestProcessor
             ' Failures are logged at Info level, not Error, and the method returns False.
             _log.Info($"{System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName} - {System.Reflection.MethodBase.GetCurrentMethod().Name}.", ex)
         Finally
+            Try
+                msc.Close()
+            Catch
+                msc.Abort()
+            End Try
             msc = Nothing
             msr = Nothing
             msres = Nothing
