@@ -349,9 +349,15 @@ Partial Public Class RequestProcessor
                     _log.Info(String.Format("{0}:{1}", "oTicket.DriverID", oTicket.DriverID))
                     driver = dalDrivers.RetrieveDriver(oTicket.DriverID, sConnectionString, "")
                     driver.DriverID = oTicket.DriverID
-                    driver.FirstName = oTicket.GuestFirstName.Replace(",", "")
-                    driver.LastName = oTicket.GuestLastName.Replace(",", "")
-                    driver.Notes = oTicket.DriverNote
+                    If Not String.IsNullOrEmpty(oTicket.GuestFirstName) Then
+                        driver.FirstName = oTicket.GuestFirstName.Replace(",", "")
+                    End If
+                    If Not String.IsNullOrEmpty(oTicket.GuestLastName) Then
+                        driver.LastName = oTicket.GuestLastName.Replace(",", "")
+                    End If
+                    If oTicket.DriverNote <> String.Empty Then
+                        driver.Notes = oTicket.DriverNote
+                    End If
                     driver.PlayerCard = oTicket.PlayerCard
                     driver.PlayerCardLevel = oTicket.PlayerCardLevel
                     driver.FrequentFlyer = oTicket.FrequentFlyer
@@ -496,6 +502,7 @@ Partial Public Class RequestProcessor
             End Try
 
             'Publish ticket parked event.
+            Dim newPublish As EventHandlingService.EventHandlingServiceClient = Nothing
             Try
                 If oTicket.ParkedDateTime <> DateTime.MinValue Then
                     Dim configsDal As New ConfigSystemItemsDAL()
@@ -504,7 +511,7 @@ Partial Public Class RequestProcessor
                         If (configApiSendEvents.ConfigValue.ToUpper().Equals("TRUE")) Then
                             _log.Info("Publish - ticket parked")
                             Dim parkedTicket As TicketInformation = dTicketsDAL.RetrieveTicketByParkingTransID(CLng(response.ResultsObject), sConnectionString)
-                            Dim newPublish As New EventHandlingService.EventHandlingServiceClient
+                            newPublish = New EventHandlingService.EventHandlingServiceClient
                             Dim publishRequest As New EventHandlingService.PublishRequest
                             Dim publishResponse As New EventHandlingService.PublishResponse
 
@@ -549,6 +556,7 @@ Partial Public Class RequestProcessor
                             End If
                             publishRequest.EventData = eventDataList.ToArray
                             publishResponse = newPublish.Publish(publishRequest)
+                            newPublish.Close()
                             If (Not publishResponse Is Nothing) Then
                                 If (publishResponse.IsSuccess) Then
                                     _log.Info("Publish successful - ticket parked")
@@ -564,16 +572,21 @@ Partial Public Class RequestProcessor
 
                 End If
             Catch ex As Exception
+                If newPublish IsNot Nothing Then newPublish.Abort()
                 _log.Error("Error in publish - ticket parked. ", ex)
             End Try
 
-            If csiDAL.GetConfigByKey("selfparking_system", "", -1, Nothing, sConnectionString).ConfigValue.ToUpper().Equals("SKIDATA_BEI") Then
-                If IsNumeric(response.ResultsObject) Then
-                    If CLng(response.ResultsObject) > 0 Then
-                        SkidataManualEntry(dTicketsDAL.RetrieveTicketByParkingTransID(CLng(response.ResultsObject), sConnectionString))
+            Try
+                If csiDAL.GetConfigByKey("selfparking_system", "", -1, Nothing, sConnectionString).ConfigValue.ToUpper().Equals("SKIDATA_BEI") Then
+                    If IsNumeric(response.ResultsObject) Then
+                        If CLng(response.ResultsObject) > 0 Then
+                            SkidataManualEntry(dTicketsDAL.RetrieveTicketByParkingTransID(CLng(response.ResultsObject), sConnectionString))
+                        End If
                     End If
                 End If
-            End If
+            Catch ex As Exception
+                _log.Error(String.Format("An error ocurred on method {0}, ValetProcessor. Self parking manual entry", "SaveNewTicket"), ex)
+            End Try
 
         Catch ex As Exception
             _log.Error(String.Format("An error ocurred on method {0}, ValetProcessor.", "SaveNewTicket"), ex)
