@@ -69,7 +69,7 @@ Partial Public Class RequestProcessor
             ' Both sides of And are evaluated, so a Nothing newTicket throws here and ends in the
             ' outer Catch, even when the URL is empty.
             If (Not String.IsNullOrEmpty(ticketlessurl) And
-                Not String.IsNullOrEmpty(newTicket.Phone)) Then
+                (Not String.IsNullOrEmpty(newTicket.Phone) Or Not String.IsNullOrEmpty(Phone))) Then
                 msreq.VirtualNumber = csidal.GetConfigByKey("smsrequests_VirtualNumber", String.Empty, -1, conn, "").ConfigValue
                 _log.Info($"smsrequests_VirtualNumber={msreq.VirtualNumber}")
 
@@ -236,6 +236,9 @@ Partial Public Class RequestProcessor
             ' here. The method returns False and leaves ErrorOut as it was.
             _log.Error("An error ocurred sending the sms for ValetPlease.", ex)
         Finally
+            CloseServiceClient(msc)
+            CloseServiceClient(rq)
+            CloseServiceClient(msc2)
             msc = Nothing
             msreq = Nothing
             msres = Nothing
@@ -364,6 +367,9 @@ Partial Public Class RequestProcessor
         Catch ex As Exception
             _log.Error("An error ocurred sending the sms for ValetPlease.", ex)
         Finally
+            CloseServiceClient(msc)
+            CloseServiceClient(rq)
+            CloseServiceClient(msc2)
             msc = Nothing
             msreq = Nothing
             msres = Nothing
