@@ -185,6 +185,8 @@ Public Class TicketsTests
         Assert.Contains("&lt;b&gt;" & Prefix, receipt)
         Assert.Matches("Change Due:</td><td[^>]*>(&nbsp;)*10\.20</td>", receipt)
         Assert.Matches("Payment Type:</td><td[^>]*>(&nbsp;)*VISA/CASH</td>", receipt)
+        ticket.CreditCardTransactions.RemoveAt(0)
+        Assert.Matches("Payment Type:</td><td[^>]*>(&nbsp;)*CASH</td>", CStr(Run("CreateReceipt", "Ticket", ticket, "ParkingFee", ReceiptFee(), "ForValetApp", True, "AmountTendered", "30").ResultsObject))
         Assert.Equal(-2, Run("CreateReceipt", "Ticket", Nothing).ResultError)
     End Sub
 

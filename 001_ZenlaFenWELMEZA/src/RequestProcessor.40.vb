@@ -147,10 +147,10 @@ Partial Public Class RequestProcessor
                 Receipt &= "            Make: " & CurrentTicket.MakeDesc & Newline
                 Receipt &= " Garage Location: " & CurrentTicket.AreaDesc & Newline
                 Receipt &= "Request Location: " & CurrentTicket.RequestLocationDesc & Newline
-                ' Only a DateFormat containing "MM/dd/yyyy" gives month-first dates. Any other
-                ' value, including "MM-dd-yyyy", gives dd/MM/yyyy. The "/" is replaced by the
+                ' Only a DateFormat containing "MM/dd/yyyy" or "MM-dd-yyyy" gives month-first
+                ' dates. Any other value gives dd/MM/yyyy. The "/" is replaced by the
                 ' current culture's date separator, and the time is always 24-hour HH:mm.
-                If (date_format.Contains("MM/dd/yyyy")) Then
+                If (date_format.Contains("MM/dd/yyyy") OrElse date_format.Contains("MM-dd-yyyy")) Then
                     Receipt &= "    Arrival Date: " & String.Format("{0} {1}", CurrentTicket.ArrivalDateTime.ToString("MM/dd/yyyy"), CurrentTicket.ArrivalDateTime.ToString("HH:mm")) & Newline
                     Receipt &= "    Request Date: " & String.Format("{0} {1}", CurrentTicket.RequestDateTime.ToString("MM/dd/yyyy"), CurrentTicket.RequestDateTime.ToString("HH:mm")) & Newline
                 Else
@@ -220,36 +220,38 @@ Partial Public Class RequestProcessor
 
                 ' A positive PlayerCardAmount takes precedence. The label starts with "PLAY" and
                 ' each approved card (StatusCode "A") adds "/" and its type. For example, a player
-                ' card plus one approved MC gives "PLAY/MC". On this path CreditCardTransactions
-                ' must not be Nothing, or the loop throws.
+                ' card plus one approved MC gives "PLAY/MC". A Nothing CreditCardTransactions
+                ' leaves the label as "PLAY".
                 If Convert.ToDouble(CurrentTicket.PlayerCardAmount) > 0.00 Then
                     paid_method = "PLAY"
 
-                    For Each ccInfo As CVPS_Objects.CreditCardTransaction In CurrentTicket.CreditCardTransactions
-                        If ccInfo.StatusCode = "A" Then
-                            paid_method &= "/"
-                            ' Card types map 1 to VISA, 2 to MC, 3 to DINE and 4 to AMEX. Every
-                            ' other ID shows as DISC.
-                            Select Case ccInfo.CardTypeID
+                    If CurrentTicket.CreditCardTransactions IsNot Nothing Then
+                        For Each ccInfo As CVPS_Objects.CreditCardTransaction In CurrentTicket.CreditCardTransactions
+                            If ccInfo.StatusCode = "A" Then
+                                paid_method &= "/"
+                                ' Card types map 1 to VISA, 2 to MC, 3 to DINE and 4 to AMEX. Every
+                                ' other ID shows as DISC.
+                                Select Case ccInfo.CardTypeID
 
-                                Case 1
-                                    paid_method &= "VISA"
-                                Case 2
-                                    paid_method &= "MC"
+                                    Case 1
+                                        paid_method &= "VISA"
+                                    Case 2
+                                        paid_method &= "MC"
 
-                                Case 3
-                                    paid_method &= "DINE"
+                                    Case 3
+                                        paid_method &= "DINE"
 
-                                Case 4
-                                    paid_method &= "AMEX"
+                                    Case 4
+                                        paid_method &= "AMEX"
 
-                                Case Else
-                                    paid_method &= "DISC"
+                                    Case Else
+                                        paid_method &= "DISC"
 
-                            End Select
+                                End Select
 
-                        End If
-                    Next
+                            End If
+                        Next
+                    End If
                 ElseIf CurrentTicket.RoomChargeTotal > 0 Then
                     ' This is reached only with no player-card amount. Any positive
                     ' RoomChargeTotal reports ROOM whatever cards exist.
@@ -294,7 +296,9 @@ Partial Public Class RequestProcessor
 
                                 End If
                             Next
-                            If ccDued < CurrentTicket.TotalFee Then
+                            If cnt = 0 Then
+                                paid_method = "CASH"
+                            ElseIf ccDued < CurrentTicket.TotalFee Then
                                 paid_method &= "/CASH"
                             End If
                         End If
@@ -347,7 +351,7 @@ Partial Public Class RequestProcessor
                 Receipt &= "<td align=""left"" style=""padding:2px;"">&nbsp;&nbsp;&nbsp;" & EncodeReceiptText(CurrentTicket.RequestLocationDesc) & "</td>"
                 Receipt &= "</tr>"
 
-                If (date_format.Contains("MM/dd/yyyy")) Then
+                If (date_format.Contains("MM/dd/yyyy") OrElse date_format.Contains("MM-dd-yyyy")) Then
                     Receipt &= "<tr>"
                     Receipt &= "<td align=""right"" style=""padding:2px; font-weight:bold;"">Arrival Date:</td>"
                     Receipt &= "<td align=""left"" style=""padding:2px;"">&nbsp;&nbsp;&nbsp;" & String.Format("{0} {1}", CurrentTicket.ArrivalDateTime.ToString("MM/dd/yyyy"), CurrentTicket.ArrivalDateTime.ToString("HH:mm")) & "</td>"
