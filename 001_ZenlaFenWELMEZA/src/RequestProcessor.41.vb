@@ -116,6 +116,7 @@ Partial Public Class RequestProcessor
                         _log.Info("Calling RequestsDAL.RetrieveTicketInformation")
                         oTicketInformation = oRequestsDAL.RetrieveTicketInformation(ticketParkingTransID, String.Empty, conn)
                         If oTicketInformation Is Nothing Then
+                            procStatusScrub = True
                             Exit Try
                         End If
 
