@@ -39,7 +39,7 @@ Partial Public Class RequestProcessor
             Dim customProviderID As Integer = -1
 
             Dim providerList As List(Of CustomProviderItem) = New SystemHandler.CustomProvidersDAL().RetrieveDefaultCustomProviders(conn)
-            If providerList IsNot Nothing And providerList.Count > 0 Then
+            If providerList IsNot Nothing AndAlso providerList.Count > 0 Then
                 ' Only the first default provider is used. -1 stays when the list is empty.
                 customProviderID = providerList.FirstOrDefault().CustomProviderID
             End If
