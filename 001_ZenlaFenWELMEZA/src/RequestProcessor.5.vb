@@ -139,7 +139,7 @@ Partial Public Class RequestProcessor
                 sConnectionString = CType(Request.Parameters.Item("ConnectionString"), String)
             End If
             If ConfigHandler.GetConfigValue("UseWCFCommunication", False) Then
-                response.Results = SerializationHelpers.Serialize(Of Boolean)(DAL.AddUpdateOrDeletePosting(postingInfo, action, errorCode, Nothing, Nothing, ""))
+                response.Results = SerializationHelpers.Serialize(Of Boolean)(DAL.AddUpdateOrDeletePosting(postingInfo, action, errorCode, Nothing, Nothing, sConnectionString))
             Else
                 response.ResultsObject = CType(DAL.AddUpdateOrDeletePosting(postingInfo, action, errorCode, Nothing, Nothing, sConnectionString), Object)
             End If
@@ -236,121 +236,126 @@ Partial Public Class RequestProcessor
         Dim sReturn As String = "Error"
         Dim iPos As Integer
 
-        If Request.Parameters.ContainsKey("HostIPAddress") Then
-            sHostIPAddress = CType(Request.Parameters.Item("HostIPAddress"), String)
-        End If
-
-        If Request.Parameters.ContainsKey("PortNumber") Then
-            iPortNumber = CType(Request.Parameters.Item("PortNumber"), String)
-        End If
-
-        If Request.Parameters.ContainsKey("BatchMode") Then
-            bBatchMode = CType(Request.Parameters.Item("BatchMode"), Boolean)
-        End If
-
-        response.MethodProcessed = Request.Method
-
-        If (sHostIPAddress <> "" And iPortNumber <> 0) Or bBatchMode Then
-
-            If Not bBatchMode Then
-                tcp.Connect(sHostIPAddress, CInt(iPortNumber))
-                stream = tcp.GetStream()
-            Else
-                tcp = Nothing
+        Try
+            If Request.Parameters.ContainsKey("HostIPAddress") Then
+                sHostIPAddress = CType(Request.Parameters.Item("HostIPAddress"), String)
             End If
 
-            sMessage = "PNG<EOF>"
+            If Request.Parameters.ContainsKey("PortNumber") Then
+                iPortNumber = CType(Request.Parameters.Item("PortNumber"), String)
+            End If
 
-            If Not bBatchMode Then
-                If stream.CanWrite And stream.CanRead Then
-                    Dim msg As Byte() = System.Text.Encoding.ASCII.GetBytes(sMessage)
-                    stream.Write(msg, 0, msg.Length)
+            If Request.Parameters.ContainsKey("BatchMode") Then
+                bBatchMode = CType(Request.Parameters.Item("BatchMode"), Boolean)
+            End If
 
-                    Dim i As Integer = 0
-                    Do While Not stream.DataAvailable And i < 5000
-                        System.Threading.Thread.Sleep(100)
-                        i = i + 100
-                    Loop
-                    Dim bytesRec(tcp.ReceiveBufferSize) As Byte
-                    stream.Read(bytesRec, 0, tcp.ReceiveBufferSize)
-                    sResponse = Trim(System.Text.Encoding.ASCII.GetString(bytesRec))
+            response.MethodProcessed = Request.Method
+
+            If (sHostIPAddress <> "" And iPortNumber <> 0) Or bBatchMode Then
+
+                If Not bBatchMode Then
+                    tcp.Connect(sHostIPAddress, CInt(iPortNumber))
+                    stream = tcp.GetStream()
                 Else
-                    _log.Info(String.Format("sMessage:{0}", sMessage))
-                    response.ResultError = -1
-                    response.Message = "Error: Interface not available for ping transaction."
-                    PingInterface = response
-                    Exit Function
+                    tcp = Nothing
                 End If
-            Else
-                dal = New HotelInterfaceDAL
-                Try
-                    objTransaction = New CVPS_Objects.HotelInterfaceBatchTransaction
-                    objTransaction.Message = sMessage
-                    objTransaction.HotelID = 0
-                    dal.AddUpdateOrDeleteHotelInterfaceBatchTransaction(objTransaction, 1, Nothing)
-                    Dim iTimeOut As Integer = 0
-                    objTransactions = Nothing
-                    Do While iTimeOut < 15000 And String.IsNullOrEmpty(sResponse)
-                        If Not objTransaction Is Nothing Then
-                            If objTransaction.TransactionID > 0 Then
-                                objTransactions = dal.RetrieveHotelInterfaceBatchTransactions(0, 0, CType(objTransaction.TransactionID, Integer), "")
-                                If Not objTransactions Is Nothing Then
-                                    If objTransactions.Count > 0 Then
-                                        sResponse = objTransactions(0).Response
+
+                sMessage = "PNG<EOF>"
+
+                If Not bBatchMode Then
+                    If stream.CanWrite And stream.CanRead Then
+                        Dim msg As Byte() = System.Text.Encoding.ASCII.GetBytes(sMessage)
+                        stream.Write(msg, 0, msg.Length)
+
+                        Dim i As Integer = 0
+                        Do While Not stream.DataAvailable And i < 5000
+                            System.Threading.Thread.Sleep(100)
+                            i = i + 100
+                        Loop
+                        Dim bytesRec(tcp.ReceiveBufferSize) As Byte
+                        stream.Read(bytesRec, 0, tcp.ReceiveBufferSize)
+                        sResponse = Trim(System.Text.Encoding.ASCII.GetString(bytesRec))
+                    Else
+                        _log.Info(String.Format("sMessage:{0}", sMessage))
+                        response.ResultError = -1
+                        response.Message = "Error: Interface not available for ping transaction."
+                        PingInterface = response
+                        Exit Function
+                    End If
+                Else
+                    dal = New HotelInterfaceDAL
+                    Try
+                        objTransaction = New CVPS_Objects.HotelInterfaceBatchTransaction
+                        objTransaction.Message = sMessage
+                        objTransaction.HotelID = 0
+                        dal.AddUpdateOrDeleteHotelInterfaceBatchTransaction(objTransaction, 1, Nothing)
+                        Dim iTimeOut As Integer = 0
+                        objTransactions = Nothing
+                        Do While iTimeOut < 15000 And String.IsNullOrEmpty(sResponse)
+                            If Not objTransaction Is Nothing Then
+                                If objTransaction.TransactionID > 0 Then
+                                    objTransactions = dal.RetrieveHotelInterfaceBatchTransactions(0, 0, CType(objTransaction.TransactionID, Integer), "")
+                                    If Not objTransactions Is Nothing Then
+                                        If objTransactions.Count > 0 Then
+                                            sResponse = objTransactions(0).Response
+                                        End If
                                     End If
                                 End If
                             End If
-                        End If
-                        System.Threading.Thread.Sleep(250)
-                        iTimeOut = iTimeOut + 250
-                    Loop
-                Catch ex As Exception
-                    _log.Error("Error adding ping message to database (batch mode). ", ex)
+                            System.Threading.Thread.Sleep(250)
+                            iTimeOut = iTimeOut + 250
+                        Loop
+                    Catch ex As Exception
+                        _log.Error("Error adding ping message to database (batch mode). ", ex)
+                        response.ResultError = -1
+                        response.Message = "Error: Interface not available for ping transaction."
+                        PingInterface = response
+                        Exit Function
+                    Finally
+                        dal = Nothing
+                    End Try
+                End If
+
+                If Not String.IsNullOrEmpty(sResponse) Then
+                    If sResponse.Contains("|RCNT|0|") Then
+                        iPos = InStr(sResponse, "|RCNT|0|")
+                    End If
+                    If iPos = 0 Then
+                        sResponse = ""
+                    Else
+                        sResponse = Mid(sResponse, 1, iPos + 7)
+                    End If
+                    Dim sSUCC As String = ParseInterfaceResponse(sResponse, "SUCC|", False)
+                    If sSUCC = "Y" Then
+                        sReturn = "Success:" & ParseInterfaceResponse(sResponse, "APPM|", False)
+                        _log.Info(String.Format("Success:{0}", sReturn))
+                    Else
+                        sReturn = "Error:No"
+                        _log.Info(String.Format("Error:{0}", sReturn))
+                    End If
+
+                    response.ResultError = 0
+                    response.Message = sReturn
+                Else
+                    _log.Info(String.Format("sMessage:{0}:No response", sMessage))
                     response.ResultError = -1
-                    response.Message = "Error: Interface not available for ping transaction."
+                    response.Message = "Error: No response from interface."
                     PingInterface = response
                     Exit Function
-                Finally
-                    dal = Nothing
-                End Try
-            End If
-
-            If Not String.IsNullOrEmpty(sResponse) Then
-                If sResponse.Contains("|RCNT|0|") Then
-                    iPos = InStr(sResponse, "|RCNT|0|")
                 End If
-                If iPos = 0 Then
-                    sResponse = ""
-                Else
-                    sResponse = Mid(sResponse, 1, iPos + 7)
-                End If
-                Dim sSUCC As String = ParseInterfaceResponse(sResponse, "SUCC|", False)
-                If sSUCC = "Y" Then
-                    sReturn = "Success:" & ParseInterfaceResponse(sResponse, "APPM|", False)
-                    _log.Info(String.Format("Success:{0}", sReturn))
-                Else
-                    sReturn = "Error:No"
-                    _log.Info(String.Format("Error:{0}", sReturn))
-                End If
-
-                response.ResultError = 0
-                response.Message = sReturn
             Else
-                _log.Info(String.Format("sMessage:{0}:No response", sMessage))
+                _log.Info(String.Format("sMessage:{0}", sMessage))
                 response.ResultError = -1
-                response.Message = "Error: No response from interface."
+                response.Message = "Error: Interface not available for accounting transaction. sHostIPAddress = Empty And iPortNumber = 0 "
                 PingInterface = response
                 Exit Function
             End If
-        Else
-            _log.Info(String.Format("sMessage:{0}", sMessage))
-            response.ResultError = -1
-            response.Message = "Error: Interface not available for accounting transaction. sHostIPAddress = Empty And iPortNumber = 0 "
-            PingInterface = response
-            Exit Function
-        End If
 
-        PingInterface = response
+            PingInterface = response
+        Finally
+            If stream IsNot Nothing Then stream.Close()
+            If tcp IsNot Nothing Then tcp.Close()
+        End Try
     End Function
 
     '''-----------------------------------------------------------------------------
