@@ -44,9 +44,9 @@ Partial Public Class RequestProcessor
         ' Retrieve the Discount Sold
         Try
 
-            ' The issue ID wins whenever it is non-zero, and any ValidationID supplied with it
+            ' The issue ID wins whenever it is positive, and any ValidationID supplied with it
             ' is ignored. The key not in use is passed to the DAL as -1.
-            If lDiscountissueID <> 0 Then
+            If lDiscountissueID > 0 Then
 
                 ' The flag is read on every call and defaults to False. When True, only
                 ' Results is filled, with the serialized value. When False, only ResultsObject
