@@ -232,8 +232,8 @@ Partial Public Class RequestProcessor
 
             objConfigList = objConfigDAL.GetConfigByKeyPrefix("cc_", -1, False, Nothing, strConnectString)
 
-            Dim objConfigItem As ConfigSystemItem = objConfigDAL.GetConfigByKey("cc_processing_program_local", "", intDeviceID, Nothing, "")
-            Dim objConfigDefault As ConfigSystemItem = objConfigDAL.GetConfigByKey("cc_processing_program", "", -1, Nothing, "")
+            Dim objConfigItem As ConfigSystemItem = objConfigDAL.GetConfigByKey("cc_processing_program_local", "", intDeviceID, Nothing, strConnectString)
+            Dim objConfigDefault As ConfigSystemItem = objConfigDAL.GetConfigByKey("cc_processing_program", "", -1, Nothing, strConnectString)
 
             If objConfigItem IsNot Nothing Then
                 strCreditCardPOSType = objConfigItem.ConfigValue
