@@ -222,8 +222,8 @@ Partial Public Class RequestProcessor
     End Function
 
     ''' <summary>
-    ''' Unlike every other handler in this file, this one ignores UseWCFCommunication and always
-    ''' fills ResultsObject, never the serialized Results field.
+    ''' Like the other handlers in this file, this one honours UseWCFCommunication and fills
+    ''' either the serialized Results field or ResultsObject.
     ''' </summary>
     Private Function AddUpdateOrDeleteLocation(ByVal Request As CVPSRequest) As CVPSResponse
         Dim Response As New CVPSResponse
@@ -249,7 +249,11 @@ Partial Public Class RequestProcessor
             End If
 
             'Call the DAL to perfom the database tasks
-            Response.ResultsObject = LocationDAL.AddUpdateOrDeleteLocation(Location, CInt(action), aui.FirstName + " " + aui.LastName)
+            If ConfigHandler.GetConfigValue("UseWCFCommunication", False) = True Then
+                Response.Results = SerializationHelpers.Serialize(LocationDAL.AddUpdateOrDeleteLocation(Location, CInt(action), aui.FirstName + " " + aui.LastName))
+            Else
+                Response.ResultsObject = LocationDAL.AddUpdateOrDeleteLocation(Location, CInt(action), aui.FirstName + " " + aui.LastName)
+            End If
 
 
             Response.MethodProcessed = Request.Method
