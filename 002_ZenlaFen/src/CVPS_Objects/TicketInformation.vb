@@ -673,8 +673,6 @@ Public Class TicketInformation
         _GarageExitLocationID = 0
         _ExpiredDate = Date.MinValue
         _Notes = String.Empty
-        _Discounts = Nothing
-        _Services = Nothing
         _FreeDays = 0
         _PaidDays = 0
         ' These assignments run after the ones at the top of the constructor, so the instances set
