@@ -126,6 +126,7 @@ Public Class IncidentReport
         _ValetTeamMembersInvolved = String.Empty
         _WhatHappenedCustomerVersion = String.Empty
         _WhatHappenedValetVersion = String.Empty
+        _FollowUpResolution = String.Empty
         ' Images stays Nothing until a caller assigns a table, so readers must test for Nothing
         ' before touching rows.
         _Images = Nothing
