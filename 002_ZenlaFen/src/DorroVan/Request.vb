@@ -15,6 +15,7 @@ Namespace CVPS_Objects
         ''' RaiseEvent does nothing when no handler is attached. Setters can therefore fire it
         ''' without a null check, and the object works outside any binding.
         ''' </summary>
+        <NonSerialized()>
         Public Event PropertyChanged As PropertyChangedEventHandler Implements INotifyPropertyChanged.PropertyChanged
         Private Sub NotifyPropertyChanged(ByVal info As [String])
             RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs(info))
@@ -264,6 +265,7 @@ Namespace CVPS_Objects
             Set(value As String)
                 _RequestStatus = value
                 RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("RequestStatus"))
+                RaiseEvent PropertyChanged(Me, New PropertyChangedEventArgs("RequestStatusColor"))
             End Set
         End Property
 
