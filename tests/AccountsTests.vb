@@ -112,6 +112,8 @@ Public Class AccountsTests
         Dim aui As New AuthenticatedUserInformation With {.FirstName = "Ann", .LastName = Tag}
         Dim added As CVPSResponse = MasterDataTests.Remote("AddUpdateOrDeleteLocation", "Action", CInt(Actions.Insert), "Location", New Location With {.LocationDesc = "Gate " & Tag}, "AUI", aui)
         Assert.True(added.ResultError = 0, added.Message)
+        Assert.Equal("AddUpdateOrDeleteLocation", added.MethodProcessed)
+        Assert.True(MasterDataTests.Result(Of Boolean)(added))
         Assert.Contains(MasterDataTests.Result(Of List(Of Location))(MasterDataTests.Remote("RetrieveLocations")), Function(l) l.LocationDesc = "Gate " & Tag)
 
         Dim app As Integer = NewApplication()

@@ -30,6 +30,7 @@ Public Class ProcessRequest
         NewResponse.Parameters = Response.Parameters
         NewResponse.ResultError = Response.ResultError
         NewResponse.Results = Response.Results
+        NewResponse.MethodProcessed = Response.MethodProcessed
         Response = Nothing
         Return NewResponse
     End Function
