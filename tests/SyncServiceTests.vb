@@ -105,6 +105,8 @@ Public Class SyncServiceTests
         Dim uploaded As List(Of Driver) = Service.UploadDrivers(Lot, ToXml(drivers))
         Dim masterID As Long = uploaded.Single().MasterDriverID
         Assert.True(masterID > 0)
+        Dim unknown As DataTable = ConnectionHelper.ConvertTo(New List(Of Driver) From {New Driver With {.MasterDriverID = masterID + 1000000, .FirstName = "Bo", .LastName = Lot}})
+        Assert.Empty(Service.UploadDrivers(Lot, ToXml(unknown)))
 
         Assert.Contains(Lot, Service.RetrieveVehiclesAndDriversByLotID(Lot).XML)
         Assert.True(Service.UpdateVehicleDriverWithSync(Lot, masterID, 0, ""))

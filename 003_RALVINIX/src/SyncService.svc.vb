@@ -312,7 +312,11 @@ Public Class SyncService
 
                                 If lDrivers.Count > 0 Then
 
+                                    Dim failedDrivers As New List(Of Driver)
+
                                     For Each _driver As Driver In lDrivers
+
+                                        Dim saved As Boolean = False
 
                                         Try
 
@@ -326,10 +330,10 @@ Public Class SyncService
                                             m_log.Info(String.Format("{0} : {1}", "LotID", LotID))
 
                                             If _driver.MasterDriverID > 0 Then
-                                                mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, 2, "WCF_Service", 0, Nothing, Nothing, LotID)
+                                                saved = mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, 2, "WCF_Service", 0, Nothing, Nothing, LotID)
                                                 m_log.Info("After Update DAL.AddUpdateOrDeleteDriver")
                                             Else
-                                                mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, 1, "WCF_Service", 0, Nothing, Nothing, LotID)
+                                                saved = mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, 1, "WCF_Service", 0, Nothing, Nothing, LotID)
                                                 m_log.Info("After Insert DAL.AddUpdateOrDeleteDriver")
                                             End If
 
@@ -339,6 +343,12 @@ Public Class SyncService
                                             m_log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
                                         End Try
 
+                                        If Not saved Then failedDrivers.Add(_driver)
+
+                                    Next
+
+                                    For Each _failed As Driver In failedDrivers
+                                        lDrivers.Remove(_failed)
                                     Next
 
                                 Else
@@ -854,6 +864,7 @@ Public Class SyncService
         Catch ex As Exception
             m_log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
             strResult = ex.Message
+            response = Nothing
         Finally
             mDal = Nothing
             ds = Nothing
@@ -1175,9 +1186,11 @@ Public Class SyncService
 
                                 If lparkings.Count > 0 Then
 
+                                    Dim failedParkings As New List(Of TicketInformation)
+
                                     For Each _pk As TicketInformation In lparkings
 
-                                        Dim id As Boolean
+                                        Dim id As Boolean = False
 
                                         Try
 
@@ -1202,6 +1215,12 @@ Public Class SyncService
                                             m_log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
                                         End Try
 
+                                        If Not id Then failedParkings.Add(_pk)
+
+                                    Next
+
+                                    For Each _failed As TicketInformation In failedParkings
+                                        lparkings.Remove(_failed)
                                     Next
 
                                 Else
