@@ -111,6 +111,8 @@ Public Class WebServicesV1Tests
         Using client As New WebClient()
             Dim answer As String = client.DownloadString(String.Format("http://127.0.0.1:8088/WebServicesV1.1.aspx?op=ticketrequest&TicketNumber={0}&LocationID={1}&SMSNumber=&IsHotelCheckOut=false", ticket.TicketNumber, LocationID))
             Assert.Equal(ticket.ParkingTransID.ToString(), Field(answer, "confirmation"))
+            answer = client.DownloadString("http://127.0.0.1:8088/WebServicesV1.1.aspx?op=ticketrequest&TicketNumber=1&LocationID=x%22y")
+            Assert.Matches("^\{""error"":""-1005"",""message"":""([^""\\]|\\.)*""\}$", answer)
         End Using
         Assert.True(Stored(ticket).IsCallInRequest)
     End Sub

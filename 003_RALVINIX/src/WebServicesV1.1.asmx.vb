@@ -43,11 +43,12 @@ Public Class WebServicesV11
 
 
         Catch ex As Exception
-            errstr = "{""error"":""-1005"",""message"":""" & ex.Message & """}"
+            Response.Write("{""error"":""-1005"",""message"":""" & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message) & """}")
+            Return
         Finally
             ws = Nothing
         End Try
-        ' Every backslash in the service reply or error text is doubled before writing.
+        ' Every backslash in the service reply is doubled before writing.
         Response.Write(errstr.replace("\", "\\"))
     End Sub
 
