@@ -47,8 +47,14 @@ Public NotInheritable Class ElriRia
         Dim iTimeoutCount As Integer
         Dim bContinue As Boolean = True
 
-        VoidClient.Connect(sHostIPAddress, iPortNumber)
-        VoidStream = VoidClient.GetStream
+        Try
+            VoidClient.Connect(sHostIPAddress, iPortNumber)
+            VoidStream = VoidClient.GetStream
+        Catch ex As Exception
+            sShortResponse &= " problem with void - " & ex.ToString
+            VoidClient.Close()
+            Return False
+        End Try
 
         iLRC = 0
         For iCharCount = 1 To sVoidTransaction.Length
@@ -87,6 +93,7 @@ Public NotInheritable Class ElriRia
                                 Dim sTempResponse = Encoding.ASCII.GetString(TempBuffer)
 
                                 sVoidResponse = sTempResponse
+                                AutoVoid = True
                             End If
                         Else
                             sShortResponse &= " problem with void - "
@@ -122,6 +129,7 @@ Public NotInheritable Class ElriRia
                             Dim sTempResponse = Encoding.ASCII.GetString(TempBuffer)
 
                             sVoidResponse = sTempResponse
+                            AutoVoid = True
                         End If
                     Else
                         sShortResponse &= " problem with void - "
@@ -300,7 +308,7 @@ Public NotInheritable Class ElriRia
                                                 sSignOnDrawer &= "</XML_FILE>"
 
                                                 sendBytes = Encoding.ASCII.GetBytes(sSignOnDrawer)             'Encodes the text and gets the bytes we will send across the network
-                                                SettlementStream.Write(sendBytes, 0, sendBytes.Length)              'Writes across the network
+                                                SETTLESecureStream.Write(sendBytes, 0, sendBytes.Length)              'Writes across the network
                                                 iTimeout = 0
 
                                                 sMainResult &= " - Sent X2"
@@ -600,7 +608,7 @@ Public NotInheritable Class ElriRia
                         RESULT = SearchFieldCode(recs, "1003")
                         Dim RESPMSG As String = SearchFieldCode(recs, "1004")
                     End If
-                    If Not String.IsNullOrEmpty(RESULT) And RESULT.ToUpper() = "0000" Then
+                    If Not String.IsNullOrEmpty(RESULT) AndAlso RESULT.ToUpper() = "0000" Then
                         sShortResponse = SearchFieldCode(recs, "0006")
                         sUniqueID = SearchFieldCode(recs, "0003")
                         sResponse = SearchFieldCode(recs, "7007")
@@ -613,7 +621,9 @@ Public NotInheritable Class ElriRia
 
 
                 Catch ex As Exception
-
+                    sResponse = ex.ToString
+                    sShortResponse = "Program Error"
+                    GetToken = False
                 End Try
 
             Case "Shift4"
@@ -693,6 +703,7 @@ Public NotInheritable Class ElriRia
                             Dim b2() As Byte
 
                             b2 = New Byte(TokenClient.ReceiveBufferSize) {}
+                            tokenSecureStream.ReadTimeout = _Timeout
 
                             Do While iTimeoutSpot <= 3 And bTokenResponseReceived = False And iTimeoutTotalCount < 85000
 
@@ -1098,7 +1109,7 @@ Public NotInheritable Class ElriRia
                         If Not bIsTestTransaction Then
                             If getTokenResultToken.ReturnCode = 0 Then
                                 sShortResponse = getTokenResultToken.ReturnText
-                                sResponse = getTokenResultToken.TokenNo
+                                sUniqueID = getTokenResultToken.TokenNo
                                 GetToken = True
                             Else
                                 sShortResponse = getTokenResultToken.ReturnText
@@ -1109,7 +1120,7 @@ Public NotInheritable Class ElriRia
                         Else
                             If getTokenUATResultToken.ReturnCode = 0 Then
                                 sShortResponse = getTokenUATResultToken.ReturnText
-                                sResponse = getTokenUATResultToken.TokenNo
+                                sUniqueID = getTokenUATResultToken.TokenNo
                                 GetToken = True
                             Else
                                 sShortResponse = getTokenUATResultToken.ReturnText
