@@ -77,9 +77,9 @@ Public Class CacheSimple
     ''' <param name="objDataToCache">Object to cache.</param>
     <DebuggerStepThrough()>
     Public Sub CacheData(ByVal strUniqueKey As String, ByVal objDataToCache As Object)
-        ' The lock is taken on this instance, while the cache and the dependency list behind it
-        ' are shared by all instances.
-        SyncLock Me
+        ' The lock is taken on the shared cache's SyncRoot, which also guards the shared
+        ' dependency list for all instances.
+        SyncLock Cache.SyncRoot
             Dim cacheItem As CacheItem = Nothing
             Dim expirationDtm As Date = GetExpirationDateTime()
             ' This is the running application's configuration file. Watching it means that editing
@@ -98,7 +98,7 @@ Public Class CacheSimple
                     Dependencies.Add(newDependency)
                 Else
                     'Replace the dependency with the new one.
-                    Dependencies.Remove(Dependencies.OfType(Of StaticDependency).ToList.Find(Function(obj) obj.Key.Equals(strUniqueKey)))
+                    ReleaseDependency(strUniqueKey)
                     Dependencies.Add(newDependency)
                 End If
             End If
@@ -136,7 +136,7 @@ Public Class CacheSimple
     Public Sub CacheData(ByVal strUniqueKey As String, ByVal objDataToCache As Object, ByVal expirationMinutes As Integer)
         ' Expiry comes from the caller's minutes. Zero or less gives Date.MaxValue, meaning no
         ' timer.
-        SyncLock Me
+        SyncLock Cache.SyncRoot
             Dim cacheItem As CacheItem = Nothing
             Dim expirationDtm As Date = GetExpirationDateTime(expirationMinutes)
             Dim configPath As String = AppDomain.CurrentDomain.SetupInformation.ConfigurationFile
@@ -152,7 +152,7 @@ Public Class CacheSimple
                     Dependencies.Add(newDependency)
                 Else
                     'Replace the dependency with the new one.
-                    Dependencies.Remove(Dependencies.OfType(Of StaticDependency).ToList.Find(Function(obj) obj.Key.Equals(strUniqueKey)))
+                    ReleaseDependency(strUniqueKey)
                     Dependencies.Add(newDependency)
                 End If
             End If
@@ -180,8 +180,11 @@ Public Class CacheSimple
     ''' <param name="strUniqueKey">String containing the unique key name for this object.</param>
     <DebuggerStepThrough()>
     Public Sub CacheRemove(ByVal strUniqueKey As String)
-        ' Only the Hashtable entry is removed. Any dependency for the key stays in the
-        ' Dependencies list.
+        ' The Hashtable entry is removed, and any dependency for the key is taken out of the
+        ' Dependencies list and released.
+        SyncLock Cache.SyncRoot
+            ReleaseDependency(strUniqueKey)
+        End SyncLock
         Try
             ' If the data is present, clear it from the cache.
             Cache.Remove(strUniqueKey)
@@ -218,7 +221,7 @@ Public Class CacheSimple
     Public Function GetCacheKeys() As ArrayList
         Dim returnKeys As New ArrayList
 
-        For Each deKey As String In _hydCache.Keys
+        For Each deKey As String In Cache.Keys
             returnKeys.Add(deKey)
         Next
         Return returnKeys
@@ -232,11 +235,11 @@ Public Class CacheSimple
     <DebuggerStepThrough()>
     Private Sub SDPDependency_Expired(ByVal sender As Object, ByVal e As EventArgs)
         ' This runs on the timer's or the file watcher's thread, not the caller's, which is why it
-        ' locks each collection's SyncRoot.
+        ' locks the cache's SyncRoot, the same lock CacheData takes.
         Dim sdpDependency As StaticDependency = TryCast(sender, StaticDependency)
         If (sdpDependency IsNot Nothing) Then
             'Remove the dependency from the dependency list.
-            SyncLock Dependencies.SyncRoot
+            SyncLock Cache.SyncRoot
                 Dependencies.Remove(sdpDependency)
             End SyncLock
             SyncLock Cache.SyncRoot
@@ -246,6 +249,18 @@ Public Class CacheSimple
             ' reaches the cache.
             RemoveHandler sdpDependency.Expired, AddressOf SDPDependency_Expired
             sdpDependency.Dispose()
+        End If
+    End Sub
+
+    ''' <summary>
+    ''' Takes the dependency for a key out of the list, unhooks it and disposes it.
+    ''' </summary>
+    Private Sub ReleaseDependency(ByVal strUniqueKey As String)
+        Dim oldDependency As StaticDependency = Dependencies.OfType(Of StaticDependency).ToList.Find(Function(obj) obj.Key.Equals(strUniqueKey))
+        If (oldDependency IsNot Nothing) Then
+            Dependencies.Remove(oldDependency)
+            RemoveHandler oldDependency.Expired, AddressOf SDPDependency_Expired
+            oldDependency.Dispose()
         End If
     End Sub
 
@@ -324,8 +339,9 @@ Public Class CacheSimple
         ''' </value>
         Friend ReadOnly Property LastAccessed() As DateTime
             Get
+                Dim dteLastAccessed As DateTime = _dteLastAccessed
                 Touch()
-                Return _dteLastAccessed
+                Return dteLastAccessed
             End Get
         End Property
         ''' <summary>
@@ -464,10 +480,13 @@ Public Class CacheSimple
                 RemoveHandler ExpirationFileWatcher.Changed, AddressOf ExpirationFileWatcher_Changed
                 RemoveHandler ExpirationFileWatcher.Deleted, AddressOf ExpirationFileWatcher_Deleted
                 RemoveHandler ExpirationFileWatcher.Renamed, AddressOf ExpirationFileWatcher_Renamed
+                ExpirationFileWatcher.Dispose()
                 ExpirationFileWatcher = Nothing
             End If
             If (ExpirationTimer IsNot Nothing) Then
                 RemoveHandler ExpirationTimer.Elapsed, AddressOf ExpirationTimer_Elapsed
+                ExpirationTimer.Stop()
+                ExpirationTimer.Dispose()
                 ExpirationTimer = Nothing
             End If
 
