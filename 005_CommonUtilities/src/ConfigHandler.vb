@@ -80,8 +80,8 @@ Public Class ConfigHandler
     End Function
     Public Shared Sub WriteSetting(ByVal key As String, ByVal value As String, Optional ForRequestMonitor As Boolean = False)
         Dim xmldoc As XmlDocument = loadConfigDocument()
-        ' Any error inside this Try, including a missing appSettings section, is swallowed, and
-        ' the setting is then not written.
+        ' Any error inside this Try, including a missing appSettings section, is passed on to the
+        ' caller, and the setting is then not written.
         Try
 
             ' ForRequestMonitor selects the monitor program's config file for both the load and
@@ -115,12 +115,12 @@ Public Class ConfigHandler
                 xmldoc.Save(getConfigFilePathRM)
             End If
 
-            If key.Equals("PropertyID") Then
+            If key.Equals("PropertyID") AndAlso ForRequestMonitor.Equals(False) Then
                 _PropertyID = value
             End If
 
         Catch ex As Exception
-
+            Throw
         End Try
     End Sub
 
