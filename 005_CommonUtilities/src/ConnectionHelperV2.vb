@@ -182,6 +182,7 @@ Public Class ConnectionHelperV2
                     Else ' if a deadlock happends we will retry
                         'to allow other transactions to continue before retrying
                         Threading.Thread.Sleep(_MillisecondsToWaitDeadLock)
+                        If numberOfTries = _NumberOfTries Then Throw
                     End If
                 End Try
             Next
@@ -353,7 +354,7 @@ Public Class ConnectionHelperV2
                 dr.Close()
                 dr.Dispose()
                 dr = Nothing
-                conn.Close()
+                cmd.Connection.Close()
             End Using
         Catch ex As Exception
             Throw ex
@@ -610,7 +611,7 @@ Public Class ConnectionHelperV2
                 Next
             End If
         Catch ex As Exception
-            _log.Error(String.Format("Project:CommonUtilities, Class: ConnectionHelper. Method:  Public  Function ConvertTo(ByVal rows As List(Of DataRow), ByVal t As Type) As List(Of Object).", ex.Message))
+            _log.Error(String.Format("Project:CommonUtilities, Class: ConnectionHelper. Method:  Public  Function ConvertTo(ByVal rows As List(Of DataRow), ByVal t As Type) As List(Of Object). Exception{0}.", ex.Message))
             list = Nothing
         End Try
 
@@ -976,7 +977,7 @@ Public Class ConnectionHelperV2
         ' No Connect Timeout is given, so the SqlClient default of 15 seconds applies. Only
         ' failures from Open return False. A string the SqlConnection constructor rejects throws
         ' from GetConnection before the Try.
-        Dim conn_str As String = String.Format("Data Source={0};Initial Catalog={1};User ID={2};Password={3};Integrated Security=False;", Server, Database, User, Password)
+        Dim conn_str As String = (New SqlConnectionStringBuilder() With {.DataSource = If(Server, ""), .InitialCatalog = If(Database, ""), .UserID = If(User, ""), .Password = If(Password, ""), .IntegratedSecurity = False}).ConnectionString
         Dim _conn As SqlConnection = GetConnection(conn_str)
         Dim Connect As Boolean = False
 
