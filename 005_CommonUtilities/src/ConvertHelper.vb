@@ -9,14 +9,14 @@ Public Class ConvertHelper
         Dim dt As New DataTable()
 
         For Each info As PropertyInfo In GetType(T).GetProperties
-            dt.Columns.Add(New DataColumn(info.Name, info.PropertyType))
+            dt.Columns.Add(New DataColumn(info.Name, If(Nullable.GetUnderlyingType(info.PropertyType), info.PropertyType)))
         Next
 
         For Each item As T In list
             Dim row As DataRow = dt.NewRow()
 
             For Each info As PropertyInfo In GetType(T).GetProperties
-                row(info.Name) = info.GetValue(item, Nothing)
+                row(info.Name) = If(info.GetValue(item, Nothing), DBNull.Value)
             Next
 
             dt.Rows.Add(row)
@@ -75,8 +75,11 @@ Public Class ConvertHelper
         Dim temp As String = strDate.Replace("/", "-")
         Try
             Dim parts() As String = temp.Split("-")
-            ' This swaps the first two fields, so "05-03-2024" gives "03/05/2024". Input with
-            ' fewer than three fields returns Nothing.
+            ' A day-first format keeps the field order. Otherwise this swaps the first two fields,
+            ' so "05-03-2024" gives "03/05/2024". Input with fewer than three fields returns Nothing.
+            If (Format IsNot Nothing AndAlso Format.StartsWith("d", StringComparison.OrdinalIgnoreCase)) Then
+                Return parts(0) & "/" & parts(1) & "/" & parts(2)
+            End If
             Return parts(1) & "/" & parts(0) & "/" & parts(2)
         Catch ex As Exception
             Return Nothing
