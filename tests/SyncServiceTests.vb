@@ -69,9 +69,11 @@ Public Class SyncServiceTests
         drivers.Columns.Add("TableName") : drivers.Columns.Add("LocationNumber") : drivers.Columns.Add("DriverID", GetType(Long))
         drivers.Columns.Add("LastName") : drivers.Columns.Add("Sync", GetType(Boolean)) : drivers.Columns.Add("TimeStamp", GetType(Long))
         drivers.Rows.Add("val.Drivers", Lot, 3, "Cole", True, 42)
+        drivers.Rows.Add("val.Drivers", Lot, 4, "O'Neil", True, 43)
         Dim upload As DataSetXML = ToXml(drivers)
         Service.SyncDataMining(Lot, upload.XMLSchema, upload.XML)
-        Assert.Equal("Cole", Scalar("SELECT LastName FROM val.Drivers WHERE LocationNumber = @p0", Lot))
+        Assert.Equal("Cole", Scalar("SELECT LastName FROM val.Drivers WHERE LocationNumber = @p0 AND DriverID = @p1", Lot, 3))
+        Assert.Equal("O'Neil", Scalar("SELECT LastName FROM val.Drivers WHERE LocationNumber = @p0 AND DriverID = @p1", Lot, 4))
     End Sub
 
     <Fact>

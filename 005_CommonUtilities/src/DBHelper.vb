@@ -72,11 +72,15 @@ Public Class DBHelper
     End Function
 
     Shared Function ToDecimal(ByVal value As Object) As Decimal
-        Return ToDecimal(value, Decimal.MinValue)
+        Try
+            Return Convert.ToDecimal(value)
+        Catch
+            Return Decimal.MinValue
+        End Try
     End Function
 
     Shared Function ToDateTime(ByVal value As Object, ByVal nullValue As Date) As Date
-        If (value Is Nothing) Then
+        If (value Is Nothing OrElse value Is DBNull.Value) Then
             Return nullValue
         End If
 
@@ -157,7 +161,7 @@ Public Class DBHelper
     End Function
 
     Shared Function ToBool(ByVal value As Object) As Boolean
-        Return ToBool(IIf(String.IsNullOrEmpty(value), False, value), False)
+        Return ToBool(IIf(value Is DBNull.Value OrElse String.IsNullOrEmpty(value), False, value), False)
     End Function
 
     Shared Function ToEnum(ByVal value As Object, ByVal enumType As System.Type) As Object
@@ -237,7 +241,7 @@ Public Class DBHelper
         param.DbType = DbType.Double
         param.Direction = ParameterDirection.Input
         param.ParameterName = paramName
-        param.SqlDbType = SqlDbType.Money
+        param.SqlDbType = SqlDbType.Float
         If o = Double.MinValue Then
             param.Value = DBNull.Value
         Else
@@ -251,7 +255,7 @@ Public Class DBHelper
         param.DbType = DbType.DateTime
         param.Direction = ParameterDirection.Input
         param.ParameterName = paramName
-        param.SqlDbType = System.Data.SqlDbType.Date
+        param.SqlDbType = System.Data.SqlDbType.DateTime2
         If o <= DateTime.Parse("1/1/1970") Then
             param.Value = DBNull.Value
         Else
@@ -535,10 +539,12 @@ Public Class DBHelper
             text = "NULL"
         ElseIf (column.DataType Is GetType(Boolean)) Then
             text = If(CBool(row(column.ColumnName)), "1", "0")
-        ElseIf (column.DataType Is GetType(String) OrElse column.DataType Is GetType(Date)) Then
-            text = "'" + row(column.ColumnName).ToString().Replace("'", "´") + "'"
+        ElseIf (column.DataType Is GetType(Date)) Then
+            text = "'" + CDate(row(column.ColumnName)).ToString("yyyy-MM-ddTHH:mm:ss.fff", System.Globalization.CultureInfo.InvariantCulture) + "'"
+        ElseIf (column.DataType Is GetType(String)) Then
+            text = "N'" + row(column.ColumnName).ToString().Replace("'", "''") + "'"
         ElseIf IsNumericType(column.DataType) Then
-            text = row(column.ColumnName).ToString()
+            text = Convert.ToString(row(column.ColumnName), System.Globalization.CultureInfo.InvariantCulture)
         Else
             text = "'" + row(column.ColumnName).ToString().Replace("'", "´") + "'"
         End If
