@@ -247,7 +247,7 @@ Public Class GenericDALv2(Of K As Class)
         Dim ch As New ConnectionHelperV2
         StopWatchStart()
         Try
-            cmd.CommandTimeout = 2000
+            If cmd.CommandTimeout < 10000 Then cmd.CommandTimeout = 10000
             Return ConvertObjectToT(Of T)(ch.ExecuteRowReturningCommand(cmd, GetType(T), CStr(IIf(Not String.IsNullOrEmpty(connection_string), connection_string, ch.DefaultConnectionString))))
         Catch ex As Exception
             Throw ex
@@ -542,7 +542,7 @@ Public Class GenericDALv2(Of K As Class)
                         builder.AppendLine((If(sp.Direction = ParameterDirection.Output, "null", ParameterValueForSQL(sp))) & ";")
                     End If
                 Next
-                builder.AppendLine("exec [" & sc.CommandText & "]")
+                builder.AppendLine("exec @return_value = [" & sc.CommandText & "]")
 
                 For Each sp As SqlParameter In sc.Parameters
                     ' ReturnValue parameters are left out of the argument list. Every other
