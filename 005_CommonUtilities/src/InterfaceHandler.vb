@@ -60,72 +60,82 @@ Public Class InterfaceHandler
         Dim i As Integer
         Dim ReceiveBytes() As Byte
         Dim RecBytes As Integer
+        Try
 
-        If sHostIPAddress <> "" And iPortNumber <> 0 Then
-            tcp.Connect(sHostIPAddress, iPortNumber)
+            If sHostIPAddress <> "" And iPortNumber <> 0 Then
+                tcp.Connect(sHostIPAddress, iPortNumber)
 
-            ns = tcp.GetStream
+                ns = tcp.GetStream
+                ns.ReadTimeout = 5000
 
-            If ns.CanWrite And ns.CanRead Then
-                ' Do a simple write.
-                sMessage = "PNG<EOF>"
-                BytesToSend = Encoding.ASCII.GetBytes(sMessage)
-                ns.Write(BytesToSend, 0, BytesToSend.Length)
+                If ns.CanWrite And ns.CanRead Then
+                    ' Do a simple write.
+                    sMessage = "PNG<EOF>"
+                    BytesToSend = Encoding.ASCII.GetBytes(sMessage)
+                    ns.Write(BytesToSend, 0, BytesToSend.Length)
 
-                ' Read the NetworkStream into a byte buffera.
-                ' if the interface has bytes for us, exits loop
-                i = 0
-                ' Polls every 100 ms and i counts milliseconds, so waiting stops after about 5
-                ' seconds and the read happens anyway.
-                While Not ns.DataAvailable And i < 5000
-                    System.Threading.Thread.Sleep(100)
-                    i += 100
-                End While
+                    ' Read the NetworkStream into a byte buffera.
+                    ' if the interface has bytes for us, exits loop
+                    i = 0
+                    ' Polls every 100 ms and i counts milliseconds, so waiting stops after about 5
+                    ' seconds and the read happens anyway.
+                    While Not ns.DataAvailable And i < 5000
+                        System.Threading.Thread.Sleep(100)
+                        i += 100
+                    End While
 
-                ' A VB array bound is the upper index, so this buffer holds ReceiveBufferSize + 1
-                ' bytes.
-                ReceiveBytes = New [Byte](tcp.ReceiveBufferSize) {}
+                    ' A VB array bound is the upper index, so this buffer holds ReceiveBufferSize + 1
+                    ' bytes.
+                    ReceiveBytes = New [Byte](tcp.ReceiveBufferSize) {}
 
-                ' This is a single Read, so only bytes delivered by that call are parsed.
-                ns.Read(ReceiveBytes, 0, CInt(tcp.ReceiveBufferSize))
-                sInterfaceRec = Trim(System.Text.Encoding.ASCII.GetString(ReceiveBytes))
+                    ' Reads until the end marker arrives or the interface closes the connection.
+                    Dim ReadCount As Integer
+                    Do
+                        ReadCount = ns.Read(ReceiveBytes, 0, CInt(tcp.ReceiveBufferSize))
+                        sInterfaceRec &= System.Text.Encoding.ASCII.GetString(ReceiveBytes, 0, ReadCount)
+                    Loop While ReadCount > 0 And Not sInterfaceRec.Contains("|RCNT|0|")
+                    sInterfaceRec = Trim(sInterfaceRec)
 
-                If sInterfaceRec.Contains("|RCNT|0|") Then
-                    RecBytes = InStr(sInterfaceRec, "|RCNT|0|")
-                End If
+                    If sInterfaceRec.Contains("|RCNT|0|") Then
+                        RecBytes = InStr(sInterfaceRec, "|RCNT|0|")
+                    End If
 
-                ' Without the marker, the whole reply is discarded and the result becomes
-                ' "Error:No".
-                If RecBytes = 0 Then
-                    sInterfaceRec = ""
+                    ' Without the marker, the whole reply is discarded and the result becomes
+                    ' "Error:No".
+                    If RecBytes = 0 Then
+                        sInterfaceRec = ""
+                    Else
+                        ' Keeps the reply up to the end marker. RecBytes is the 1-based start of the
+                        ' 8-character "|RCNT|0|", so +7 lands on its last "|". For example, a marker
+                        ' at 20 keeps characters 1 to 27.
+                        sInterfaceRec = Mid(sInterfaceRec, 1, RecBytes + 7)
+                    End If
+
+                    _log.Info(String.Format("{0}:{1}", "sInterfaceRec", sInterfaceRec))
+
+                    Dim Succ As String = ParseInterfaceResponse(sInterfaceRec, "SUCC|")
+
+                    If Succ = "Y" Then
+                        Success = String.Format("Success:{0}", ParseInterfaceResponse(sInterfaceRec, "APPM|"))
+                        sMessage = Success
+                        _log.Info(String.Format("{0}:{1}", "Success", Success))
+                    Else
+                        Success = "Error" + ":No"
+                        _log.Info(String.Format("{0}:{1}", "Error", Success))
+                        sMessage = Success
+                    End If
                 Else
-                    ' Keeps the reply up to the end marker. RecBytes is the 1-based start of the
-                    ' 8-character "|RCNT|0|", so +7 lands on its last "|". For example, a marker
-                    ' at 20 keeps characters 1 to 27.
-                    sInterfaceRec = Mid(sInterfaceRec, 1, RecBytes + 7)
-                End If
-
-                _log.Info(String.Format("{0}:{1}", "sInterfaceRec", sInterfaceRec))
-
-                Dim Succ As String = ParseInterfaceResponse(sInterfaceRec, "SUCC|")
-
-                If Succ = "Y" Then
-                    Success = String.Format("Success:{0}", ParseInterfaceResponse(sInterfaceRec, "APPM|"))
-                    sMessage = Success
-                    _log.Info(String.Format("{0}:{1}", "Success", Success))
-                Else
-                    Success = "Error" + ":No"
-                    _log.Info(String.Format("{0}:{1}", "Error", Success))
-                    sMessage = Success
+                    _log.Info(String.Format("{0}:{1}", "sMessage", sMessage))
+                    sMessage = "Error: Interface not available for accounting transaction."
                 End If
             Else
                 _log.Info(String.Format("{0}:{1}", "sMessage", sMessage))
-                sMessage = "Error: Interface not available for accounting transaction."
+                sMessage = "Error: Interface not available for accounting transaction. sHostIPAddress = Empty And iPortNumber = 0 "
             End If
-        Else
-            _log.Info(String.Format("{0}:{1}", "sMessage", sMessage))
-            sMessage = "Error: Interface not available for accounting transaction. sHostIPAddress = Empty And iPortNumber = 0 "
-        End If
+        Finally
+            If ns IsNot Nothing Then ns.Close()
+            tcp.Close()
+        End Try
         Return sMessage
     End Function
 
