@@ -17,7 +17,7 @@ Namespace SerializationHelper
                 s.WriteObject(instance)
                 s.OptimizeForSize = True
             Catch ex As Exception
-                s = Nothing
+                Throw
             End Try
 
             Return s.ToArray()
@@ -35,6 +35,7 @@ Namespace SerializationHelper
             Try
                 obj = CType(New SerializationReader(data).ReadObject(), T)
             Catch ex As Exception 'have separated exception here in case, we would like to handle it in some way
+                Throw
             End Try
             Return obj
         End Function
