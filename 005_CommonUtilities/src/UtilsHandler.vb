@@ -35,8 +35,8 @@ Public Class UtilsHandler
         Dim objResponse As System.Net.HttpWebResponse = Nothing
 
         Try
-            ' "http" anywhere in the string selects the web check, not only at the start.
-            If Not ImageFilePath.Contains("http") Then
+            ' Only a path that starts with "http" selects the web check.
+            If Not ImageFilePath.StartsWith("http") Then
                 If Len(ImageFilePath) > 0 Then
                     If Len(Dir(ImageFilePath, FileAttribute.Normal)) > 0 Then
                         result = True
@@ -293,11 +293,10 @@ Public Class UtilsHandler
                 strBody = sbuilder.ToString()
                 _log.Info("CallRestJsonService : requestBody = {0}", strBody)
 
-                ' ContentLength equals the byte count only because the writer below uses
-                ' ASCII, which writes one byte per character. Non-ASCII characters are written
-                ' as "?".
-                request.ContentLength = strBody.Length
-                sw = New IO.StreamWriter(request.GetRequestStream, System.Text.Encoding.ASCII)
+                ' ContentLength is the UTF-8 byte count, matching the writer below, which
+                ' writes UTF-8 without a byte order mark.
+                request.ContentLength = System.Text.Encoding.UTF8.GetByteCount(CStr(strBody))
+                sw = New IO.StreamWriter(request.GetRequestStream, New System.Text.UTF8Encoding(False))
                 sw.Write(strBody)
                 sw.Close()
             End If
@@ -309,6 +308,7 @@ Public Class UtilsHandler
             End If
 
             responseContent = New IO.StreamReader(response.GetResponseStream).ReadToEnd.Trim()
+            response.Close()
             _log.Info("CallRestJsonService responseContent : {0}", responseContent)
             responseInstance = jsonSerializer.Deserialize(Of T)(responseContent)
 
@@ -345,14 +345,16 @@ Public Class UtilsHandler
             oRequest.Credentials = Net.CredentialCache.DefaultCredentials
 
             ' Make standard request to remote host
-            oWriteBuffer = System.Text.UTF8Encoding.UTF8.GetBytes(oRequest.RequestUri.ToString())
-            oRequest.ContentLength = oWriteBuffer.Length
-            oRequest.ContentType = "application/json;"
+            If oRequest.Method <> "GET" Then
+                oWriteBuffer = System.Text.UTF8Encoding.UTF8.GetBytes(oRequest.RequestUri.ToString())
+                oRequest.ContentLength = oWriteBuffer.Length
+                oRequest.ContentType = "application/json;"
 
-            ' Write to request stream
-            oTargetStream = oRequest.GetRequestStream()
-            oTargetStream.Write(oWriteBuffer, 0, oWriteBuffer.Length)
-            oTargetStream.Close()
+                ' Write to request stream
+                oTargetStream = oRequest.GetRequestStream()
+                oTargetStream.Write(oWriteBuffer, 0, oWriteBuffer.Length)
+                oTargetStream.Close()
+            End If
 
             ' Read response
             oResponse = oRequest.GetResponse()
@@ -428,13 +430,13 @@ Public Class UtilsHandler
 
                         ' Output parameters start as null. InputOutput parameters start with
                         ' their current value.
-                        sql.AppendLine(If(sp.Direction = ParameterDirection.Output, "null", sp.Value) + ";")
+                        sql.AppendLine(If(sp.Direction = ParameterDirection.Output, "null", ParameterValueForSQL(sp)) + ";")
 
                     End If
 
                 Next
 
-                sql.AppendLine("exec [" + sc.CommandText + "]")
+                sql.AppendLine("exec @return_value = [" + sc.CommandText + "]")
 
                 For Each sp As SqlClient.SqlParameter In sc.Parameters
 
@@ -449,7 +451,7 @@ Public Class UtilsHandler
                         If firstParam Then firstParam = False
 
                         If sp.Direction = ParameterDirection.Input Then
-                            sql.AppendLine(sp.ParameterName + " = " + sp.Value)
+                            sql.AppendLine(sp.ParameterName + " = " + ParameterValueForSQL(sp))
                         Else
                             sql.AppendLine(sp.ParameterName + " = " + sp.ParameterName + " output")
                         End If
