@@ -608,12 +608,12 @@ Partial Public Class RequestProcessor
 
             Catch ex As Exception
                 _log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
-                result = "{""error"":""-911"",""message"":""" & ex.ToString() & """}"
+                result = "{""error"":""-911"",""message"":""" & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message) & """}"
             End Try
 
         Catch ex As Exception
             _log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
-            result = "{""error"":""-911"",""message"":""" & ex.ToString() & """}"
+            result = "{""error"":""-911"",""message"":""" & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message) & """}"
             Return False
         Finally
 

@@ -604,7 +604,7 @@ Partial Public Class RequestProcessor
         Catch ex As Exception
 
             _log.Error(String.Format("{0} - {1}", System.Reflection.MethodInfo.GetCurrentMethod.ReflectedType.FullName, System.Reflection.MethodInfo.GetCurrentMethod.Name), ex)
-            result = "{""error"":""-911"",""message"":""" & ex.ToString & """}"
+            result = "{""error"":""-911"",""message"":""" & System.Web.HttpUtility.JavaScriptStringEncode(ex.Message) & """}"
             Return False
 
         Finally

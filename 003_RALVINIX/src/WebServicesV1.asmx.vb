@@ -148,7 +148,7 @@ Public Class WebServicesV1
 
                 Dim DefaultCustomProviderID As Integer = -1
                 Dim Customproviders As List(Of CVPS_Objects.CustomProviderItem) = CustomProviderDAO.RetrieveDefaultCustomProviders(Nothing)
-                If Customproviders IsNot Nothing And Customproviders.Count > 0 Then
+                If Customproviders IsNot Nothing AndAlso Customproviders.Count > 0 Then
                     DefaultCustomProviderID = Customproviders.FirstOrDefault.CustomProviderID
                 End If
 
@@ -390,7 +390,7 @@ Public Class WebServicesV1
 
         Catch ex As Exception
             _log.Error(ex.ToString)
-            Response = "{""error"":""-0911"",""message"":""" + ex.ToString + """}"
+            Response = "{""error"":""-0911"",""message"":""" + HttpUtility.JavaScriptStringEncode(ex.Message) + """}"
         Finally
             RequestsDAO = Nothing
             TicketsDAO = Nothing
@@ -511,7 +511,7 @@ Public Class WebServicesV1
                 'Serialize custom provider to allow choosing different one
                 DefaultCustomProviderID = -1
                 Customproviders = CustomProviderDAO.RetrieveDefaultCustomProviders(Nothing)
-                If Customproviders IsNot Nothing And Customproviders.Count > 0 Then
+                If Customproviders IsNot Nothing AndAlso Customproviders.Count > 0 Then
                     DefaultCustomProviderID = Customproviders.FirstOrDefault.CustomProviderID
                 End If
 
@@ -795,7 +795,7 @@ Public Class WebServicesV1
 
         Catch ex As Exception
             _log.Error(ex.ToString)
-            Response = "{""error"":""-0911"",""message"":""" + ex.ToString + """}"
+            Response = "{""error"":""-0911"",""message"":""" + HttpUtility.JavaScriptStringEncode(ex.Message) + """}"
         Finally
             TicketsDAO = Nothing
             Ticket = Nothing
@@ -947,7 +947,7 @@ Public Class WebServicesV1
 
         Catch ex As Exception
             _log.Error(ex.ToString)
-            Response = "{""error"":""-0911"",""message"":""" + ex.ToString + """}"
+            Response = "{""error"":""-0911"",""message"":""" + HttpUtility.JavaScriptStringEncode(ex.Message) + """}"
         Finally
             TicketsDAO = Nothing
             Ticket = Nothing
@@ -1077,7 +1077,7 @@ Public Class WebServicesV1
 
         Catch ex As Exception
             _log.Error(ex.ToString)
-            Response = "{""error"":""-0911"",""message"":""" + ex.ToString + """}"
+            Response = "{""error"":""-0911"",""message"":""" + HttpUtility.JavaScriptStringEncode(ex.Message) + """}"
         Finally
             TicketsDAO = Nothing
             Ticket = Nothing
@@ -1202,7 +1202,7 @@ Public Class WebServicesV1
 
         Catch ex As Exception
             _log.Error(ex.ToString)
-            Response = "{""error"":""-0911"",""message"":""" + ex.ToString + """}"
+            Response = "{""error"":""-0911"",""message"":""" + HttpUtility.JavaScriptStringEncode(ex.Message) + """}"
         Finally
             TicketsDAO = Nothing
             Ticket = Nothing
@@ -1321,7 +1321,7 @@ Public Class WebServicesV1
 
         Catch ex As Exception
             _log.Error(ex.ToString)
-            Response = "{""error"":""-0911"",""message"":""" + ex.ToString + """}"
+            Response = "{""error"":""-0911"",""message"":""" + HttpUtility.JavaScriptStringEncode(ex.Message) + """}"
         Finally
             TicketsDAO = Nothing
             Ticket = Nothing
