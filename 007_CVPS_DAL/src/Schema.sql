@@ -38,9 +38,8 @@ CREATE OR REPLACE FUNCTION dbo.fn_GetDateTimeOffSetHours(value timestamp) RETURN
 $$;
 
 -- ===== System =====
--- Part of the schema for the data-access classes of issue 5 (settings aside): applications, users, profiles,
--- permissions, sessions, devices, alert recipients, reports, employees and the few logs they write. Merged into
--- Schema.sql by the lead. Tables are named after the object classes their rows map to (columns as the properties);
+-- Applications, users, profiles, permissions, sessions, devices, alert recipients, reports, employees and the few
+-- logs they write (settings aside). Tables are named after the object classes their rows map to (columns as the properties);
 -- the other tables are link tables the members need.
 
 -- Applications and the permissions each one has.
