@@ -134,7 +134,7 @@ Partial Public Class RequestProcessor
             ccTransaction.CardTypeID = 1  'Visa/MC/Disc
 
             'Save the CC Transaction.
-            If ccDAL.AddUpdateOrDeleteCreditCardTransaction(ccTransaction, 1, user, Nothing, "") = False Then
+            If ccDAL.AddUpdateOrDeleteCreditCardTransaction(ccTransaction, CommonUtilities.Enums.Actions.Insert, user, Nothing, "") = False Then
                 r.Message &= " - not saved in DB!"
             End If
 
@@ -222,7 +222,7 @@ Partial Public Class RequestProcessor
                         For Each item In colMobilePaymentTransaction
                             If item.MobilePaymentTypeID = 101 Or (item.MobilePaymentTypeID > 103 And item.MobilePaymentTypeID < 200) Then
                                 oMobilePaymentTransaction = item
-                                oMobilePaymentTransactionDAL.AddUpdateOrDeleteMobilePaymentTransaction(oMobilePaymentTransaction, 3, New AuthenticatedUserInformation, conn, sConn)
+                                oMobilePaymentTransactionDAL.AddUpdateOrDeleteMobilePaymentTransaction(oMobilePaymentTransaction, CommonUtilities.Enums.Actions.Delete, New AuthenticatedUserInformation, conn, sConn)
                             End If
                         Next
 

@@ -434,7 +434,7 @@ Partial Public Class RequestProcessor
                     If requestsDAL.SetRequestWithPayment(ParkingTransID, RequestByEmployeeID, RequestLocationID, RequestDateTime, RequestTypeID, RequestDateTime, fee, ticket.GuestTypeID, UserName, ticket.HotelIsCheckedOut, 2, creditCardTransactions, New List(Of CVPS_Objects.MobilePaymentTransaction), 0, "", False, -1, "", TipAmount, Nothing) Then
 
                         Dim isUpdated As Boolean
-                        isUpdated = creditCardTransactionDAL.AddUpdateOrDeleteCreditCardTransaction(cardTransaction, 1, authenticatedUserInfo, Nothing, "")
+                        isUpdated = creditCardTransactionDAL.AddUpdateOrDeleteCreditCardTransaction(cardTransaction, CommonUtilities.Enums.Actions.Insert, authenticatedUserInfo, Nothing, "")
 
                         If fee.Taxes.Count > 0 And isUpdated Then
 
@@ -504,7 +504,7 @@ Partial Public Class RequestProcessor
                 Else
 
                     Dim isUpdated As Boolean
-                    isUpdated = creditCardTransactionDAL.AddUpdateOrDeleteCreditCardTransaction(cardTransaction, 1, authenticatedUserInfo, Nothing, "")
+                    isUpdated = creditCardTransactionDAL.AddUpdateOrDeleteCreditCardTransaction(cardTransaction, CommonUtilities.Enums.Actions.Insert, authenticatedUserInfo, Nothing, "")
 
                     If ticket.Taxes.Count > 0 And isUpdated Then
 

@@ -232,7 +232,7 @@ Partial Public Class RequestProcessor
                                     ' If queuing fails, TransactionID stays 0, so the loop
                                     ' below never queries for a reply and ends as "No
                                     ' response" (5).
-                                    oHotelInterfaceDAL.AddUpdateOrDeleteHotelInterfaceBatchTransaction(oHotelInterfaceBatchTransaction, 1, Nothing)
+                                    oHotelInterfaceDAL.AddUpdateOrDeleteHotelInterfaceBatchTransaction(oHotelInterfaceBatchTransaction, CommonUtilities.Enums.Actions.Insert, Nothing)
                                 Catch e As Exception
                                     _log.Error("Error adding hotel interface message to database (batch mode). ", e)
                                 Finally

@@ -288,7 +288,7 @@ Partial Public Class RequestProcessor
                         objTransaction = New CVPS_Objects.HotelInterfaceBatchTransaction
                         objTransaction.Message = sMessage
                         objTransaction.HotelID = 0
-                        dal.AddUpdateOrDeleteHotelInterfaceBatchTransaction(objTransaction, 1, Nothing)
+                        dal.AddUpdateOrDeleteHotelInterfaceBatchTransaction(objTransaction, CommonUtilities.Enums.Actions.Insert, Nothing)
                         Dim iTimeOut As Integer = 0
                         objTransactions = Nothing
                         Do While iTimeOut < 15000 And String.IsNullOrEmpty(sResponse)

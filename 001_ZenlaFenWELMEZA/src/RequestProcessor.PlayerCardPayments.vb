@@ -480,7 +480,7 @@ Partial Public Class RequestProcessor
                         'Write Operation Transacation 2 of 4
                         'Set the Player Card Transaction
 
-                        Dim recPCNewResult As Boolean = playerCardTransactionDAL.AddUpdateOrDeletePlayerCardTransaction(tentativePlayerCardTransaction, 1, authenticatedUser, Nothing, "")
+                        Dim recPCNewResult As Boolean = playerCardTransactionDAL.AddUpdateOrDeletePlayerCardTransaction(tentativePlayerCardTransaction, CommonUtilities.Enums.Actions.Insert, authenticatedUser, Nothing, "")
 
                         'Write Operation Transaction 3 of 4
 
@@ -557,7 +557,7 @@ Partial Public Class RequestProcessor
                 Else
 
                     'Write Operation Transaction 2 of 3
-                    Dim recPCNewResult As Boolean = playerCardTransactionDAL.AddUpdateOrDeletePlayerCardTransaction(tentativePlayerCardTransaction, 1, authenticatedUser, Nothing, "")
+                    Dim recPCNewResult As Boolean = playerCardTransactionDAL.AddUpdateOrDeletePlayerCardTransaction(tentativePlayerCardTransaction, CommonUtilities.Enums.Actions.Insert, authenticatedUser, Nothing, "")
 
                     'Write Operation Transaction 3 of 3
                     If ticket.Taxes.Count > 0 And recPCNewResult = True Then

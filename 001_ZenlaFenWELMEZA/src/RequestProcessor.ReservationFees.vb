@@ -127,7 +127,7 @@ Partial Public Class RequestProcessor
                 Dim pmt As MobilePaymentTransaction = Nothing
                 If payments IsNot Nothing AndAlso payments.Count > 0 Then
                     For Each pmt In payments
-                        mpth.AddUpdateOrDeleteMobilePaymentTransaction(pmt, 3, New AuthenticatedUserInformation(), conn, "")
+                        mpth.AddUpdateOrDeleteMobilePaymentTransaction(pmt, CommonUtilities.Enums.Actions.Delete, New AuthenticatedUserInformation(), conn, "")
                     Next
                 End If
             Catch ex As Exception
@@ -297,7 +297,7 @@ Partial Public Class RequestProcessor
                             mp_reservation.TicketNumber = vTicket.TicketNumber
                             mp_reservation.LocationID = i_locationid
 
-                            mph.AddUpdateOrDeleteMobilePaymentTransaction(mp_reservation, 1, New AuthenticatedUserInformation(), conn, "")
+                            mph.AddUpdateOrDeleteMobilePaymentTransaction(mp_reservation, CommonUtilities.Enums.Actions.Insert, New AuthenticatedUserInformation(), conn, "")
 
                             Dim reservationTaxes As New List(Of TicketTaxesInformation)
                             Dim postPartyTaxes As New List(Of TicketTaxesInformation)

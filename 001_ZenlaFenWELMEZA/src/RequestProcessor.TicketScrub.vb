@@ -202,7 +202,7 @@ Partial Public Class RequestProcessor
                                 _log.Info("Call cashDal.AddUpdateOrDeleteCashTransaction")
                                 ' Mode 1 adds the record. Mode 3, used further down, removes
                                 ' it again when a later step for the same ticket fails.
-                                If Not cashDal.AddUpdateOrDeleteCashTransaction(oCashTransaction, 1, authUsr, conn, "") Then
+                                If Not cashDal.AddUpdateOrDeleteCashTransaction(oCashTransaction, CommonUtilities.Enums.Actions.Insert, authUsr, conn, "") Then
                                     ErrorNumber = -1019
                                     ErrorMessage = "{""error"":""-1019"", ""message"":""Error processing the cash transaction""}"
                                     _log.Error(ErrorMessage)
@@ -229,7 +229,7 @@ Partial Public Class RequestProcessor
                                 ' Removing the cash record is best effort. Any exception here
                                 ' is dropped, so the discount error is the one reported.
                                 Try
-                                    cashDal.AddUpdateOrDeleteCashTransaction(oCashTransaction, 3, authUsr, conn, "")
+                                    cashDal.AddUpdateOrDeleteCashTransaction(oCashTransaction, CommonUtilities.Enums.Actions.Delete, authUsr, conn, "")
                                 Catch ex As Exception
                                 End Try
                                 Return False
@@ -279,7 +279,7 @@ Partial Public Class RequestProcessor
                                     ' The cash record added above is removed before returning.
                                     ' A failure of that removal is only logged.
                                     Try
-                                        cashDal.AddUpdateOrDeleteCashTransaction(oCashTransaction, 3, authUsr, conn, "")
+                                        cashDal.AddUpdateOrDeleteCashTransaction(oCashTransaction, CommonUtilities.Enums.Actions.Delete, authUsr, conn, "")
                                     Catch cashEx As Exception
                                         _log.Error(cashEx.Message)
                                     End Try
@@ -481,7 +481,7 @@ Partial Public Class RequestProcessor
                     For Each oCashTransaction As CVPS_Objects.CashTransaction In parkingTransactions
                         If oCashTransaction.TransactionID = CashTransactionID Then
                             oCashTransaction.StatusCode = "V"
-                            oCashTransactionDAL.AddUpdateOrDeleteCashTransaction(oCashTransaction, 2, authUsr, Nothing, "")
+                            oCashTransactionDAL.AddUpdateOrDeleteCashTransaction(oCashTransaction, CommonUtilities.Enums.Actions.Update, authUsr, Nothing, "")
                         End If
                     Next
                 End If

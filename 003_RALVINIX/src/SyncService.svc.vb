@@ -330,10 +330,10 @@ Public Class SyncService
                                             m_log.Info(String.Format("{0} : {1}", "LotID", LotID))
 
                                             If _driver.MasterDriverID > 0 Then
-                                                saved = mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, 2, "WCF_Service", 0, Nothing, Nothing, LotID)
+                                                saved = mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, CommonUtilities.Enums.Actions.Update, "WCF_Service", 0, Nothing, Nothing, LotID)
                                                 m_log.Info("After Update DAL.AddUpdateOrDeleteDriver")
                                             Else
-                                                saved = mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, 1, "WCF_Service", 0, Nothing, Nothing, LotID)
+                                                saved = mDal.AddUpdateOrDeleteDriverWithoutCC(_driver, CommonUtilities.Enums.Actions.Insert, "WCF_Service", 0, Nothing, Nothing, LotID)
                                                 m_log.Info("After Insert DAL.AddUpdateOrDeleteDriver")
                                             End If
 
@@ -648,10 +648,10 @@ Public Class SyncService
                                             m_log.Info(String.Format("{0} : {1}", "TotalFee", _fpa.TotalFee))
 
                                             If _fpa.MasterFrequentParkerActivityID > 0 Then
-                                                mDal.AddUpdateOrDeleteFrequentParkerActivityAtMaster(_fpa, 2, New AuthenticatedUserInformation With {.Username = "WCF Service", .UserID = 1}, Nothing)
+                                                mDal.AddUpdateOrDeleteFrequentParkerActivityAtMaster(_fpa, CommonUtilities.Enums.Actions.Update, New AuthenticatedUserInformation With {.Username = "WCF Service", .UserID = 1}, Nothing)
                                                 m_log.Info("After Update!")
                                             Else
-                                                mDal.AddUpdateOrDeleteFrequentParkerActivityAtMaster(_fpa, 1, New AuthenticatedUserInformation With {.Username = "WCF Service", .UserID = 1}, Nothing)
+                                                mDal.AddUpdateOrDeleteFrequentParkerActivityAtMaster(_fpa, CommonUtilities.Enums.Actions.Insert, New AuthenticatedUserInformation With {.Username = "WCF Service", .UserID = 1}, Nothing)
                                                 m_log.Info("After Insert!")
                                             End If
 
@@ -737,7 +737,7 @@ Public Class SyncService
 
                                     If Not String.IsNullOrEmpty(MasterVehicleDriverID) Then
 
-                                        If mDal.AddUpdateOrDeleteMasterVehicleDriver(0, 0, MasterVehicleDriverID, 3, Nothing, 0, String.Empty, Nothing, Nothing, LotID) Then
+                                        If mDal.AddUpdateOrDeleteMasterVehicleDriver(0, 0, MasterVehicleDriverID, CommonUtilities.Enums.Actions.Delete, Nothing, 0, String.Empty, Nothing, Nothing, LotID) Then
                                             response = True
                                             m_log.Info("Success Deleting MasterVehicleDriverID.")
                                         Else
@@ -917,10 +917,10 @@ Public Class SyncService
                                             m_log.Info(String.Format("{0} : {1}", "LocationNumber", LocationNumber))
 
                                             If _rt.RateSyncID > 0 Then
-                                                mDal.AddUpdateOrDeleteRate(_rt, 2, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
+                                                mDal.AddUpdateOrDeleteRate(_rt, CommonUtilities.Enums.Actions.Update, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
                                                 m_log.Info("After Update DAL.AddUpdateOrDeleteRate")
                                             Else
-                                                mDal.AddUpdateOrDeleteRate(_rt, 1, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
+                                                mDal.AddUpdateOrDeleteRate(_rt, CommonUtilities.Enums.Actions.Insert, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
                                                 m_log.Info("After Insert DAL.AddUpdateOrDeleteRate")
                                             End If
 
@@ -1488,10 +1488,10 @@ Public Class SyncService
                                             m_log.Info(String.Format("{0} : {1}", "LocationNumber", LocationNumber))
 
                                             If _rh.RatingSyncID > 0 Then
-                                                mDal.AddUpdateOrDeleteRatings(_rh, 2, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
+                                                mDal.AddUpdateOrDeleteRatings(_rh, CommonUtilities.Enums.Actions.Update, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
                                                 m_log.Info("After Update DAL.AddUpdateOrDeleteRatimg")
                                             Else
-                                                mDal.AddUpdateOrDeleteRatings(_rh, 1, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
+                                                mDal.AddUpdateOrDeleteRatings(_rh, CommonUtilities.Enums.Actions.Insert, "WCF_Service", 0, Nothing, Nothing, LocationNumber)
                                                 m_log.Info("After Insert DAL.AddUpdateOrDeleteRating")
                                             End If
                                             m_log.Info(String.Format("{0} : {1}", "RatingSyncID", _rh.RatingSyncID))
