@@ -42,7 +42,7 @@ Partial Public Class RequestProcessor
         Dim getBilledAmount As Boolean = False
         Dim customLocation As String = String.Empty
         Dim utcDateTime As DateTime = RequestDateTime
-        Dim utcTempRequestDateTime As String = ""
+        Dim discountRateID As String = ""
         Dim ratesDAL As CVPS_DAL.RatesHandler.RatesDAL = New CVPS_DAL.RatesHandler.RatesDAL
         Dim rates As List(Of Rate)
         Dim discountsDAL As CVPS_DAL.RatesHandler.DiscountsDAL = New CVPS_DAL.RatesHandler.DiscountsDAL
@@ -189,7 +189,7 @@ Partial Public Class RequestProcessor
                 End If
 
                 If foundDiscount.DiscountRateID > 0 Then
-                    utcTempRequestDateTime = CType(foundDiscount.DiscountRateID, String)
+                    discountRateID = CType(foundDiscount.DiscountRateID, String)
                 End If
 
                 ticket.Discounts.Add(discountInfo)
@@ -245,7 +245,7 @@ Partial Public Class RequestProcessor
                     End If
 
                     If validation.DiscountRateID > 0 Then
-                        utcTempRequestDateTime = CType(validation.DiscountRateID, String)
+                        discountRateID = CType(validation.DiscountRateID, String)
                     End If
 
                     ticket.Discounts.Add(discountInfo)
@@ -260,7 +260,7 @@ Partial Public Class RequestProcessor
             request.Parameters.Add("Discounts", Serialize(Of List(Of TicketDiscountInformation))(ticket.Discounts))
             request.Parameters.Add("Services", Serialize(Of List(Of TicketServiceInformation))(ticket.Services))
 
-            If IsNumeric(utcTempRequestDateTime) Then ticket.RateID = CInt(utcTempRequestDateTime)
+            If IsNumeric(discountRateID) Then ticket.RateID = CInt(discountRateID)
             request.Parameters.Add("Ticket", Serialize(Of TicketInformation)(ticket))
 
             'Use the rate engine to calculate the fee and tax
@@ -415,8 +415,8 @@ Partial Public Class RequestProcessor
 
                 End If
 
-                If utcTempRequestDateTime <> "" Then
-                    ticket.RateID = CInt(utcTempRequestDateTime) 'checks for RateID which has been changed and updates it.
+                If discountRateID <> "" Then
+                    ticket.RateID = CInt(discountRateID) 'checks for RateID which has been changed and updates it.
                     Call ticketsDAL.UpdateTicket(ticket, "", False, "")
                 End If
 
@@ -574,7 +574,7 @@ Partial Public Class RequestProcessor
             customProviders = Nothing
             customLocation = Nothing
             utcDateTime = Nothing
-            utcTempRequestDateTime = Nothing
+            discountRateID = Nothing
             ratesDAL = Nothing
             rates = Nothing
             discountsDAL = Nothing

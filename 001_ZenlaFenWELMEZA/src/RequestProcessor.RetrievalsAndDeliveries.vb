@@ -241,11 +241,11 @@ Partial Public Class RequestProcessor
         Dim RetrieveLocationId As Integer
         Dim lDeviceTimestamp As Long
         Dim CheckEmployeeTime As Boolean
-        Dim rq = ""
+        Dim connectionString = ""
 
         Try
             If Request.Parameters.ContainsKey("ConnectionString") Then
-                rq = CType(Request.Parameters("ConnectionString"), String)
+                connectionString = CType(Request.Parameters("ConnectionString"), String)
             End If
 
             If Request.Parameters.ContainsKey("EmployeeNumber") Then
@@ -277,7 +277,7 @@ Partial Public Class RequestProcessor
                 CheckEmployeeTime = CType(Request.Parameters("CheckEmployeeTime"), Boolean)
             End If
             Dim ErrorCode As Integer
-            If requestBLL.SetRetrieval(EmployeeNumber, ParkingTransID, RetrieveLocationId, EmployeeID, lDeviceTimestamp, ErrorCode, CheckEmployeeTime, False, Nothing, rq) Then
+            If requestBLL.SetRetrieval(EmployeeNumber, ParkingTransID, RetrieveLocationId, EmployeeID, lDeviceTimestamp, ErrorCode, CheckEmployeeTime, False, Nothing, connectionString) Then
                 objResponse.ResultError = 0
                 objResponse.Message = ""
             Else
@@ -332,7 +332,7 @@ Partial Public Class RequestProcessor
                         Dim oConfigDAL As New SystemHandler.ConfigSystemItemsDAL()
                         ' The ticket is read after the retrieval is stored, so the employee fields
                         ' sent below come from the updated record.
-                        Dim objTicketInformation = TicketsBLL.RetrieveTicketByParkingTransID(ParkingTransID, rq)
+                        Dim objTicketInformation = TicketsBLL.RetrieveTicketByParkingTransID(ParkingTransID, connectionString)
 
                         Dim ehs As EventHandlingService.EventHandlingServiceClient = New EventHandlingService.EventHandlingServiceClient()
                         Dim psr As EventHandlingService.PublishRequest = New EventHandlingService.PublishRequest()
@@ -427,12 +427,12 @@ Partial Public Class RequestProcessor
         Dim ParkingTransID As Integer
         Dim DeliveryLocationId As Integer
         Dim lParkingPagers As List(Of ParkingPager)
-        Dim rq As String = ""
+        Dim connectionString As String = ""
         Dim ResultError As Integer
 
         Try
             If Request.Parameters.ContainsKey("ConnectionString") Then
-                rq = CType(Request.Parameters("ConnectionString"), String)
+                connectionString = CType(Request.Parameters("ConnectionString"), String)
             End If
             If Request.Parameters.ContainsKey("EmployeeId") Then
                 EmployeeID = CType(Request.Parameters("EmployeeId"), Integer)
@@ -450,7 +450,7 @@ Partial Public Class RequestProcessor
                 Throw New Exception("Parameter DeliveryLocationId is not present.")
             End If
 
-            If requestBLL.SetDelivery(EmployeeID, ParkingTransID, DeliveryLocationId, False, Nothing, rq) Then
+            If requestBLL.SetDelivery(EmployeeID, ParkingTransID, DeliveryLocationId, False, Nothing, connectionString) Then
                 objResponse.ResultError = 0
             Else
                 objResponse.ResultError = 1000
@@ -459,13 +459,13 @@ Partial Public Class RequestProcessor
             If objResponse.ResultError = 0 Then
                 ' Stamps each pager on this transaction that has no delivery time yet, meaning
                 ' Date.MinValue. Pagers that already have a time keep it.
-                lParkingPagers = parkingPagerBLL.RetrieveParkingPager(0, ParkingTransID, rq)
+                lParkingPagers = parkingPagerBLL.RetrieveParkingPager(0, ParkingTransID, connectionString)
                 If Not lParkingPagers Is Nothing AndAlso lParkingPagers.Count > 0 Then
                     For Each oParkingPager As ParkingPager In lParkingPagers
                         If DateTime.Compare(oParkingPager.DeliveryDateTime, Date.MinValue) = 0 Then
                             ' The time comes from the server rather than this machine's clock.
                             oParkingPager.DeliveryDateTime = applicationsBLL.GetServerDateTime(Nothing, "")
-                            parkingPagerBLL.AddUpdateOrDeleteParkingPager(oParkingPager, Enums.Actions.MODIFY, ResultError, rq)
+                            parkingPagerBLL.AddUpdateOrDeleteParkingPager(oParkingPager, Enums.Actions.MODIFY, ResultError, connectionString)
                         End If
                     Next
                 End If
@@ -476,13 +476,13 @@ Partial Public Class RequestProcessor
                 Try
                     ' The delivery message is read only when this flag is TRUE and the ticket has
                     ' a non-empty phone number.
-                    Dim ocsi As CVPS_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("smsrequests_SendDeliveryMessage", "False", -1, Nothing, rq)
+                    Dim ocsi As CVPS_Objects.ConfigSystemItem = oConfigDAL.GetConfigByKey("smsrequests_SendDeliveryMessage", "False", -1, Nothing, connectionString)
                     If Not ocsi Is Nothing Then
                         If ocsi.ConfigValue.ToUpper.Equals("TRUE") Then
-                            Dim objTicketInformation = requestBLL.RetrieveTicketInformation(ParkingTransID, rq, Nothing)
+                            Dim objTicketInformation = requestBLL.RetrieveTicketInformation(ParkingTransID, connectionString, Nothing)
                             If Not objTicketInformation Is Nothing Then
                                 If Not String.IsNullOrEmpty(objTicketInformation.Phone) Then
-                                    ocsi = oConfigDAL.GetConfigByKey("smsrequests_DeliveryMessage", "Your vehicle has been delivered.", -1, Nothing, rq)
+                                    ocsi = oConfigDAL.GetConfigByKey("smsrequests_DeliveryMessage", "Your vehicle has been delivered.", -1, Nothing, connectionString)
                                 End If
                             End If
                         End If
@@ -498,7 +498,7 @@ Partial Public Class RequestProcessor
             Try
                 If objResponse.ResultError = 0 Then
                     'Publish - ticket delivered
-                    Dim ocsi As CVPS_Objects.ConfigSystemItem = New SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("api_sendevents", "False", -1, Nothing, rq)
+                    Dim ocsi As CVPS_Objects.ConfigSystemItem = New SystemHandler.ConfigSystemItemsDAL().GetConfigByKey("api_sendevents", "False", -1, Nothing, connectionString)
 
                     If ocsi IsNot Nothing AndAlso ocsi.ConfigValue.ToUpper.Equals("TRUE") Then
                         _log.Info("Publish - ticket delivered")
@@ -507,7 +507,7 @@ Partial Public Class RequestProcessor
                         Dim oConfigDAL As New SystemHandler.ConfigSystemItemsDAL()
                         ' The ticket is read after the delivery is stored, so the DeliveryBy
                         ' fields come from the updated record.
-                        Dim objTicketInformation = TicketsBLL.RetrieveTicketByParkingTransID(ParkingTransID, rq)
+                        Dim objTicketInformation = TicketsBLL.RetrieveTicketByParkingTransID(ParkingTransID, connectionString)
 
                         Dim ehs As EventHandlingService.EventHandlingServiceClient = New EventHandlingService.EventHandlingServiceClient()
                         Dim psr As EventHandlingService.PublishRequest = New EventHandlingService.PublishRequest()
@@ -515,7 +515,7 @@ Partial Public Class RequestProcessor
 
                         psr.AuthenticationToken = RequestProcessor.SASC.CurrentUser.AuthenticationToken
                         psr.ServiceCallerId = 8
-                        psr.PropertyId = oConfigDAL.GetConfigByKey("api_propertyid", "0", -1, Nothing, rq).ConfigValue
+                        psr.PropertyId = oConfigDAL.GetConfigByKey("api_propertyid", "0", -1, Nothing, connectionString).ConfigValue
                         psr.Event = New EventHandlingService.EventDefinition
                         psr.Event.Name = "Ticket Delivered"
                         psr.Event.ModuleId = 8
@@ -540,7 +540,7 @@ Partial Public Class RequestProcessor
                         ' delivery location. AreaID, GaragaSpace and CurrentOccupancy are added
                         ' only when the area is found. Otherwise the event carries just the ticket
                         ' and employee fields.
-                        Dim areaSpaces As Area = GetTotalSpacesAndOccupiedSpaces(objTicketInformation.ArrivalLocationID, rq)
+                        Dim areaSpaces As Area = GetTotalSpacesAndOccupiedSpaces(objTicketInformation.ArrivalLocationID, connectionString)
 
                         If areaSpaces IsNot Nothing Then
                             Dim totalSpace = New EventHandlingService.EventData
