@@ -556,7 +556,6 @@ Partial Public Class RequestProcessor
                             End If
                             publishRequest.EventData = eventDataList.ToArray
                             publishResponse = newPublish.Publish(publishRequest)
-                            newPublish.Close()
                             If (Not publishResponse Is Nothing) Then
                                 If (publishResponse.IsSuccess) Then
                                     _log.Info("Publish successful - ticket parked")
@@ -572,8 +571,9 @@ Partial Public Class RequestProcessor
 
                 End If
             Catch ex As Exception
-                If newPublish IsNot Nothing Then newPublish.Abort()
                 _log.Error("Error in publish - ticket parked. ", ex)
+            Finally
+                CloseServiceClient(newPublish)
             End Try
 
             Try

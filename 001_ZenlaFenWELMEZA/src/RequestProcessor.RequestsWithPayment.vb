@@ -102,10 +102,8 @@ Partial Public Class RequestProcessor
                             vEventHandlingServiceRequest.EventData = vEventDataList.ToArray()
                             Try
                                 vEventHandlingServiceResponse = vEventHandlingServiceClient.Publish(vEventHandlingServiceRequest)
-                                vEventHandlingServiceClient.Close()
-                            Catch
-                                vEventHandlingServiceClient.Abort()
-                                Throw
+                            Finally
+                                CloseServiceClient(vEventHandlingServiceClient)
                             End Try
                             If Not vEventHandlingServiceResponse Is Nothing Then
                                 If vEventHandlingServiceResponse.IsSuccess = True Then
@@ -448,10 +446,8 @@ Partial Public Class RequestProcessor
                             vEventHandlingServiceRequest.EventData = vEventDataList.ToArray()
                             Try
                                 vEventHandlingServiceResponse = vEventHandlingServiceClient.Publish(vEventHandlingServiceRequest)
-                                vEventHandlingServiceClient.Close()
-                            Catch
-                                vEventHandlingServiceClient.Abort()
-                                Throw
+                            Finally
+                                CloseServiceClient(vEventHandlingServiceClient)
                             End Try
                             If Not vEventHandlingServiceResponse Is Nothing Then
                                 If vEventHandlingServiceResponse.IsSuccess = True Then

@@ -376,10 +376,8 @@ Partial Public Class RequestProcessor
                         ' A rejected or empty publish reply is only logged.
                         Try
                             psa = ehs.Publish(psr)
-                            ehs.Close()
-                        Catch
-                            ehs.Abort()
-                            Throw
+                        Finally
+                            CloseServiceClient(ehs)
                         End Try
 
                         If psa IsNot Nothing Then
@@ -570,10 +568,8 @@ Partial Public Class RequestProcessor
 
                         Try
                             psa = ehs.Publish(psr)
-                            ehs.Close()
-                        Catch
-                            ehs.Abort()
-                            Throw
+                        Finally
+                            CloseServiceClient(ehs)
                         End Try
 
                         If psa IsNot Nothing Then

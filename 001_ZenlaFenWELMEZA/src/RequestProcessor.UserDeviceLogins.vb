@@ -329,11 +329,7 @@ Partial Public Class RequestProcessor
             ' request was not saved.
             _log.Error($"{System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName} - {System.Reflection.MethodBase.GetCurrentMethod().Name}", ex)
         Finally
-            Try
-                oclient.Close()
-            Catch
-                oclient.Abort()
-            End Try
+            CloseServiceClient(oclient)
             request = Nothing
             oclient = Nothing
             response = Nothing
@@ -451,11 +447,7 @@ Partial Public Class RequestProcessor
             ' Failures are logged at Info level, not Error, and the method returns False.
             _log.Info($"{System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName} - {System.Reflection.MethodBase.GetCurrentMethod().Name}.", ex)
         Finally
-            Try
-                msc.Close()
-            Catch
-                msc.Abort()
-            End Try
+            CloseServiceClient(msc)
             msc = Nothing
             msr = Nothing
             msres = Nothing
