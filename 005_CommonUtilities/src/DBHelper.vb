@@ -63,7 +63,7 @@ Public Class DBHelper
         Return ToDouble(value, Double.NaN)
     End Function
 
-    Shared Function ToDecimal(ByVal value As Object, ByVal nullValue As Double) As Decimal
+    Shared Function ToDecimal(ByVal value As Object, ByVal nullValue As Decimal) As Decimal
         Try
             Return Convert.ToDecimal(value)
         Catch
@@ -72,11 +72,7 @@ Public Class DBHelper
     End Function
 
     Shared Function ToDecimal(ByVal value As Object) As Decimal
-        Try
-            Return Convert.ToDecimal(value)
-        Catch
-            Return Decimal.MinValue
-        End Try
+        Return ToDecimal(value, Decimal.MinValue)
     End Function
 
     Shared Function ToDateTime(ByVal value As Object, ByVal nullValue As Date) As Date
