@@ -153,6 +153,15 @@ Public Class ParkingFeeTests
     End Sub
 
     <Fact>
+    Public Sub AClockTimeScheduleChargesTheTimeframeThatLiesWithinTheStay()
+        Dim daytime As New RateScheduleTimeframe With {.RateScheduleTimeframeTypeID = Enums.RateScheduleTimeframeType.VariableTimeOfDay, .TimeframeStart = "09:00", .TimeframeEnd = "11:00", .Amount = 4D, .TimeframeRecurrenceMinutes = 60}
+        Dim rateID As Integer = NewRate(New RateSchedule With {.RateScheduleTypeID = Enums.RateScheduleType.Variable, .MaxAmount = 20D, .MaxTotalHrs = 24}, {daytime})
+        Scalar("UPDATE Rate SET IsTimeFromParkRate = @p0 WHERE RateID = @p1", False, rateID)
+        ' Parked from 08:00 to 13:00: the two hours from 09:00 to 11:00 at 4 an hour.
+        Assert.Equal(8D, Quote(NewTicket(rateID, TimeSpan.FromHours(5))).TotalFee)
+    End Sub
+
+    <Fact>
     Public Sub ADiscountComesOffTheFeeAndATaxAfterDiscountIsChargedOnTheRest()
         Dim tax As New Tax With {.TaxDesc = "city tax", .TaxRate = 0.1D, .IsPercentage = True, .TaxAppliedAfterDiscount = True}
         Dim ticket As TicketInformation = NewTicket(NewRate(FlatPerDay(15D), {}, tax), New TimeSpan(2, 3, 0, 0))

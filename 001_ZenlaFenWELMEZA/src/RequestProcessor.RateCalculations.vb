@@ -189,10 +189,10 @@ Partial Public Class RequestProcessor
                 End If
             Else
                 ' A timeframe on a clock-time schedule is charged only when it lies wholly
-                ' between the schedule's start and end times.
+                ' between the schedule's start and end times, from its own start.
                 If TimeLessOrEqual(sParkStartTime, liView(Counter).TimeframeStart) And
                     TimeGreaterOrEqual(sParkEndTime, liView(Counter).TimeframeEnd) Then
-                    curParkingFee += EvaluateTimeframe(Counter, liView.Count, liView(Counter), sParkStartTime, sParkEndTime, bGetBilledAmount)
+                    curParkingFee += EvaluateTimeframe(Counter, liView.Count, liView(Counter), liView(Counter).TimeframeStart, sParkEndTime, bGetBilledAmount)
                 End If
             End If
         Next
@@ -202,8 +202,9 @@ Partial Public Class RequestProcessor
                 If Not bCheckDaysTimeframe Then
                     ' When only Variable timeframes exist and the stay outruns the last one in
                     ' list order, the schedule maximum replaces the sum and
-                    ' _RateCalc_MaxMinutes records where the timeframes end.
-                    If dParkEndMins > ((CDbl(liView.Last.TimeframeStart) * 60) + CDbl(liView.Last.TimeframeEnd)) Then
+                    ' _RateCalc_MaxMinutes records where the timeframes end. Clock-time
+                    ' timeframes have no such end in minutes.
+                    If _RateCalc_Rate.IsTimeFromParkRate AndAlso dParkEndMins > ((CDbl(liView.Last.TimeframeStart) * 60) + CDbl(liView.Last.TimeframeEnd)) Then
                         If Not bGetBilledAmount Then
                             curParkingFee = oSchedule.MaxAmount
                         Else
@@ -602,7 +603,12 @@ Partial Public Class RequestProcessor
         Dim dblMins As Double = 0
         Dim bTimeframeIsValid As Boolean = False
 
-        If Not (oTimeframe.RateScheduleTimeframeTypeID = CommonUtilities.Enums.RateScheduleTimeframeType.Initial _
+        If Not _RateCalc_Rate.IsTimeFromParkRate Then
+            ' A clock-time timeframe, which the caller charges only when it lies within the
+            ' stay; its end is a clock time, as the start is.
+            dblTimeframeEndMins = oTimeframe.TimeframeEnd
+            bTimeframeIsValid = True
+        ElseIf Not (oTimeframe.RateScheduleTimeframeTypeID = CommonUtilities.Enums.RateScheduleTimeframeType.Initial _
                 Or oTimeframe.RateScheduleTimeframeTypeID = CommonUtilities.Enums.RateScheduleTimeframeType.HourEnd) Then
             dblTimeframeEndMins = CStr((CDbl(oTimeframe.TimeframeStart) * 60) + CDbl(oTimeframe.TimeframeEnd))
             If (CDbl(sStartTimeInTimeframe) < CDbl(sEndTimeInSchedule) And
@@ -620,8 +626,8 @@ Partial Public Class RequestProcessor
         If Not bTimeframeIsValid Then
             Return decTimeframeAmount
         End If
-        ' A timeframe whose ID is 1 takes its Amount whole, with no proration.
-        If oTimeframe.RateScheduleTimeFrameID = 1 Then
+        ' A flat-fee timeframe takes its Amount whole, with no proration.
+        If oTimeframe.RateScheduleTimeframeTypeID = CommonUtilities.Enums.RateScheduleTimeframeType.FlatFee Then
             If Not bGetBilledAmount Then
                 decTimeframeAmount = oTimeframe.Amount
             Else
