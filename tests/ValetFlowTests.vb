@@ -165,13 +165,32 @@ Public Class ValetFlowTests
         Assert.True(New ZenlaFen.CVPS_DAL.ParkingHandler.CashTransactionDAL().AddUpdateOrDeleteCashTransaction(cash, Enums.Actions.Insert, Nothing))
         Dim user As New AuthenticatedUserInformation With {.UserID = 5}
 
-        Run("VoidTransactionByTicketNumber", "TicketNumber", parked.TicketNumber, "EmployeeID", 7, "UserName", "manager", "DeviceID", 1, "AUI", user)
+        Run("VoidTransactionByTicketNumber", "TicketNumber", parked.TicketNumber, "EmployeeID", 7, "UserName", "manager", "DeviceID", 1, "AUI", user, "ConnectionString", ConnectionHelper.DefaultConnectionString)
         Assert.Equal("V", Scalar("SELECT StatusCode FROM CashTransaction WHERE TransactionID = @p0", cash.TransactionID))
         Assert.NotNull(Scalar("SELECT VoidDateTime FROM TicketInformation WHERE ParkingTransID = @p0", parked.ParkingTransID))
         Assert.False(IsState("IsIssuedTicket", parked.TicketNumber))
 
         ' An unknown card transaction number voids nothing and is no error.
         Run("VoidTransactionByTransactionNumber", "TransactionNumber", "no-such-" & parked.TicketNumber, "DeviceID", 1, "AUI", user)
+    End Sub
+
+    <Fact>
+    Public Sub AVoidThatNeverReachesTheHotelSystemLeavesTheRoomChargeStanding()
+        Dim parked As TicketInformation = Park()
+        Dim rateID As Integer = CInt(Scalar("INSERT INTO Rate (RateDesc) VALUES (@p0); SELECT SCOPE_IDENTITY()", "room " & parked.TicketNumber))
+        Dim posting As New Posting With {.TicketNumber = parked.TicketNumber, .ParkingTransID = parked.ParkingTransID, .Posted = 1, .PostedMethod = "R", .PostedDateTime = Date.Now, .PostingAmount = 20D, .RateID = rateID}
+        Assert.True(New ZenlaFen.CVPS_DAL.RatesHandler.PostingDAL().AddUpdateOrDeletePosting(posting, Enums.Actions.Insert, 0))
+        ' The hotel system's type is set, but not the port to reach it on.
+        SetConfig("hotelinterface_interfacetype", "OPERA")
+        SetConfig("hotelinterface_interfaceport", "0")
+        Try
+            Run("VoidTransactionByTicketNumber", "TicketNumber", parked.TicketNumber, "EmployeeID", 7, "DeviceID", 1, "AUI", New AuthenticatedUserInformation With {.UserID = 5})
+        Finally
+            Scalar("DELETE FROM syst.ConfigSystem WHERE ConfigKey = @p0", "hotelinterface_interfacetype")
+            SetConfig("hotelinterface_interfaceport", "5005")
+        End Try
+        Assert.Equal("1", Scalar("SELECT Posted FROM Posting WHERE PostingID = @p0", posting.PostingID))
+        Assert.Equal("4", Scalar("SELECT Posted FROM Posting WHERE TicketNumber = @p0 AND PostingAmount < 0", parked.TicketNumber))
     End Sub
 
     <Fact>

@@ -336,9 +336,11 @@ Partial Public Class RequestProcessor
                             End If
                         Else
                             _log.Info("Can't read or write from hotel interface.")
+                            oVoidPosting.Posted = 4
                         End If
                     Else
                         _log.Info("Hotel interface not set up.")
+                        oVoidPosting.Posted = 4
                     End If
 
                     If Not oTcpClient Is Nothing Then
@@ -348,8 +350,9 @@ Partial Public Class RequestProcessor
                     End If
 
                     ' The void posting is saved whatever the interface outcome: 3, 4 after a
-                    ' refusal or error, or 5 after a timeout. The method reports success only
-                    ' when the interface said "Y" and the save also succeeded.
+                    ' refusal, an error or nothing sent, or 5 after a timeout. The method
+                    ' reports success only when the interface said "Y" and the save also
+                    ' succeeded.
                     bSuccess = bSuccess And oPostingDAL.AddUpdateOrDeletePosting(oVoidPosting, CommonUtilities.Enums.Actions.Add, iReturnValue, Nothing, Nothing, "")
 
                     If oVoidPosting.PostingID > 0 Then
@@ -364,8 +367,7 @@ Partial Public Class RequestProcessor
                         oPostingDAL.UpdatePostingTaxes(oVoidPosting.PostingID, oTaxes, "")
                     End If
 
-                    ' Posted is 3 here either after a "Y" reply or because it still holds its
-                    ' initial value when no message was exchanged. Only then is the original
+                    ' Posted is 3 here only after a "Y" reply. Only then is the original
                     ' posting marked voided and the manager event written.
                     If oVoidPosting.Posted = 3 Then
                         Posting.Posted = 3

@@ -71,7 +71,7 @@ Partial Public Class RequestProcessor
         Try
 
             If Request.Parameters.ContainsKey("ConnectionString") Then
-                Dim sConnectionString As String = CStr(CInt(Request.Parameters("ConnectionString")))
+                Dim sConnectionString As String = CStr(Request.Parameters("ConnectionString"))
             End If
             If Request.Parameters.ContainsKey("EmployeeID") Then
                 nEmployeeID = CInt(Request.Parameters("EmployeeID"))
