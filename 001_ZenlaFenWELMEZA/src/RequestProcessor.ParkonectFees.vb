@@ -116,7 +116,7 @@ Partial Public Class RequestProcessor
 
       Try
         Dim pmtDAL As New MobilePaymentTransactionDAL
-        Dim pmts As List(Of MobilePaymentTransaction) = pmtDAL.RetrieveMobilePaymentTransactionByTicketNumber(ticket.TicketNumber, String.Empty, conn)
+        Dim pmts As List(Of MobilePaymentTransaction) = pmtDAL.RetrieveMobilePaymentTransactionByTicketNumber(ticket.TicketNumber, ConnectionString, conn)
         Dim Parkonectpmt As MobilePaymentTransaction = Nothing
         If (Not pmts Is Nothing AndAlso pmts.Count > 0) Then
           For Each pmt As MobilePaymentTransaction In pmts
@@ -132,7 +132,7 @@ Partial Public Class RequestProcessor
           If Parkonectpmt Is Nothing And reservation.PrePaidAmount > 0 Then
             Parkonectpmt = New MobilePaymentTransaction
 
-            Dim user As User = (New SystemHandler.UserDAL().RetrieveUserByUsername("ParkonectPayments", String.Empty, conn))
+            Dim user As User = (New SystemHandler.UserDAL().RetrieveUserByUsername("ParkonectPayments", ConnectionString, conn))
             Dim applications As New SystemHandler.ApplicationsDAL
 
             If Not user Is Nothing Then
@@ -148,14 +148,14 @@ Partial Public Class RequestProcessor
 
               Parkonectpmt.LocationID = LocationID
 
-              pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, Enums.Actions.Insert, New AuthenticatedUserInformation, conn, "")
+              pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, Enums.Actions.Insert, New AuthenticatedUserInformation, conn, ConnectionString)
 
             End If
           End If
         Else
 
           If Not Parkonectpmt Is Nothing Then
-            pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, Enums.Actions.Delete, New AuthenticatedUserInformation, conn, "")
+            pmtDAL.AddUpdateOrDeleteMobilePaymentTransaction(Parkonectpmt, Enums.Actions.Delete, New AuthenticatedUserInformation, conn, ConnectionString)
           End If
 
         End If
