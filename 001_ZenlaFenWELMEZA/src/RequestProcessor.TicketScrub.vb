@@ -526,8 +526,8 @@ Partial Public Class RequestProcessor
 
             _log.Info(String.Format("Change to RateID : {0}", RateID))
             For Each TicketNumber As String In TicketsToChange
-                ' A True value for needsUpdate means the ticket failed: either it was not
-                ' found or UpdateTicket returned False.
+                ' A True value for needsUpdate means the ticket failed: either it or its
+                ' information was not found, or UpdateTicket returned False.
                 needsUpdate = False
 
                 _log.Info("Calling RetrieveTicketByTicketNumber")
@@ -542,7 +542,9 @@ Partial Public Class RequestProcessor
                     _log.Info("Calling RequestsDAL.RetrieveTicketInformation")
                     oTicketInformation = oRequestsDAL.RetrieveTicketInformation(parkingTransID, "", Nothing)
                     ' A ticket already on RateID is not written and still counts as changed.
-                    If ((oTicketInformation IsNot Nothing) AndAlso Not oTicketInformation.RateID = RateID) Then
+                    If oTicketInformation Is Nothing Then
+                        needsUpdate = True
+                    ElseIf Not oTicketInformation.RateID = RateID Then
                         oTicketInformation.RateID = RateID
                         _log.Info("Calling TicketsDAL.UpdateTicket")
 
