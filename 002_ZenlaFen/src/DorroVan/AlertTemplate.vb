@@ -85,8 +85,8 @@ Public Class AlertTemplate
         End Set
     End Property
 
-    Private _lastUpdateBy As DateTime
-    Public Property LastUpdateBy() As DateTime
+    Private _lastUpdateBy As String
+    Public Property LastUpdateBy() As String
         Get
             Return _lastUpdateBy
         End Get

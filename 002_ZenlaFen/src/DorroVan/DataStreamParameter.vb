@@ -54,11 +54,11 @@ Public Class DataStreamParameter
             Me._ParameterType = value
         End Set
     End Property
-    Public Property ParameterSize() As Byte
+    Public Property ParameterSize() As Integer
         Get
             Return Me._ParameterSize
         End Get
-        Set(ByVal value As Byte)
+        Set(ByVal value As Integer)
             Me._ParameterSize = value
         End Set
     End Property

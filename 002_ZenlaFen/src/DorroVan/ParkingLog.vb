@@ -35,20 +35,20 @@ Public Class ParkingLog
         End Set
     End Property
 
-    Public Property OldValue() As Integer
+    Public Property OldValue() As String
         Get
             Return _OldValue
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As String)
             _OldValue = Value
         End Set
     End Property
 
-    Public Property NewValue() As Integer
+    Public Property NewValue() As String
         Get
             Return _NewValue
         End Get
-        Set(ByVal Value As Integer)
+        Set(ByVal Value As String)
             _NewValue = Value
         End Set
     End Property
