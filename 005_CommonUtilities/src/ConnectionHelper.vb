@@ -19,9 +19,9 @@ Public Class ConnectionHelper
     Private Shared _NumberOfTries As Integer = 3
     Private Shared _MillisecondsToWaitDeadLock As Object = 3000
     ''' <summary>
-    ''' Read on every access; a missing entry yields "". If the read throws, DecryptDBCS unprotects
-    ''' the section and the read is tried once more; an exception from that second read is not
-    ''' caught.
+    ''' Read on every access; a missing entry yields "". If the read throws, DecryptDBCS has the
+    ''' section read again from the file and the read is tried once more; an exception from that
+    ''' second read is not caught.
     ''' </summary>
     Public Shared ReadOnly Property DefaultConnectionString() As String
         Get
@@ -40,9 +40,8 @@ Public Class ConnectionHelper
         Return New SqlClient.SqlConnection(connection_string)
     End Function
     ''' <summary>
-    ''' Rewrites the exe configuration with the connection strings section unprotected, so the file
-    ''' holds them in plain text after this runs. Needs write access to the file; errors are logged,
-    ''' not thrown.
+    ''' Has the connection strings section read again, and decrypted in memory, from the exe
+    ''' configuration; the file keeps its protection. Errors are logged, not thrown.
     ''' </summary>
     Public Shared Sub DecryptDBCS()
         Dim config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
@@ -50,13 +49,10 @@ Public Class ConnectionHelper
         Try
             section = config.ConnectionStrings
 
-            ' A locked section cannot be modified, so it is left as it is.
+            ' A locked section is left as it is.
             If Not section Is Nothing AndAlso Not section.ElementInformation.IsLocked Then
 
-                section.SectionInformation.UnprotectSection()
-                ' ForceSave makes Save write the section even though none of its values changed.
-                section.SectionInformation.ForceSave = True
-                config.Save(ConfigurationSaveMode.Full)
+                ConfigurationManager.RefreshSection(section.SectionInformation.SectionName)
             End If
         Catch ex As Exception
             _log.Error(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name), ex)
@@ -150,16 +146,14 @@ Public Class ConnectionHelper
                 Catch ex As Exception
 
                     ' Only errors whose message contains "deadlock", in any case, are retried.
-                    ' Every other error is rethrown at once, so a timeout or a constraint
-                    ' violation gets a single attempt.
-                    If Not ex.Message.ToLower().Contains("deadlock") Then
+                    ' Every other error, and a deadlock on the last attempt, is rethrown at once,
+                    ' so a timeout or a constraint violation gets a single attempt.
+                    If Not ex.Message.ToLower().Contains("deadlock") OrElse i = _NumberOfTries Then
                         _log.Info(String.Format("CommonUtilies, ConnectionHelper. Method GetDataSetFromCommand, SP:{0} END, with Exception {1}.", cmd.CommandText, ex.Message), ex)
                         _log.Info(String.Format("{0} - {1}", System.Reflection.MethodBase.GetCurrentMethod().ReflectedType.FullName, System.Reflection.MethodBase.GetCurrentMethod().Name))
                         Throw ex
                     End If
-                    ' The pause also runs after the last attempt. If all three attempts deadlock,
-                    ' the loop ends without an exception and ds is returned, after up to 3 x 3000
-                    ' ms = 9 seconds of waiting.
+                    ' The pause runs between attempts, up to 2 x 3000 ms = 6 seconds of waiting.
                     System.Threading.Thread.Sleep(_MillisecondsToWaitDeadLock)
                 End Try
             Next
@@ -759,7 +753,7 @@ Public Class ConnectionHelper
                                 pair.Value2.SetValue(item, DBHelper.ToDateTime(cell), Nothing)
 
                             ElseIf (cell.[GetType]()) Is GetType(Guid) Then
-                                pair.Value2.SetValue(item, DBHelper.ToString(cell), Nothing)
+                                pair.Value2.SetValue(item, If(pair.Value2.PropertyType Is GetType(Guid), cell, DBHelper.ToString(cell)), Nothing)
 
                             ElseIf (cell.[GetType]()) Is GetType([Enum]) Then
                                 pair.Value2.SetValue(item, DBHelper.ToInt32(cell), Nothing)
@@ -888,24 +882,16 @@ Public Class ConnectionHelper
         Return table
     End Function
     Public Shared Function PingDataBase() As Boolean
-        ' Assumes the first four segments are Data Source, Initial Catalog, User ID and Password
-        ' in that order, e.g. "Data Source=srv;Initial Catalog=db;User ID=u;Password=p". Each
-        ' value is cut at its next "=", so "Password=a=b" gives "a".
-        Dim newConnStrParse() As String = DefaultConnectionString.Split(";"c)
+        ' The server, database and credentials are read by keyword from the configured string.
         Dim ConStr As String = String.Empty
         Try
-            ' The test is case-sensitive; "integrated security" in lower case takes the first
-            ' branch.
-            If Not DefaultConnectionString.Contains("Integrated Security") Then
-                ConStr = String.Format("Data Source={0};Initial Catalog={1};User ID={2};Password={3};Integrated Security=False;Connect Timeout=10;" _
-                                        , newConnStrParse(0).Split("="c)(1) _
-                                        , newConnStrParse(1).Split("="c)(1) _
-                                        , newConnStrParse(2).Split("="c)(1) _
-                                        , newConnStrParse(3).Split("="c)(1))
+            Dim newConnStrParse As New SqlClient.SqlConnectionStringBuilder(DefaultConnectionString)
+            If Not newConnStrParse.IntegratedSecurity Then
+                ConStr = (New SqlClient.SqlConnectionStringBuilder() With {.DataSource = newConnStrParse.DataSource, .InitialCatalog = newConnStrParse.InitialCatalog,
+                    .UserID = newConnStrParse.UserID, .Password = newConnStrParse.Password, .IntegratedSecurity = False, .ConnectTimeout = 10}).ConnectionString
             Else
-                ConStr = String.Format("Data Source={0};Initial Catalog={1};Integrated Security=SSPI;Connect Timeout=10;" _
-                                        , newConnStrParse(0).Split("="c)(1) _
-                                        , newConnStrParse(1).Split("="c)(1))
+                ConStr = (New SqlClient.SqlConnectionStringBuilder() With {.DataSource = newConnStrParse.DataSource, .InitialCatalog = newConnStrParse.InitialCatalog,
+                    .IntegratedSecurity = True, .ConnectTimeout = 10}).ConnectionString
             End If
 
 

@@ -32,8 +32,8 @@ Public Class ConnectionHelperV2
     Public ReadOnly Property DefaultConnectionString() As String
         Get
             ' Returns an empty string when the "CVPSConnectionString" entry is absent. If reading
-            ' throws, the connectionStrings section is unprotected on disk and the read is tried
-            ' once more. An exception from that second read is not caught.
+            ' throws, the connectionStrings section is read again from the file and the read is
+            ' tried once more. An exception from that second read is not caught.
             Try
                 Dim _DefaultConnectionString As String = If((ConfigurationManager.ConnectionStrings("CVPSConnectionString") IsNot Nothing), ConfigurationManager.ConnectionStrings("CVPSConnectionString").ConnectionString, "")
                 Return _DefaultConnectionString
@@ -53,9 +53,9 @@ Public Class ConnectionHelperV2
     End Function
 
     ''' <summary>
-    ''' Removes protection from the connectionStrings section of the executable's configuration file
-    ''' and saves the whole file, so later reads see the section as plain text. A locked section is
-    ''' left as it is. Errors are logged and not rethrown.
+    ''' Has the connectionStrings section read again, and decrypted in memory, from the executable's
+    ''' configuration file; the file keeps its protection. A locked section is left as it is. Errors
+    ''' are logged and not rethrown.
     ''' </summary>
     Public Sub DecryptDBCS()
         Dim _config As Configuration = ConfigurationManager.OpenExeConfiguration(ConfigurationUserLevel.None)
@@ -64,11 +64,7 @@ Public Class ConnectionHelperV2
         Try
             _section = _config.ConnectionStrings
             If ((Not (_section) Is Nothing) AndAlso (Not _section.ElementInformation.IsLocked)) Then
-                _section.SectionInformation.UnprotectSection()
-                ' ForceSave makes Save write the section even though none of its settings changed.
-                _section.SectionInformation.ForceSave = True
-
-                _config.Save(ConfigurationSaveMode.Full)
+                ConfigurationManager.RefreshSection(_section.SectionInformation.SectionName)
             End If
         Catch ex As Exception
             _log.Error(String.Format("{0} - {1}", MethodBase.GetCurrentMethod().ReflectedType.FullName, MethodBase.GetCurrentMethod().Name), ex)
@@ -113,9 +109,9 @@ Public Class ConnectionHelperV2
             End Try
 
             ' Only exceptions whose message contains "deadlock", in any letter case, are retried.
-            ' Any other error is rethrown on the attempt where it happens. A 3000 ms sleep follows
-            ' every deadlocked attempt, including the last one, so three deadlocks add 9 seconds
-            ' of waiting.
+            ' Any other error, and a deadlock on the last attempt, is rethrown on the attempt where it
+            ' happens. A 3000 ms sleep follows every other deadlocked attempt, so three deadlocks add
+            ' 6 seconds of waiting.
             For numberOfTries = 1 To _NumberOfTries
                 Try
                     Dim connStr As String = ""
@@ -181,8 +177,8 @@ Public Class ConnectionHelperV2
                         Throw ex
                     Else ' if a deadlock happends we will retry
                         'to allow other transactions to continue before retrying
-                        Threading.Thread.Sleep(_MillisecondsToWaitDeadLock)
                         If numberOfTries = _NumberOfTries Then Throw
+                        Threading.Thread.Sleep(_MillisecondsToWaitDeadLock)
                     End If
                 End Try
             Next
@@ -812,10 +808,9 @@ Public Class ConnectionHelperV2
                             ElseIf value.GetType Is GetType(DateTime) Then
                                 t2.Value2.SetValue(obj, DBHelper.ToDateTime(value), Nothing)
                             ElseIf value.GetType Is GetType(Guid) Then
-                                ' Guid values are written as strings, so the receiving property
-                                ' must be String. A Guid property throws here and keeps its
-                                ' default.
-                                t2.Value2.SetValue(obj, DBHelper.ToString(value), Nothing)
+                                ' Guid values are written as strings unless the receiving property
+                                ' is a Guid.
+                                t2.Value2.SetValue(obj, If(t2.Value2.PropertyType Is GetType(Guid), value, DBHelper.ToString(value)), Nothing)
                             ElseIf value.GetType Is GetType(System.Enum) Then
                                 t2.Value2.SetValue(obj, DBHelper.ToInt32(value), Nothing)
                             ElseIf value.GetType Is GetType(Byte()) Then
@@ -921,24 +916,21 @@ Public Class ConnectionHelperV2
     End Function
 
     ''' <summary>
-    ''' Reads the default connection string by position. Its first four ';'-separated parts must be
-    ''' server, database, user and password, in that order, each written as key=value. For "Data
-    ''' Source=S;Initial Catalog=D;User ID=U;Password=P" the test string gets S, D, U and P. Only
-    ''' the text between the first and second '=' of a part is kept, so a value containing '=' is
-    ''' cut short. Fewer than four parts, or a part without '=', throws IndexOutOfRangeException
-    ''' before the Try, so the exception reaches the caller instead of a False result.
+    ''' Reads the server, database, user and password of the default connection string by
+    ''' keyword. A string that SqlConnectionStringBuilder rejects throws before the Try, so the
+    ''' exception reaches the caller instead of a False result.
     ''' </summary>
     Public Function PingDataBase() As Boolean
-        Dim itemsFromCS As String() = DefaultConnectionString.Split(";"c)
+        Dim itemsFromCS As New SqlConnectionStringBuilder(DefaultConnectionString)
 
-        Dim _Server As String = itemsFromCS(0).Split("="c)(1)
-        Dim _Database As String = itemsFromCS(1).Split("="c)(1)
-        Dim _User As String = itemsFromCS(2).Split("="c)(1)
-        Dim _Password As String = itemsFromCS(3).Split("="c)(1)
+        Dim _Server As String = itemsFromCS.DataSource
+        Dim _Database As String = itemsFromCS.InitialCatalog
+        Dim _User As String = itemsFromCS.UserID
+        Dim _Password As String = itemsFromCS.Password
 
         ' Connect Timeout=10 limits a failed probe to about 10 seconds. No other keywords from the
         ' stored string are carried over.
-        Dim conn_str As String = String.Format("Data Source={0};Initial Catalog={1};User ID={2};Password={3};Integrated Security=False;Connect Timeout=10;", _Server, _Database, _User, _Password)
+        Dim conn_str As String = (New SqlConnectionStringBuilder() With {.DataSource = _Server, .InitialCatalog = _Database, .UserID = _User, .Password = _Password, .IntegratedSecurity = False, .ConnectTimeout = 10}).ConnectionString
 
         Dim _conn As SqlConnection = GetConnection(conn_str)
         Dim Connect As Boolean = False
