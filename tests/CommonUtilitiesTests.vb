@@ -12,6 +12,12 @@ Public Class CommonUtilitiesTests
     End Sub
 
     <Fact>
+    Public Sub UtilsHandler_SendEmail_TellsTheCallerWhenTheMailCannotGo()
+        ' Nothing listens on port 1.
+        Assert.ThrowsAny(Of Net.Mail.SmtpException)(Sub() UtilsHandler.SendEmail("guest@example.com", "", "Receipt", "valet@example.com", "Thank you", "127.0.0.1", "mailer", "mail-secret", "1"))
+    End Sub
+
+    <Fact>
     Public Sub SerializationHelpers_RoundTripsValuesAndObjects()
         Assert.True(SerializationHelpers.Deserialize(Of Boolean)(SerializationHelpers.Serialize(True)))
         Assert.Equal(-7, SerializationHelpers.Deserialize(Of Integer)(SerializationHelpers.Serialize(-7)))

@@ -200,7 +200,7 @@ Public Class UtilsHandler
                         _SMTPClient.Credentials = New System.Net.NetworkCredential(Login, Password)
                         _SMTPClient.Host = Server
                         ' The port string is converted implicitly. A non-numeric value throws
-                        ' and is swallowed below.
+                        ' to the caller, as a failed send does.
                         _SMTPClient.Port = port
                         _SMTPClient.EnableSsl = True
                         _SMTPClient.Send(_EmailMessage)
@@ -214,6 +214,7 @@ Public Class UtilsHandler
                     End If
             End Select
         Catch ex As Exception
+            Throw
         Finally
             ' Disposing the message also releases the attachment file handles.
             _EmailMessage.Dispose()
