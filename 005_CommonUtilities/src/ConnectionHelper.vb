@@ -886,13 +886,13 @@ Public Class ConnectionHelper
         Dim ConStr As String = String.Empty
         Try
             Dim newConnStrParse As New SqlClient.SqlConnectionStringBuilder(DefaultConnectionString)
+            Dim pingConnStr As New SqlClient.SqlConnectionStringBuilder() With {.DataSource = newConnStrParse.DataSource, .InitialCatalog = newConnStrParse.InitialCatalog,
+                .IntegratedSecurity = newConnStrParse.IntegratedSecurity, .ConnectTimeout = 10}
             If Not newConnStrParse.IntegratedSecurity Then
-                ConStr = (New SqlClient.SqlConnectionStringBuilder() With {.DataSource = newConnStrParse.DataSource, .InitialCatalog = newConnStrParse.InitialCatalog,
-                    .UserID = newConnStrParse.UserID, .Password = newConnStrParse.Password, .IntegratedSecurity = False, .ConnectTimeout = 10}).ConnectionString
-            Else
-                ConStr = (New SqlClient.SqlConnectionStringBuilder() With {.DataSource = newConnStrParse.DataSource, .InitialCatalog = newConnStrParse.InitialCatalog,
-                    .IntegratedSecurity = True, .ConnectTimeout = 10}).ConnectionString
+                pingConnStr.UserID = newConnStrParse.UserID
+                pingConnStr.Password = newConnStrParse.Password
             End If
+            ConStr = pingConnStr.ConnectionString
 
 
         Catch ex As Exception

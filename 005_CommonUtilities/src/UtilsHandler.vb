@@ -213,8 +213,6 @@ Public Class UtilsHandler
                         _SMTPClient.Send(_EmailMessage)
                     End If
             End Select
-        Catch ex As Exception
-            Throw
         Finally
             ' Disposing the message also releases the attachment file handles.
             _EmailMessage.Dispose()
